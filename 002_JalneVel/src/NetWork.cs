@@ -1,0 +1,241 @@
+using Microsoft.VisualBasic.CompilerServices;
+using Newtonsoft.Json;
+using Newtonsoft.Json.Linq;
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.IO.Compression;
+using System.Net;
+using System.Net.Sockets;
+using System.Text;
+
+namespace JalneVel
+{
+    public class NetWork
+    {
+        /// <summary>
+        /// 获取本机局域网IP
+        /// </summary>
+        public static string GetLocalNetworkIP()
+        {
+            // Takes the first address the host name resolves to. On machines with several adapters
+            // or IPv6 this may not be the LAN IPv4 address. It throws if the list is empty.
+            return Dns.GetHostByName(Dns.GetHostName()).AddressList[0].ToString();
+        }
+
+        /// <summary>
+        /// 获取城市
+        /// </summary>
+        public static string GetCity(string Name)
+        {
+            WebResponse webResponse;
+            // The name is URL-encoded so spaces and Chinese characters survive in the query
+            // string.
+            var link = "https://restapi.amap.com/v3/config/district?keywords=" + WebUtility.UrlEncode(Name) + "&subdistrict=2&showbiz=false&key=YOUR_AMAP_KEY";
+            var hwr = (HttpWebRequest)WebRequest.Create(new Uri(link));
+            hwr.Credentials = CredentialCache.DefaultCredentials;
+            hwr.UserAgent = Info.UserAgent;
+            hwr.ContentType = "application/x-www-form-urlencoded";
+            hwr.Timeout = 30000;
+            // A non-success HTTP status or a timeout after 30 seconds throws WebException out of
+            // this method, because it has no handler.
+            webResponse = hwr.GetResponse();
+            var text = webResponse.Headers["Content-Encoding"];
+            var text2 = string.Empty;
+            // The body is decompressed by hand because this request does not enable automatic
+            // decompression.
+            if (string.Equals(text, "gzip", StringComparison.OrdinalIgnoreCase))
+            {
+                using (var gzipStream = new GZipStream(webResponse.GetResponseStream(), CompressionMode.Decompress))
+                using (var streamReader = new StreamReader(gzipStream, Encoding.UTF8))
+                {
+                    text2 = streamReader.ReadToEnd();
+                }
+            }
+            else
+            {
+                using (var streamReader2 = new StreamReader(webResponse.GetResponseStream()))
+                {
+                    text2 = streamReader2.ReadToEnd();
+                }
+            }
+
+            var jobject = (JObject)JsonConvert.DeserializeObject(text2);
+            string result;
+            // A status of "1" means success. Only then is districts read, and the first match's
+            // adcode is returned. An empty districts array would throw here.
+            if (Operators.CompareString(jobject["status"].ToString(), "1", false) == 0)
+            {
+                result = jobject["districts"][0]["adcode"].ToString();
+            }
+            else
+            {
+                result = null;
+            }
+
+            return result;
+        }
+
+        /// <summary>
+        /// The cache is shared by all callers without locking. It never expires, and only
+        /// successful lookups are stored.
+        /// </summary>
+        private static Dictionary<string, string> fontCopyRight = new Dictionary<string, string>();
+
+        /// <summary>
+        /// 获取字体的授权
+        /// </summary>
+        public static string GetFontCopyRight(string FontName)
+        {
+            string result;
+            // An empty name returns empty text without a request. A null name is not equal to
+            // empty under CompareString, so it goes on to the lookup.
+            if (Operators.CompareString(FontName, string.Empty, false) == 0)
+            {
+                result = string.Empty;
+            }
+            else if (fontCopyRight.ContainsKey(FontName))
+            {
+                result = fontCopyRight[FontName];
+            }
+            else
+            {
+                var link = "https://font.example/api/WebApiFontListMgr.ashx?Word=" + WebUtility.UrlEncode(FontName);
+                var hwr = (HttpWebRequest)WebRequest.Create(new Uri(link));
+                hwr.Credentials = CredentialCache.DefaultCredentials;
+                hwr.UserAgent = Info.UserAgent;
+                // The API header value is stored base64-encoded in the ini file and decoded with
+                // the system ANSI code page.
+                var data = Encoding.Default.GetString(Convert.FromBase64String(Ini.Gets("API_SERVER", "API", string.Empty, string.Empty, string.Empty)));
+                hwr.Headers.Add("API", data);
+                hwr.Timeout = 30000;
+                // GetResponse sits outside the try block, so a WebException raised here propagates
+                // to the caller instead of returning the error message.
+                WebResponse webResponse = hwr.GetResponse();
+                try
+                {
+                    string value = string.Empty;
+                    Stream responseStream = webResponse.GetResponseStream();
+                    StreamReader streamReader = new StreamReader(responseStream, Encoding.UTF8);
+                    try
+                    {
+                        var text = streamReader.ReadToEnd();
+                        // The service returns "-1b" and "nofont" as sentinel bodies. These are
+                        // mapped to an info link or a "no information" message, and the mapped
+                        // text is cached.
+                        if (Operators.CompareString(text, "-1b", false) == 0)
+                        {
+                            value = "https://info.example/e/action/ShowInfo.php?classid=4&id=131";
+                        }
+                        else if (Operators.CompareString(text, "nofont", false) == 0)
+                        {
+                            value = "暂无关于此字体的任何信息。请再试换一个字体名称查询。";
+                        }
+                        else
+                        {
+                            value = text;
+                        }
+
+                        // Add throws if another thread cached the same name after the ContainsKey
+                        // check.
+                        fontCopyRight.Add(FontName, value);
+                    }
+                    finally
+                    {
+                        if (streamReader != null)
+                        {
+                            ((IDisposable)streamReader).Dispose();
+                        }
+                    }
+
+                    responseStream.Close();
+                    result = value;
+                }
+                catch (WebException ex)
+                {
+                    ProjectData.SetProjectError(ex);
+                    // Read errors give a user-facing message, which is not cached, so the next
+                    // call tries again.
+                    result = "连接字体服务器或读取数据时出现错误，也许是你的网络环境有问题。";
+                    ProjectData.ClearProjectError();
+                }
+                finally
+                {
+                    if (webResponse != null)
+                    {
+                        webResponse.Close();
+                    }
+                }
+            }
+
+            return result;
+        }
+
+        private static Dictionary<string, JObject> getWordSvgDic = new Dictionary<string, JObject>();
+
+        public static JObject GetWordSvg(string Word)
+        {
+            JObject result;
+            // An empty word returns null without a request; results are cached per exact word.
+            if (Operators.CompareString(Word, string.Empty, false) == 0)
+            {
+                result = null;
+            }
+            else if (getWordSvgDic.ContainsKey(Word))
+            {
+                result = getWordSvgDic[Word];
+            }
+            else
+            {
+                var link = "https://font.example/api/WebApiWordSvg.ashx?Word=" + WebUtility.UrlEncode(Word);
+                var hwr = (HttpWebRequest)WebRequest.Create(new Uri(link));
+                hwr.Credentials = CredentialCache.DefaultCredentials;
+                hwr.UserAgent = Info.UserAgent;
+                var data = Encoding.Default.GetString(Convert.FromBase64String(Ini.Gets("API_SERVER", "API", string.Empty, string.Empty, string.Empty)));
+                hwr.Headers.Add("API", data);
+                hwr.Timeout = 30000;
+                WebResponse webResponse = hwr.GetResponse();
+                JObject jobject;
+                try
+                {
+                    jobject = null;
+                    Stream responseStream = webResponse.GetResponseStream();
+                    StreamReader streamReader = new StreamReader(responseStream, Encoding.UTF8);
+                    try
+                    {
+                        var value = streamReader.ReadToEnd();
+                        // Only WebException is caught. Invalid JSON, or a body that is not a JSON
+                        // object, throws to the caller and is not cached.
+                        jobject = (JObject)JsonConvert.DeserializeObject(value);
+                        getWordSvgDic.Add(Word, jobject);
+                        result = jobject;
+                    }
+                    finally
+                    {
+                        if (streamReader != null)
+                        {
+                            ((IDisposable)streamReader).Dispose();
+                        }
+                    }
+                }
+                catch (WebException ex)
+                {
+                    ProjectData.SetProjectError(ex);
+                    var ex2 = ex;
+                    Log.Err(ex2, true);
+                    result = null;
+                    ProjectData.ClearProjectError();
+                }
+                finally
+                {
+                    if (webResponse != null)
+                    {
+                        webResponse.Close();
+                    }
+                }
+            }
+
+            return result;
+        }
+    }
+}

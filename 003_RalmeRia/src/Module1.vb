@@ -1,0 +1,176 @@
+Option Explicit On
+Imports System.IO
+Imports JalneVel
+Imports Newtonsoft.Json
+Imports Microsoft.Office.Core
+Imports Word = Microsoft.Office.Interop.Word
+Imports Excel = Microsoft.Office.Interop.Excel
+Imports PowerPoint = Microsoft.Office.Interop.PowerPoint
+Module Module1
+    Public WordApp As Word.Application = Nothing
+    Public ExcelApp As Excel.Application = Nothing
+    Public PowerPointApp As PowerPoint.Application = Nothing
+
+    Private Declare Function GetActiveWindow Lib "user32.dll" () As IntPtr
+    Public ComAddIn As Microsoft.Office.Core.COMAddIn
+    Public LookupText As String = StringTable.Lookup(401800575)
+    Public RibbonData
+    Public RibbonUi As IRibbonUI
+    Public DisabledFlag = False
+    Public ProductName = Application.ProductName
+    Public DefaultText As String = String.Empty
+    Public CurrentUndoRecord As Word.UndoRecord
+    Public TaskPanes As BKCustomTaskPaneCollection
+
+    Sub Initialize()
+
+    End Sub
+    Public Sub ShowToast(ByVal title As String, ByVal value As String)
+        CToast.Alert(title, value)
+    End Sub
+
+    Public Sub ShowOrActivateForm(newForm As Form, mode As Integer, target As String, url As String)
+        Try
+            ' An Ini value of 1 together with mode 1 sends the form into the host through
+            ' ShowFormInHost instead of a separate window.
+            If Ini.Gets(StringTable.Lookup(401800472), StringTable.Lookup(401800461), 1, String.Empty, String.Empty) = 1 And mode = 1 Then
+                ShowFormInHost(newForm, StringTable.Lookup(401800498), url)
+            ElseIf TypeOf newForm Is gw Then
+                Dim formsCollection As FormCollection = Application.OpenForms
+
+                Dim formType As Type = GetType(gw)
+                ' Only one gw window is kept. A live one is brought forward and moved to url, and
+                ' newForm is left unshown.
+                For Each form As Object In formsCollection
+                    If formType.IsInstanceOfType(form) And form.IsDisposed Is Nothing Then
+                        Trace.WriteLine($"正在复用窗口:{formType.Name} Tag:{form.Tag}")
+                        Dim w = DirectCast(form, gw)
+                        w.bwc()
+                        w.BringToFront()
+                        w.__n50cf278c456243fb4bc5a13a.Source = New Uri(url)
+                        Exit Sub
+                    End If
+                Next
+                Trace.WriteLine($"创建第一个窗口")
+                newForm.Show()
+            End If
+        Catch ex As Exception
+            Log.Err(ex, True)
+        End Try
+    End Sub
+    Public Function ShowFormInHost(form As Form, target As String, url As String) As Boolean
+        Return form.cbb(target, url)
+    End Function
+    Public Sub EmbedForm(form As Form, name As String)
+        Try
+            Dim t As New BaseControl()
+            ' A form must stop being top-level before it can be added to another control's
+            ' Controls, or Add throws.
+            form.TopLevel = False
+            form.FormBorderStyle = FormBorderStyle.None
+            t.Controls.Clear()
+            t.Controls.Add(form)
+            t.BackColor = Control.DefaultBackColor
+            form.Show()
+        Catch ex As Exception
+            Log.Err(ex, True)
+        End Try
+    End Sub
+
+    Public Sub RunExecutableIfMissing(ByVal fileName As String)
+        Try
+            ' The path is joined by plain concatenation, so Info.AppPath must end with a
+            ' separator.
+            If File.Exists(Info.AppPath + fileName) = False Then
+                ShowToast(StringTable.Lookup(401800850) + fileName + StringTable.Lookup(401800869), StringTable.Lookup(401783296))
+                Shell(StringTable.Lookup(401800722))
+            End If
+        Catch ex As Exception
+            Log.Err(ex, True)
+        End Try
+    End Sub
+    Public Function GetActiveWordTarget()
+        Dim pythonObj
+        ' An insertion point or no selection targets the whole active document. Anything else
+        ' targets the selection. WordApp must already be set.
+        If WordApp.Selection.Type = Word.WdSelectionType.wdSelectionIP Or WordApp.Selection.Type = Word.WdSelectionType.wdNoSelection Then
+            pythonObj = WordApp.ActiveDocument
+        Else
+            pythonObj = WordApp.Selection
+        End If
+        Return pythonObj
+    End Function
+    Public Function ContainsNonAscii(str As String) As Boolean
+        ' Only the first character decides the result.
+        If AscW(str) <= 127 Then
+            Return False
+        Else
+            Return True
+        End If
+    End Function
+
+    Public Function GetSelectedTextShape()
+        Try
+            Dim currentSlide = PowerPointApp.ActiveWindow.View.Slide
+            ' Only the first selected shape is returned, and only if it has a text frame. Errors
+            ' are logged and give Nothing.
+            Dim slctType = TypeName(PowerPointApp.ActiveWindow.Selection.ShapeRange)
+            If slctType = StringTable.Lookup(401801172) Then
+                Dim currentShape = PowerPointApp.ActiveWindow.Selection.ShapeRange(1)
+                If currentShape.HasTextFrame Then
+                    Return currentShape
+                End If
+                Return Nothing
+            Else
+                Return Nothing
+            End If
+        Catch ex As Exception
+            Log.Err(ex, True)
+        End Try
+        Return Nothing
+    End Function
+    Public Function InvokeHostWithFlag(value As String, flag As Boolean) As Boolean
+        Return Law.cad(value, flag)
+    End Function
+    Public Function IsProductNameFlagged() As Boolean
+        ' Late-bound property read on ProductName with one argument. A true result shows a toast.
+        If CallByName(ProductName, StringTable.Lookup(401799232), CallType.Get, StringTable.Lookup(401793555)) Then
+            ShowToast(StringTable.Lookup(401799285), StringTable.Lookup(401783296))
+            Return True
+        End If
+        Return False
+    End Function
+    Public Sub OpenWebPage(address As String)
+        Dim lang = String.Empty
+        Dim webUrl = String.Empty
+        Dim index = 1
+        If InStr(1, address, StringTable.Lookup(401799170)) > 0 Then
+            ' Format is lang|url|index. At least two parts are needed, and a third part overrides
+            ' the default mode of 1.
+            Dim t = address.Split("|")
+            lang = t(0)
+            webUrl = t(1)
+            If t.Length >= 3 Then
+                index = BKMath.Str2Int(t(2))
+            End If
+        Else
+            lang = address
+        End If
+        If lang = StringTable.Lookup(401799178) Then
+            lang = Auth.LingGanHome
+        Else
+            ' lang needs at least four characters. Other values are treated as relative and
+            ' prefixed with the host.
+            If lang.Substring(0, 4) <> StringTable.Lookup(401799204) Then
+                lang = WebView2Helper.host + lang
+            End If
+        End If
+        Dim t2 As New gw(lang)
+        ' webUrl goes to the target parameter, and the page address lang goes to url.
+        If webUrl.Length > 0 Then
+            ShowOrActivateForm(t2, index, webUrl, lang)
+        Else
+            ShowOrActivateForm(t2, index, StringTable.Lookup(401800498), lang)
+        End If
+    End Sub
+End Module

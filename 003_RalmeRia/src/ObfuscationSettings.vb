@@ -1,0 +1,5 @@
+''' <summary>
+''' Holds no members.
+''' </summary>
+Public Class ObfuscationSettings
+End Class

@@ -1,0 +1,15 @@
+Option Strict On
+Option Explicit On
+
+
+<Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
+ Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+Friend Module SettingsAccess
+
+    <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
+    Friend ReadOnly Property AppSettings() As Global.RalmeRia.My.MySettings
+        Get
+            Return Global.RalmeRia.My.MySettings.GetInstance()
+        End Get
+    End Property
+End Module

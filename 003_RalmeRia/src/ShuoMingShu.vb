@@ -1,0 +1,39 @@
+Imports Microsoft.Office.Core
+
+Friend NotInheritable Class ShuoMingShu
+
+    Shared ReadOnly url As String = StringTable.Lookup(401791546)
+
+    ''' <summary>
+    ''' Returns True only after opening a page, which needs Ctrl held and a non-empty page name.
+    ''' </summary>
+    Public Shared Function OpenHelpForTag(ByVal e As IRibbonControl) As Boolean
+
+        Dim xIsCtrl As Boolean = False
+
+        If (Control.ModifierKeys And Keys.Control) = Keys.Control Then
+            xIsCtrl = True
+        End If
+
+        Dim xt As String = String.Empty
+
+        If InStr(1, e.Tag, StringTable.Lookup(401799170)) > 0 Then
+            Dim xe() As String = e.Tag.Split("|"c)
+            ' Fewer than four bar-separated parts leaves the page name empty, so nothing opens.
+            If xe.Length >= 4 Then
+                xt = xe(3)
+            End If
+        Else
+            xt = e.Tag
+        End If
+
+        If xIsCtrl And xt <> ("") Then
+            Module1.OpenWebPage(url & xt & StringTable.Lookup(401791941))
+            Return True
+        Else
+            Return False
+        End If
+
+
+    End Function
+End Class
