@@ -31,7 +31,7 @@ namespace JalneVel
             WebResponse webResponse;
             // The name is URL-encoded so spaces and Chinese characters survive in the query
             // string.
-            var link = "https://restapi.amap.com/v3/config/district?keywords=" + WebUtility.UrlEncode(Name) + "&subdistrict=2&showbiz=false&key=YOUR_AMAP_KEY";
+            var link = Ini.Gets("API_SERVER", "DISTRICT", "https://restapi.amap.com/v3/config/district", string.Empty, string.Empty) + "?keywords=" + WebUtility.UrlEncode(Name) + "&subdistrict=2&showbiz=false&key=YOUR_AMAP_KEY";
             var hwr = (HttpWebRequest)WebRequest.Create(new Uri(link));
             hwr.Credentials = CredentialCache.DefaultCredentials;
             hwr.UserAgent = Info.UserAgent;
@@ -100,7 +100,7 @@ namespace JalneVel
             }
             else
             {
-                var link = "https://font.example/api/WebApiFontListMgr.ashx?Word=" + WebUtility.UrlEncode(FontName);
+                var link = Ini.Gets("API_SERVER", "FONT", "https://font.example/api/", string.Empty, string.Empty) + "WebApiFontListMgr.ashx?Word=" + WebUtility.UrlEncode(FontName);
                 var hwr = (HttpWebRequest)WebRequest.Create(new Uri(link));
                 hwr.Credentials = CredentialCache.DefaultCredentials;
                 hwr.UserAgent = Info.UserAgent;
@@ -187,7 +187,7 @@ namespace JalneVel
             }
             else
             {
-                var link = "https://font.example/api/WebApiWordSvg.ashx?Word=" + WebUtility.UrlEncode(Word);
+                var link = Ini.Gets("API_SERVER", "FONT", "https://font.example/api/", string.Empty, string.Empty) + "WebApiWordSvg.ashx?Word=" + WebUtility.UrlEncode(Word);
                 var hwr = (HttpWebRequest)WebRequest.Create(new Uri(link));
                 hwr.Credentials = CredentialCache.DefaultCredentials;
                 hwr.UserAgent = Info.UserAgent;

@@ -1,4 +1,5 @@
 using System;
+using System.ComponentModel;
 using System.Diagnostics;
 using System.IO;
 using System.Reflection;
@@ -28,6 +29,23 @@ namespace JalneVel
             var p = Find(title);
             if (p != null)
                 p.Kill();
+        }
+
+        /// <summary>
+        /// Starts file with args through the shell: a program, a document or an address. A file of that name in the
+        /// install folder comes first. A file that cannot be started is logged and shown to the user.
+        /// </summary>
+        public static void CallSoft(string file, string args)
+        {
+            var local = Path.Combine(Info.AppPath, file);
+            try
+            {
+                Process.Start(new ProcessStartInfo(File.Exists(local) ? local : file, args) { UseShellExecute = true });
+            }
+            catch (Win32Exception ex)
+            {
+                Log.Err(ex, true);
+            }
         }
 
         private static Process Find(string title)

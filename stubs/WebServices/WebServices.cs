@@ -1,0 +1,129 @@
+// Stand-in for the web services that JalneVel calls and that can't be reached here:
+//   /v3/config/district          the district-code API of NetWork.GetCity (setting API_SERVER/DISTRICT),
+//   /api/WebApiFontListMgr.ashx  the vendor's font notes of NetWork.GetFontCopyRight (setting API_SERVER/FONT),
+//   /api/WebApiWordSvg.ashx      the vendor's word SVG of NetWork.GetWordSvg (setting API_SERVER/FONT),
+//   /ocr/VatInvoice              the invoice-recognition service of OCR.VatInvoice (setting API_SERVER/OCR).
+// It looks up the small tables below. Having no recognition, the invoice service reads only what the file
+// name says: an amount written as 金额(98765.00).
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Net;
+using System.Text;
+using System.Text.RegularExpressions;
+using Newtonsoft.Json.Linq;
+
+namespace WebServices
+{
+    public class Server
+    {
+        // adcode, parent adcode, level, name
+        private static readonly string[][] districts = new[]
+        {
+            "110000,100000,province,北京市", "110100,110000,city,北京城区", "110101,110100,district,东城区", "110105,110100,district,朝阳区",
+            "310000,100000,province,上海市", "310100,310000,city,上海城区", "310101,310100,district,黄浦区",
+            "330000,100000,province,浙江省", "330100,330000,city,杭州市", "330102,330100,district,上城区", "330106,330100,district,西湖区",
+            "440000,100000,province,广东省", "440100,440000,city,广州市", "440106,440100,district,天河区", "440300,440000,city,深圳市", "440305,440300,district,南山区",
+        }.Select(line => line.Split(',')).ToArray();
+
+        // "-1b" marks a commercial font whose terms are on the vendor's info page.
+        private static readonly Dictionary<string, string> fontNotes = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase)
+        {
+            { "思源黑体", "开源字体（SIL Open Font License 1.1），可免费商用。" },
+            { "站酷快乐体", "站酷免费字体，可免费商用，请注明来源。" },
+            { "微软雅黑", "-1b" },
+            { "方正兰亭黑", "-1b" },
+        };
+
+        private static readonly Dictionary<string, string> glyphs = new Dictionary<string, string>
+        {
+            { "一", "<svg xmlns=\"http://www.w3.org/2000/svg\" viewBox=\"0 0 100 100\"><path d=\"M10 50H90\" stroke=\"#000\" stroke-width=\"8\"/></svg>" },
+            { "二", "<svg xmlns=\"http://www.w3.org/2000/svg\" viewBox=\"0 0 100 100\"><path d=\"M20 35H80M10 70H90\" stroke=\"#000\" stroke-width=\"8\"/></svg>" },
+            { "十", "<svg xmlns=\"http://www.w3.org/2000/svg\" viewBox=\"0 0 100 100\"><path d=\"M10 45H90M50 10V95\" stroke=\"#000\" stroke-width=\"8\"/></svg>" },
+        };
+
+        private readonly HttpListener listener = new HttpListener();
+
+        /// <summary>Listens on http://127.0.0.1:port/ until Stop.</summary>
+        public Server(int port)
+        {
+            listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
+            listener.Start();
+            listener.BeginGetContext(Answer, null);
+        }
+
+        public void Stop()
+        {
+            listener.Close();
+        }
+
+        private void Answer(IAsyncResult result)
+        {
+            HttpListenerContext context;
+            try
+            {
+                context = listener.EndGetContext(result);
+                listener.BeginGetContext(Answer, null);
+            }
+            catch (Exception ex) when (ex is HttpListenerException || ex is ObjectDisposedException)
+            {
+                return;
+            }
+            var query = context.Request.QueryString;
+            string body;
+            switch (context.Request.Url.AbsolutePath)
+            {
+                case "/v3/config/district":
+                    int depth;
+                    int.TryParse(query["subdistrict"], out depth);
+                    body = District(query["keywords"] ?? string.Empty, depth).ToString();
+                    break;
+                case "/api/WebApiFontListMgr.ashx":
+                    body = fontNotes.TryGetValue((query["Word"] ?? string.Empty).Trim(), out body) ? body : "nofont";
+                    break;
+                case "/api/WebApiWordSvg.ashx":
+                    body = new JObject((query["Word"] ?? string.Empty).Select(c => c.ToString()).Distinct()
+                        .Where(glyphs.ContainsKey).Select(c => new JProperty(c, glyphs[c]))).ToString();
+                    break;
+                case "/ocr/VatInvoice":
+                    var amount = Regex.Match(query["name"] ?? string.Empty, @"金额[(（]\s*([\d,]+(?:\.\d+)?)\s*[)）]");
+                    body = (amount.Success ? new JObject(new JProperty("金额", amount.Groups[1].Value.Replace(",", string.Empty))) : new JObject()).ToString();
+                    break;
+                default:
+                    context.Response.StatusCode = 404;
+                    body = "Not found";
+                    break;
+            }
+            var bytes = Encoding.UTF8.GetBytes(body);
+            context.Response.ContentType = (body.StartsWith("{") ? "application/json" : "text/plain") + "; charset=utf-8";
+            context.Response.ContentLength64 = bytes.Length;
+            context.Response.OutputStream.Write(bytes, 0, bytes.Length);
+            context.Response.Close();
+        }
+
+        /// <summary>Districts whose name begins with keywords (or whose adcode is it), each with its sub districts to depth levels.</summary>
+        private static JObject District(string keywords, int depth)
+        {
+            var found = districts.Where(d => keywords.Length > 0 && (d[3].StartsWith(keywords) || d[0] == keywords)).ToList();
+            if (found.Count == 0)
+                return new JObject(new JProperty("status", "0"), new JProperty("info", "NO_DISTRICT"), new JProperty("districts", new JArray()));
+            return new JObject(new JProperty("status", "1"), new JProperty("info", "OK"), new JProperty("count", found.Count.ToString()),
+                new JProperty("districts", new JArray(found.Select(d => Node(d, depth)))));
+        }
+
+        private static JObject Node(string[] d, int depth)
+        {
+            var children = depth > 0 ? districts.Where(c => c[1] == d[0]).Select(c => Node(c, depth - 1)) : Enumerable.Empty<JObject>();
+            return new JObject(new JProperty("adcode", d[0]), new JProperty("name", d[3]), new JProperty("level", d[2]),
+                new JProperty("districts", new JArray(children)));
+        }
+
+        public static void Main(string[] args)
+        {
+            var port = args.Length > 0 ? int.Parse(args[0]) : 8319;
+            new Server(port);
+            Console.WriteLine("Web services stand-in at http://127.0.0.1:" + port + "/ (Ctrl+C ends it).");
+            System.Threading.Thread.Sleep(System.Threading.Timeout.Infinite);
+        }
+    }
+}
