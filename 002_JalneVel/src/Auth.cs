@@ -78,10 +78,11 @@ namespace JalneVel
             return level;
         }
 
-        /// <summary>The label the licence gives a control; an id it names no label for throws KeyNotFoundException.</summary>
+        /// <summary>The label the licence gives a control, or its id where the licence names none.</summary>
         public static string GetLabel(string id)
         {
-            return labels[id];
+            string label;
+            return labels.TryGetValue(id, out label) ? label : id;
         }
 
         private static string Md5(string source)

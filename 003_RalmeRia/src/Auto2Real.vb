@@ -20,4 +20,16 @@ Friend NotInheritable Class Auto2Real
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Applies layout preset id: its settings (a JSON object under SettingKey) give the page margins.
+    ''' </summary>
+    Friend Shared Sub Main(id As Object)
+        ApplyPageMargins(Newtonsoft.Json.Linq.JObject.Parse(Ini.Gets(SettingKey, CStr(id), "{}", String.Empty, String.Empty)))
+    End Sub
+
+    ''' <summary>Applies layout preset n of the user's unit.</summary>
+    Friend Shared Sub Start(n As Integer)
+        Main(n)
+    End Sub
+
 End Class

@@ -56,6 +56,20 @@ Partial Public Class BKCustomTaskPane
     Private ReadOnly CustomTaskPaneImpl As CustomTaskPane
     Private MControl2 As BaseControl
 
+    ''' <summary>
+    ''' Has the host's factory make a pane holding a BaseControl, and puts control into it.
+    ''' </summary>
+    Public Sub New(control As Control, title As String, factory As ICTPFactory, handle2 As IntPtr)
+        MControl = control
+        MText = title
+        Me.Handle2 = handle2
+        CustomTaskPaneImpl = factory.CreateCTP(GetType(BaseControl).FullName, title)
+        MControl2 = CType(CustomTaskPaneImpl.ContentControl, BaseControl)
+        control.Dock = DockStyle.Fill
+        MControl2.Controls.Add(control)
+        AddHandler CustomTaskPaneImpl.VisibleStateChange, AddressOf OnVisibleStateChange
+    End Sub
+
     Public Sub Dispose()
         ' Hiding has its own Try so a failure there still lets the controls be disposed.
         Try

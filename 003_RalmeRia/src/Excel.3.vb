@@ -5,7 +5,7 @@ Imports JalneVel
 
 Partial Public Class Excel
 
-    Private Async Sub HecbYzrkdHd(control As IRibbonControl)
+    Public Async Sub HecbYzrkdHd(control As IRibbonControl)
         If ShuoMingShu.OpenHelpForTag(control) Then Exit Sub
         If Not InvokeHostWithFlag(control.Id, False) Then Exit Sub
         Try
@@ -75,7 +75,7 @@ Partial Public Class Excel
         End Try
     End Sub
 
-    Private Async Sub HsyqCxzs(control As IRibbonControl)
+    Public Async Sub HsyqCxzs(control As IRibbonControl)
         If ShuoMingShu.OpenHelpForTag(control) Then Exit Sub
         If Not InvokeHostWithFlag(StringTable.Lookup(401772514), False) Then Exit Sub
         Try

@@ -5,7 +5,7 @@ Imports JalneVel
 Partial Public Class Excel
     Implements ICustomTaskPaneConsumer, IRibbonExtensibility, Extensibility.IDTExtensibility2
 
-    Private Shared Async Sub SplitByCopyingSheet(control As IRibbonControl)
+    Public Async Sub SplitByCopyingSheet(control As IRibbonControl)
         If ShuoMingShu.OpenHelpForTag(control) Then Return
 
         If InvokeHostWithFlag(StringTable.Lookup(401770501), False) Then
@@ -71,7 +71,7 @@ Partial Public Class Excel
         End If
     End Sub
 
-    Private Async Sub SplitByCopyingRows(control As IRibbonControl)
+    Public Async Sub SplitByCopyingRows(control As IRibbonControl)
         If ShuoMingShu.OpenHelpForTag(control) Then Return
 
         If InvokeHostWithFlag(StringTable.Lookup(401770501), False) Then

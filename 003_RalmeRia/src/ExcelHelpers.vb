@@ -16,13 +16,13 @@ Friend NotInheritable Class ExcelHelpers
     End Function
 
     '新建excel实例
-    Friend Shared Function CreateExcelApplication() As Excel.Application
-        Dim xlApp = New Excel.Application()
+    Friend Shared Function CreateExcelApplication() As Microsoft.Office.Interop.Excel.Application
+        Dim xlApp = New Microsoft.Office.Interop.Excel.Application()
         Return xlApp
     End Function
 
     '新建工作簿,返回新book对象
-    Friend Shared Function AddWorkbook(ByVal xlApp As Excel.Application) As Excel.Workbook
+    Friend Shared Function AddWorkbook(ByVal xlApp As Microsoft.Office.Interop.Excel.Application) As Microsoft.Office.Interop.Excel.Workbook
         If xlApp Is Nothing Then
             xlApp = RalmeRia.Module1.ExcelApp
         End If
@@ -68,9 +68,9 @@ Friend NotInheritable Class ExcelHelpers
         Return columnIndex
     End Function
 
-    Friend Shared Function FindWorksheetByName(ByVal sheetname As String) As Excel.Worksheet
-        Dim ws As Excel.Worksheet = Nothing
-        For Each sh As Excel.Worksheet In RalmeRia.Module1.ExcelApp.Worksheets
+    Friend Shared Function FindWorksheetByName(ByVal sheetname As String) As Microsoft.Office.Interop.Excel.Worksheet
+        Dim ws As Microsoft.Office.Interop.Excel.Worksheet = Nothing
+        For Each sh As Microsoft.Office.Interop.Excel.Worksheet In RalmeRia.Module1.ExcelApp.Worksheets
             ' The match is exact and case-sensitive, and Nothing is returned when no sheet
             ' matches.
             If sh.Name = sheetname Then
@@ -83,7 +83,7 @@ Friend NotInheritable Class ExcelHelpers
 
     '获取最后一行的索引
     Friend Shared Function GetLastFilledValue(ByVal sheet As Object, ByVal name As String) As Object
-        Return sheet.Range(sheet.Rows.Count, name).End(Excel.XlDirection.xlUp).Row
+        Return sheet.Range(sheet.Rows.Count, name).End(Microsoft.Office.Interop.Excel.XlDirection.xlUp).Row
     End Function
 
 

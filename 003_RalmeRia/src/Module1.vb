@@ -8,7 +8,7 @@ Imports Excel = Microsoft.Office.Interop.Excel
 Imports PowerPoint = Microsoft.Office.Interop.PowerPoint
 Module Module1
     Public WordApp As Word.Application = Nothing
-    Public ExcelApp As Excel.Application = Nothing
+    Public ExcelApp As Microsoft.Office.Interop.Excel.Application = Nothing
     Public PowerPointApp As PowerPoint.Application = Nothing
 
     Private Declare Function GetActiveWindow Lib "user32.dll" () As IntPtr

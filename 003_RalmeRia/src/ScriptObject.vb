@@ -192,13 +192,13 @@ Public Class ScriptObject
         Try
             If url.Substring(0, 10) = StringTable.Lookup(401786322) Then
                 Dim imageResult As New DownloadResult()
-                imageResult.TempFileName = RenraVel.Base642Image(url)
+                imageResult.TempFileName = BKFile.Base642Image(url)
                 imageResult.TempFileType = ".png"
                 Return imageResult
             End If
             If url.Substring(0, 4) = StringTable.Lookup(401786317) Then
                 Dim svgResult As New DownloadResult()
-                svgResult.TempFileName = RenraVel.SvgSave(url)
+                svgResult.TempFileName = BKFile.SvgSave(url)
                 svgResult.TempFileType = StringTable.Lookup(401797868)
                 Return svgResult
             End If
@@ -209,7 +209,7 @@ Public Class ScriptObject
             contentType = Me.GetContentType(url, referer, cook)
             Dim rad As Integer = New Random().Next(10000, 999999)
             Dim extension As String = contentType.Split({"/"c})(1)
-            tempPath = RenraVel.CreateTempDir() & "\" & rad & StringTable.Lookup(401780374) & extension
+            tempPath = BKFile.CreateTempDir() & "\" & rad & StringTable.Lookup(401780374) & extension
             Dim client As New WebClient
             client.Headers.Add("user-agent", Info.UserAgent)
             client.Headers.Add("Content-Type", cook)
@@ -347,7 +347,7 @@ Public Class ScriptObject
     ''' <returns></returns>
     Public Function SaveBase64Image(base64Image As String) As String
         Dim rad As Integer = New Random().Next(10000, 999999)
-        Dim fileName As Object = RenraVel.CreateTempDir() & "\" & rad & ".jpg"
+        Dim fileName As Object = BKFile.CreateTempDir() & "\" & rad & ".jpg"
         Dim bytes As Byte() = Convert.FromBase64String(base64Image)
         Dim img As Image = Image.FromStream(New MemoryStream(bytes))
         img.Save(fileName, ImageFormat.Jpeg)
@@ -367,7 +367,7 @@ Public Class ScriptObject
             Dim FileName As String = Me.GetFileNameFromHeader(CStr(url), StringTable.Lookup(401786274) + Info.AppV, StringTable.Lookup(401786358))
             FileName = Path.GetFileName(FileName)
             If FileName = "." OrElse FileName = ".." Then FileName = String.Empty
-            filePath = RenraVel.CreateTempDir() & FileName
+            filePath = BKFile.CreateTempDir() & FileName
             Dim client As New WebClient
             client.Headers.Add("user-agent", Info.UserAgent)
             client.Headers.Add("Content-Type", cook)

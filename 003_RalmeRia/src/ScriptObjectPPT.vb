@@ -34,7 +34,7 @@ Public Class ScriptObjectPPT
     ''' <summary>
     '''  粘贴
     ''' </summary>
-    Public Sub Pasate()
+    Public Sub Paste()
         CObj(PowerPointApp).CommandBars.ExecuteMso()
     End Sub
 

@@ -36,7 +36,7 @@ Public Class ScriptObjectWord
     End Sub
 
     Public Async Sub InsertImage(url As String, ref As String, cookie As String)
-        Await DownloadFileFromUrl(url, ref, cookie)
+        Await DownloadFile(url, ref, cookie)
     End Sub
 
     Public Sub InsertVideo(url As String, ref As String, cookie As String)

@@ -224,6 +224,21 @@ Partial Public Class SpotLight
         SetParent(MaskForm.Handle, h12)
     End Sub
 
+    ''' <summary>
+    ''' Lays the highlight over the active workbook's sheet, or with stopping True takes it away.
+    ''' </summary>
+    Public Sub StartSpotLight(stopping As Boolean)
+        If stopping Then
+            If RefreshTimer IsNot Nothing Then RefreshTimer.Stop()
+            If MaskForm IsNot Nothing Then MaskForm.Close()
+            MaskForm = Nothing
+            IsActive = False
+        Else
+            IsActive = True
+            AttachMask(ExcelApp.ActiveWorkbook)
+        End If
+    End Sub
+
     Private Sub EndSpotLight(ByVal Target As Microsoft.Office.Interop.Excel.Workbook, ByRef Cancel As Boolean)
         If MaskForm Is Nothing Then Return
         StartSpotLight(True)

@@ -19,7 +19,7 @@ Public Class Undo
     Private Shared isOpen As Boolean = False
     Private Shared Sock As Object = Nothing
 
-    Private Shared wkb As Excel.Workbook = Nothing
+    Private Shared wkb As Microsoft.Office.Interop.Excel.Workbook = Nothing
     Private Shared wksList As New List(Of Object(,))
 
     ''' <summary>

@@ -1,0 +1,192 @@
+// Part of a stand-in for the Office interop assemblies, written from this project's callers.
+
+using System;
+using System.Runtime.InteropServices;
+
+namespace Microsoft.Office.Interop.Excel
+{
+    /// <summary>
+    /// A worksheet of a workbook, held in memory. Each worksheet keeps its own selection and
+    /// active cell, starting at A1.
+    /// </summary>
+    public sealed class Worksheet
+    {
+        private readonly Workbook workbook;
+        private readonly CellStore store;
+        private string name;
+
+        internal Worksheet(Workbook workbook, string name, CellStore store)
+        {
+            this.workbook = workbook;
+            this.name = name;
+            this.store = store;
+            SelectionArea = CellArea.Cell(1, 1);
+            ActiveRow = 1;
+            ActiveColumn = 1;
+        }
+
+        internal Workbook Workbook
+        {
+            get { return workbook; }
+        }
+
+        internal Application Application
+        {
+            get { return workbook.Application; }
+        }
+
+        internal CellStore Store
+        {
+            get { return store; }
+        }
+
+        internal CellArea SelectionArea { get; private set; }
+
+        internal int ActiveRow { get; private set; }
+
+        internal int ActiveColumn { get; private set; }
+
+        /// <summary>
+        /// The sheet's name: unique in its workbook (ignoring case), 1 to 31 characters, none of
+        /// them : \ / ? * [ or ].
+        /// </summary>
+        public string Name
+        {
+            get { return name; }
+            set
+            {
+                workbook.Sheets.CheckName(value, this);
+                name = value;
+            }
+        }
+
+        /// <summary>All cells of the sheet.</summary>
+        public Range Cells
+        {
+            get { return new Range(this, CellArea.WholeSheet); }
+        }
+
+        /// <summary>All rows of the sheet: Rows.Count is the number of rows, Rows(n) is row n.</summary>
+        public Range Rows
+        {
+            get { return new Range(this, CellArea.WholeSheet, RangeShape.Rows); }
+        }
+
+        /// <summary>All columns of the sheet: Columns(n) is column n.</summary>
+        public Range Columns
+        {
+            get { return new Range(this, CellArea.WholeSheet, RangeShape.Columns); }
+        }
+
+        /// <summary>From the first to the last cell that holds a value, formula or format; A1 on an empty sheet.</summary>
+        public Range UsedRange
+        {
+            get { return new Range(this, UsedArea); }
+        }
+
+        /// <summary>
+        /// The cells named by an address ("A1", "$A$1", "A1:C3", "B:B", "1:3", optionally after
+        /// this sheet's name and "!") or by a Range of this sheet. With two arguments, the smallest
+        /// range that holds both.
+        /// </summary>
+        public Range Range(object Cell1, [Optional] object Cell2)
+        {
+            CellArea area = Resolve(Cell1, "Cell1");
+            if (!CellValues.IsMissing(Cell2))
+            {
+                area = area.Union(Resolve(Cell2, "Cell2"));
+            }
+            return new Range(this, area);
+        }
+
+        /// <summary>Makes this the active sheet, and its workbook the active workbook.</summary>
+        public void Activate()
+        {
+            workbook.Activate();
+            workbook.ActiveSheet = this;
+        }
+
+        /// <summary>
+        /// Copies the sheet, with its contents, before or after another sheet of the same
+        /// workbook; with neither, into a new workbook. The copy is named after this sheet with a
+        /// number, as "Sheet1 (2)", and becomes the active sheet.
+        /// </summary>
+        public void Copy([Optional] object Before, [Optional] object After)
+        {
+            CellStore contents = store.Duplicate();
+            if (CellValues.IsMissing(Before) && CellValues.IsMissing(After))
+            {
+                Workbook book = Application.Workbooks.AddEmpty();
+                var lone = new Worksheet(book, name, contents);
+                book.Sheets.Insert(0, lone);
+                lone.Activate();
+                return;
+            }
+            int index = workbook.Sheets.InsertionIndex(Before, After);
+            var copy = new Worksheet(workbook, workbook.Sheets.CopyName(name), contents);
+            workbook.Sheets.Insert(index, copy);
+            copy.Activate();
+        }
+
+        internal CellArea UsedArea
+        {
+            get { return store.UsedArea() ?? CellArea.Cell(1, 1); }
+        }
+
+        internal bool IsActive
+        {
+            get { return Application.ActiveWorkbook == workbook && workbook.ActiveSheet == this; }
+        }
+
+        internal void RequireActive(string action)
+        {
+            if (!IsActive)
+            {
+                throw new InvalidOperationException(action + " only works on cells of the active sheet.");
+            }
+        }
+
+        internal void SetSelection(CellArea area, int activeRow, int activeColumn)
+        {
+            SelectionArea = area;
+            ActiveRow = activeRow;
+            ActiveColumn = activeColumn;
+        }
+
+        internal Range Selection
+        {
+            get { return new Range(this, SelectionArea); }
+        }
+
+        internal Range ActiveCell
+        {
+            get { return new Range(this, CellArea.Cell(ActiveRow, ActiveColumn)); }
+        }
+
+        private CellArea Resolve(object reference, string parameter)
+        {
+            var range = reference as Range;
+            if (range != null)
+            {
+                if (range.Sheet != this)
+                {
+                    throw new ArgumentException("The range lies on another sheet.", parameter);
+                }
+                return range.Area;
+            }
+            var text = reference as string;
+            if (text != null)
+            {
+                string sheetName, address;
+                CellArea.SplitSheetName(text, out sheetName, out address);
+                CellArea area;
+                if ((sheetName == null || string.Equals(sheetName, name, StringComparison.OrdinalIgnoreCase))
+                    && CellArea.TryParse(address, out area))
+                {
+                    return area;
+                }
+            }
+            throw new ArgumentException("'" + reference + "' is not a cell reference on sheet " + name + ".", parameter);
+        }
+    }
+}
