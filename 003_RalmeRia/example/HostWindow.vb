@@ -14,6 +14,7 @@ Public Class HostWindow
         .AllowUserToAddRows = False, .RowHeadersWidth = 56}
     Private ReadOnly ribbonBar As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True, .Padding = New Padding(2)}
     Private ReadOnly sheetBar As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True}
+    Private ReadOnly status As New Label With {.Dock = DockStyle.Bottom, .Height = 20}
     Private ReadOnly buttons As New List(Of KeyValuePair(Of Button, XElement))
     Private ReadOnly ribbonControls As New Dictionary(Of Button, RibbonControl)
     Private showing As Boolean
@@ -34,6 +35,7 @@ Public Class HostWindow
         Me.Controls.Add(Grid)
         Me.Controls.Add(ribbonBar)
         Me.Controls.Add(sheetBar)
+        Me.Controls.Add(status)
         AddHandler Grid.CellEndEdit, AddressOf StoreCell
         AddHandler Grid.SelectionChanged, AddressOf SelectCells
         App.Workbooks.Add()
@@ -84,10 +86,18 @@ Public Class HostWindow
         Return CallByName(AddIn, button.Attribute(getter).Value, CallType.Method, control)
     End Function
 
-    ''' <summary>Calls the button's onAction with its control, then shows what it did to the workbook.</summary>
+    ''' <summary>
+    ''' Calls the button's onAction with its control, then shows what it did to the workbook. As in
+    ''' Office, an error of the callback does not stop the host: it is shown in the status line.
+    ''' </summary>
     Public Sub ButtonClicked(sender As Object, e As EventArgs)
         Dim button = DirectCast(sender, Button)
-        CallByName(AddIn, buttons.First(Function(p) p.Key Is button).Value.Attribute("onAction").Value, CallType.Method, ribbonControls(button))
+        status.Text = String.Empty
+        Try
+            CallByName(AddIn, buttons.First(Function(p) p.Key Is button).Value.Attribute("onAction").Value, CallType.Method, ribbonControls(button))
+        Catch ex As Exception
+            status.Text = $"{button.Tag}: {If(ex.InnerException, ex).Message}"
+        End Try
         ShowSheet()
     End Sub
 

@@ -185,7 +185,7 @@ Partial Public Class Excel
                 sht.Range("A" & (i + 1)).HorizontalAlignment = Microsoft.Office.Core.XlConstants.xlCenter
             Next
         End If
-        sht.Range("B0:EZ0").ColumnWidth = 30
+        sht.Range("B1:EZ1").ColumnWidth = 30
         Dim kaishi As New List(Of Date)
         Dim jieshu As New List(Of Date)
         Dim start_date As Date

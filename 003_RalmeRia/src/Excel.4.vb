@@ -108,7 +108,7 @@ Partial Public Class Excel
 
                     activePage.Range(StringTable.Lookup(401770582) & sheetPreStr & StringTable.Lookup(401770582) & i).EntireRow.Copy()
                     Dim currentSheet = ExcelHelpers.FindWorksheetByName(shirtNum)
-                    Dim targetLastLow = currentSheet.Range(StringTable.Lookup(401770995)).End(3).Row
+                    Dim targetLastLow = currentSheet.Range(StringTable.Lookup(401770995)).End(XlDirection.xlUp).Row
                     currentSheet.Range(StringTable.Lookup(401772049) & targetLastLow + 1).PasteSpecial(XlPasteType.xlPasteAll, )
 
                     ' Row copying fills 0–90% of the progress, and appending the summary fills the
@@ -122,7 +122,7 @@ Partial Public Class Excel
                     dataRange.Copy()
                     For Each shirtNo In target
                         Dim currentSheet = ExcelHelpers.FindWorksheetByName(shirtNo)
-                        Dim targetLastLow = currentSheet.Range(StringTable.Lookup(401770995)).End(3).Row
+                        Dim targetLastLow = currentSheet.Range(StringTable.Lookup(401770995)).End(XlDirection.xlUp).Row
                         currentSheet.Range(StringTable.Lookup(401772049) & targetLastLow + 1).PasteSpecial(XlPasteType.xlPasteAll, )
 
                         progressCount += 1

@@ -78,6 +78,7 @@ Partial Public Class Excel
         Else
             ExcelApp.RegisterXLL(JalneVel.Info.AppPath & StringTable.Lookup(401771496))
         End If
+        ReloadAutoSaveSettings()
     End Sub
 
     Sub OnDisconnection(ByVal RemoveMode As ext_DisconnectMode, ByRef custom As Array) Implements IDTExtensibility2.OnDisconnection

@@ -83,7 +83,7 @@ Friend NotInheritable Class ExcelHelpers
 
     '获取最后一行的索引
     Friend Shared Function GetLastFilledValue(ByVal sheet As Object, ByVal name As String) As Object
-        Return sheet.Range(sheet.Rows.Count, name).End(Microsoft.Office.Interop.Excel.XlDirection.xlUp).Row
+        Return sheet.Cells(sheet.Rows.Count, name).End(Microsoft.Office.Interop.Excel.XlDirection.xlUp).Row
     End Function
 
 

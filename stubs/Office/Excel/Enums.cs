@@ -6,8 +6,8 @@ namespace Microsoft.Office.Interop.Excel
     /// <summary>The direction <see cref="Range.End"/> moves in.</summary>
     public enum XlDirection
     {
-        /// <summary>Upward. The add-in also passes this as the plain number 3.</summary>
-        xlUp = 3
+        /// <summary>Upward.</summary>
+        xlUp = 1
     }
 
     /// <summary>Which cells <see cref="Range.SpecialCells"/> picks.</summary>

@@ -1,0 +1,136 @@
+Imports System.IO
+Imports JalneVel
+
+' Each Excel ribbon job of the add-in, clicked in the example host on the stand-in workbook.
+Public Class ExcelJobsTests
+    Private Shared Function Fill(run As HostRun, ParamArray rows As Object()()) As HostRun
+        run.Run(Function()
+                    For r = 0 To rows.Length - 1
+                        For c = 0 To rows(r).Length - 1
+                            ' Text is typed as text, as a user keeps an ID number from becoming a number.
+                            If TypeOf rows(r)(c) Is String Then run.Host.App.ActiveSheet.Cells(r + 1, c + 1).NumberFormat = "@"
+                            run.Host.App.ActiveSheet.Cells(r + 1, c + 1).Value = rows(r)(c)
+                        Next
+                    Next
+                    Return True
+                End Function)
+        Return run
+    End Function
+
+    <Fact>
+    Public Sub AutoSaveIsStoredAndTheRestartedAddInSavesOnItsInterval()
+        Using run As New HostRun()
+            run.Click("baocun", "A1", "1")
+        End Using
+        Using run As New HostRun()
+            ' The loop saves only a workbook whose full name holds the looked-up marker.
+            Dim file = Path.Combine(Path.GetTempPath(), "401771364.xlsx")
+            run.Run(Function()
+                        run.Host.App.ActiveWorkbook.SaveAs(file)
+                        Return True
+                    End Function)
+            IO.File.Delete(file)
+            For i = 1 To 50
+                If IO.File.Exists(file) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.True(IO.File.Exists(file))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CardId1MarksInvalidIdNumbers()
+        Dim valid = MyRandom.SJ_ID()
+        Using run = Fill(New HostRun(), {valid}, {valid.Substring(0, 17) & If(valid(17) = "1"c, "2", "1")})
+            Auth.Auths("401769734") = 1
+            run.Click("cardid_1", "A1:A2")
+            Assert.Equal(RGB(255, 255, 255), CInt(run.Cell("A1").Interior.Color))
+            Assert.Equal(RGB(255, 204, 255), CInt(run.Cell("A2").Interior.Color))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CardId4GivesTheAgeBeforeAndAfterTheBirthday()
+        Dim id = Function(born As Date) "110101" & born.ToString("yyyyMMdd") & "123X"
+        Using run = Fill(New HostRun(), {id(Today.AddYears(-30).AddDays(1))}, {id(Today.AddYears(-30))})
+            Auth.Auths("401769734") = 1
+            run.Click("cardid_4", "A1:A2", "C1:C2")
+            Assert.Equal(29, CInt(run.Cell("C1").Value))
+            Assert.Equal(30, CInt(run.Cell("C2").Value))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GanttChartDrawsEachTaskOnANewSheet()
+        Using run = Fill(New HostRun(), {"设计", #1/1/2026#, #1/11/2026#}, {"施工", #1/11/2026#, #1/21/2026#})
+            Auth.Auths("gantetu") = 1
+            run.Click("gantetu", "A1:C2")
+            Assert.Equal("Sheet2", run.Run(Function() CStr(run.Host.App.ActiveSheet.Name)))
+            Assert.Equal("施工", run.Cell("A3").Value)
+            Assert.Equal(#1/11/2026#, CDate(run.Cell("L1").Value))
+            Dim white = RGB(255, 255, 255)
+            Assert.NotEqual(white, CInt(run.Cell("K2").Interior.Color))
+            Assert.Equal(white, CInt(run.Cell("L2").Interior.Color))
+            Assert.NotEqual(white, CInt(run.Cell("L3").Interior.Color))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InvoiceFilesBecomeRowsWithTheRecognisedFields()
+        Dim server As New WebServices.Server(18330)
+        Ini.Sets("API_SERVER", "OCR", "http://127.0.0.1:18330/ocr/VatInvoice", "", True)
+        Dim file = Path.Combine(Path.GetTempPath(), "金额(98765.00).pdf")
+        IO.File.WriteAllText(file, "%PDF-1.4")
+        Try
+            Using run As New HostRun()
+                Auth.Auths("HecbYzrkdHd") = 1
+                run.Click("HecbYzrkdHd", "A1", file, "Yes")
+                Assert.Equal("金额", run.Cell("K1").Value)
+                Assert.Equal("金额(98765.00).pdf", run.Cell("A2").Value)
+                Assert.Equal(98765.0, CDbl(run.Cell("K2").Value))
+            End Using
+        Finally
+            server.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SplitByCopyingSheetMakesASheetForEachValue()
+        Using run = Fill(New HostRun(), {"城市", "数"}, {"北京", 1}, {"上海", 2}, {"北京", 3})
+            Auth.Auths("401770501") = 1
+            run.Click("SplitByCopyingSheet", "A1", "A", "1", "0")
+            Dim sheet = Function(name As String, address As String) run.Run(Function() run.Host.App.ActiveWorkbook.Sheets(name).Range(address).Value)
+            Assert.Equal({"北京", "北京", Nothing}, {sheet("北京", "A2"), sheet("北京", "A3"), sheet("北京", "A4")})
+            Assert.Equal(3.0, sheet("北京", "B3"))
+            Assert.Equal({"上海", Nothing}, {sheet("上海", "A2"), sheet("上海", "A3")})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AGatedButtonWithoutALicenceOnlyTellsTheUser()
+        Using run = Fill(New HostRun(), {"设计", #1/1/2026#, #1/11/2026#})
+            run.Click("gantetu", "A1:C1")
+            Assert.Equal(1, run.Run(Function() CInt(run.Host.App.ActiveWorkbook.Sheets.Count)))
+            Dim told = False
+            For i = 1 To 30
+                told = Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Controls.Count > 0 AndAlso f.Controls(0).Text = "没有使用此功能的授权。")
+                If told Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.True(told)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IdCheckDigitRules()
+        Using run As New HostRun()
+            Dim valid = MyRandom.SJ_ID()
+            Dim check = Function(id As String) CBool(run.Host.AddIn.IsIdCardValid(id))
+            Assert.True(check(valid))
+            Assert.False(check(valid.Substring(0, 17) & If(valid(17) = "1"c, "2", "1")))
+            Assert.False(check(valid.Substring(0, 17)))
+            Dim x = Enumerable.Range(0, 200).Select(Function(i) MyRandom.SJ_ID()).First(Function(i) i.EndsWith("X"))
+            Assert.True(check(x.ToLower()))
+        End Using
+    End Sub
+End Class
