@@ -36,6 +36,8 @@ Public Class HostWindow
         Me.Controls.Add(ribbonBar)
         Me.Controls.Add(sheetBar)
         Me.Controls.Add(status)
+        ' As in Office, an error inside an add-in's window does not end the host: it is shown in the status line.
+        AddHandler Application.ThreadException, Sub(sender, e) status.Text = e.Exception.Message
         AddHandler Grid.CellEndEdit, AddressOf StoreCell
         AddHandler Grid.SelectionChanged, AddressOf SelectCells
         App.Workbooks.Add()

@@ -39,8 +39,9 @@ Friend Module FontIcon
         End Using
     End Function
 
+    ''' <summary>The cached drawing of icon key in the colour of category; categories of one colour share it.</summary>
     Private Function IconFile(key As String, category As String) As String
-        Return Path.Combine(BKFile.CreateTempDir(), "icons", category, key & ".png")
+        Return Path.Combine(BKFile.CreateTempDir(), "icons", ColorItem(category), key & ".png")
     End Function
 
     ''' <summary>The colour setting of a category; the skin colour serves any other.</summary>

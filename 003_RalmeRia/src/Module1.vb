@@ -42,7 +42,7 @@ Module Module1
                 ' Only one gw window is kept. A live one is brought forward and moved to url, and
                 ' newForm is left unshown.
                 For Each form As Object In formsCollection
-                    If formType.IsInstanceOfType(form) And form.IsDisposed Is Nothing Then
+                    If formType.IsInstanceOfType(form) And Not form.IsDisposed Then
                         Trace.WriteLine($"正在复用窗口:{formType.Name} Tag:{form.Tag}")
                         Dim w = DirectCast(form, gw)
                         w.bwc()

@@ -177,7 +177,7 @@ Public Class UploadDoc
                 End If
                 ' 发起请求并获取响应
                 Try
-                    Dim response = Await httpClient.PostAsync("https://api.example/upload/thumb?appLocal=office", content)
+                    Dim response = Await httpClient.PostAsync(JalneVel.Ini.Gets("API_SERVER", "UPLOAD", "https://api.example/upload/thumb?appLocal=office", String.Empty, String.Empty), content)
                     Dim responseBody = Await response.Content.ReadAsStringAsync
                     Dim jStrobj = JObject.Parse(responseBody)
                     ' A code of 1 means success, and the server's msg is shown; any other code

@@ -1,24 +1,37 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs the example host's window on an STA thread of its own, as the example starts it, and clicks
-''' its ribbon as a user would.
+''' Runs the example host's window on the one UI thread that every host of the test run shares, as
+''' Office has one, and clicks its ribbon as a user would.
 ''' </summary>
 Public NotInheritable Class HostRun
     Implements IDisposable
 
     Public Host As HostWindow
-    Private ReadOnly thread As Threading.Thread
+    Private Shared ReadOnly ui As Control = StartUiThread()
+
+    Private Shared Function StartUiThread() As Control
+        Dim control As Control = Nothing
+        Dim ready As New Threading.ManualResetEvent(False)
+        Dim thread As New Threading.Thread(Sub()
+                                               control = New Control()
+                                               control.CreateControl()
+                                               ready.Set()
+                                               Application.Run()
+                                           End Sub) With {.IsBackground = True}
+        thread.SetApartmentState(Threading.ApartmentState.STA)
+        thread.Start()
+        ready.WaitOne()
+        Return control
+    End Function
 
     Public Sub New()
         Dim ready As New Threading.ManualResetEvent(False)
-        thread = New Threading.Thread(Sub()
-                                          Host = New HostWindow()
-                                          AddHandler Host.Shown, Sub() ready.Set()
-                                          Application.Run(Host)
-                                      End Sub)
-        thread.SetApartmentState(Threading.ApartmentState.STA)
-        thread.Start()
+        ui.Invoke(Sub()
+                      Host = New HostWindow()
+                      AddHandler Host.Shown, Sub() ready.Set()
+                      Host.Show()
+                  End Sub)
         Assert.True(ready.WaitOne(60000), "the host did not start")
     End Sub
 
@@ -32,28 +45,58 @@ Public NotInheritable Class HostRun
         Return Run(Function() CType(Host.App.ActiveSheet.Range(address), Microsoft.Office.Interop.Excel.Range))
     End Function
 
+    ''' <summary>Selects address on the active sheet and clicks the ribbon button id, answering its dialogs.</summary>
+    Public Sub Click(id As String, address As String, ParamArray answers As Object())
+        Answering(Sub()
+                      Host.App.ActiveSheet.Range(address).Select()
+                      Host.ButtonClicked(Host.Controls.OfType(Of FlowLayoutPanel)().SelectMany(Function(p) p.Controls.OfType(Of Button)()).First(Function(b) CStr(b.Tag) = id), EventArgs.Empty)
+                  End Sub, answers)
+    End Sub
+
     ''' <summary>
-    ''' Selects address on the active sheet and clicks the ribbon button id. The dialogs it opens get
-    ''' the answers in order: a text is typed into the dialog's box and accepted, a DialogResult name
-    ''' ("Yes", "Cancel", …) presses that button.
+    ''' Runs action on the window's thread. The modal dialogs it opens get the answers in order: a text is
+    ''' typed into the dialog's box and accepted, a DialogResult name ("Yes", "Cancel", …) presses that
+    ''' button, a function of the dialog is called until it gives True.
     ''' </summary>
-    Public Sub Click(id As String, address As String, ParamArray answers As String())
+    Public Sub Answering(action As Action, ParamArray answers As Object())
         Run(Function()
-                Dim queue As New Queue(Of String)(answers)
+                Dim queue As New Queue(Of Object)(answers)
+                Dim failure As Exception = Nothing
                 Dim timer As New Timer With {.Interval = 100}
                 AddHandler timer.Tick, Sub()
-                                           Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal)
-                                           If dialog IsNot Nothing AndAlso queue.Count > 0 Then Answer(dialog, queue.Dequeue())
+                                           Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                                           If dialog Is Nothing OrElse queue.Count = 0 Then Return
+                                           Try
+                                               Dim answer = TryCast(queue.Peek(), [Delegate])
+                                               If answer Is Nothing Then
+                                                   Me.Answer(dialog, CStr(queue.Dequeue()))
+                                               ElseIf CBool(answer.DynamicInvoke(dialog)) Then
+                                                   queue.Dequeue()
+                                               End If
+                                           Catch ex As Exception
+                                               ' An answer that does not fit closes the dialog, so the test fails instead of hanging.
+                                               failure = ex
+                                               queue.Clear()
+                                               dialog.Close()
+                                           End Try
                                        End Sub
                 timer.Start()
-                Host.App.ActiveSheet.Range(address).Select()
-                Host.ButtonClicked(Host.Controls.OfType(Of FlowLayoutPanel)().SelectMany(Function(p) p.Controls.OfType(Of Button)()).First(Function(b) CStr(b.Tag) = id), EventArgs.Empty)
-                timer.Dispose()
+                Try
+                    action()
+                Finally
+                    timer.Dispose()
+                End Try
+                If failure IsNot Nothing Then Throw failure
                 Return True
             End Function)
     End Sub
 
-    Private Shared Sub Answer(dialog As Form, text As String)
+    ''' <summary>The control that form's designer holds as name.</summary>
+    Public Shared Function Find(Of T As Control)(form As Control, name As String) As T
+        Return CType(form.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(form), T)
+    End Function
+
+    Private Sub Answer(dialog As Form, text As String)
         Dim all As New List(Of Control)
         Dim walk As Action(Of Control) = Sub(c)
                                              all.Add(c)
@@ -71,8 +114,13 @@ Public NotInheritable Class HostRun
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Not Host.IsDisposed Then Host.Invoke(Sub() Host.Close())
-        thread.Join(10000)
+        ' Closing Excel closes the add-in's windows with it.
+        If Not Host.IsDisposed Then Host.Invoke(Sub()
+                                                    For Each form In Application.OpenForms.Cast(Of Form)().ToList()
+                                                        If form IsNot Host AndAlso Not form.InvokeRequired Then form.Close()
+                                                    Next
+                                                    Host.Close()
+                                                End Sub)
         JalneVel.Auth.Auths.Clear()
     End Sub
 End Class

@@ -2,11 +2,14 @@
 //   /v3/config/district          the district-code API of NetWork.GetCity (setting API_SERVER/DISTRICT),
 //   /api/WebApiFontListMgr.ashx  the vendor's font notes of NetWork.GetFontCopyRight (setting API_SERVER/FONT),
 //   /api/WebApiWordSvg.ashx      the vendor's word SVG of NetWork.GetWordSvg (setting API_SERVER/FONT),
-//   /ocr/VatInvoice              the invoice-recognition service of OCR.VatInvoice (setting API_SERVER/OCR).
+//   /ocr/VatInvoice              the invoice-recognition service of OCR.VatInvoice (setting API_SERVER/OCR),
+//   /upload/thumb                the vendor's document upload of the add-in's UploadDoc (setting API_SERVER/UPLOAD).
 // It looks up the small tables below. Having no recognition, the invoice service reads only what the file
-// name says: an amount written as 金额(98765.00).
+// name says: an amount written as 金额(98765.00). An upload is stored in a folder of its own under
+// <temp>/WebServices/uploads: its files as sent and its other fields in fields.json.
 using System;
 using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using System.Net;
 using System.Text;
@@ -89,6 +92,9 @@ namespace WebServices
                     var amount = Regex.Match(query["name"] ?? string.Empty, @"金额[(（]\s*([\d,]+(?:\.\d+)?)\s*[)）]");
                     body = (amount.Success ? new JObject(new JProperty("金额", amount.Groups[1].Value.Replace(",", string.Empty))) : new JObject()).ToString();
                     break;
+                case "/upload/thumb":
+                    body = Upload(context.Request).ToString();
+                    break;
                 default:
                     context.Response.StatusCode = 404;
                     body = "Not found";
@@ -99,6 +105,60 @@ namespace WebServices
             context.Response.ContentLength64 = bytes.Length;
             context.Response.OutputStream.Write(bytes, 0, bytes.Length);
             context.Response.Close();
+        }
+
+        /// <summary>Stores the parts of a multipart form; answers code 1 and a message, or code 0 when the title is missing.</summary>
+        private static JObject Upload(HttpListenerRequest request)
+        {
+            byte[] data;
+            using (var memory = new MemoryStream())
+            {
+                request.InputStream.CopyTo(memory);
+                data = memory.ToArray();
+            }
+            var boundary = Encoding.ASCII.GetBytes("--" + Regex.Match(request.ContentType ?? string.Empty, "boundary=\"?([^\";]+)").Groups[1].Value);
+            var folder = Path.Combine(Path.GetTempPath(), "WebServices", "uploads", DateTime.Now.ToString("yyyyMMddHHmmssfffffff"));
+            Directory.CreateDirectory(folder);
+            var fields = new JObject();
+            for (var start = IndexOf(data, boundary, 0); start >= 0;)
+            {
+                var next = IndexOf(data, boundary, start + boundary.Length);
+                var head = IndexOf(data, Encoding.ASCII.GetBytes("\r\n\r\n"), start);
+                if (next < 0 || head < 0 || head > next)
+                    break;
+                var headers = Encoding.UTF8.GetString(data, start, head - start);
+                var content = data.Skip(head + 4).Take(next - 2 - (head + 4)).ToArray();
+                var name = Regex.Match(headers, "name=\"?([^\";\r]+)").Groups[1].Value;
+                var file = Regex.Match(headers, "filename=\"?([^\";\r]+)");
+                if (file.Success)
+                {
+                    File.WriteAllBytes(Path.Combine(folder, Path.GetFileName(file.Groups[1].Value)), content);
+                    fields[name] = file.Groups[1].Value;
+                }
+                else
+                {
+                    fields[name] = Encoding.UTF8.GetString(content);
+                }
+                start = next;
+            }
+            File.WriteAllText(Path.Combine(folder, "fields.json"), fields.ToString(), Encoding.UTF8);
+            var title = (string)fields["Title"];
+            return string.IsNullOrEmpty(title)
+                ? new JObject(new JProperty("code", 0), new JProperty("msg", "缺少标题"))
+                : new JObject(new JProperty("code", 1), new JProperty("msg", "《" + title + "》已上传"));
+        }
+
+        private static int IndexOf(byte[] data, byte[] part, int from)
+        {
+            for (var i = from; i <= data.Length - part.Length; i++)
+            {
+                var j = 0;
+                while (j < part.Length && data[i + j] == part[j])
+                    j++;
+                if (j == part.Length)
+                    return i;
+            }
+            return -1;
         }
 
         /// <summary>Districts whose name begins with keywords (or whose adcode is it), each with its sub districts to depth levels.</summary>

@@ -1,0 +1,130 @@
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+Imports JalneVel
+Imports RalmeRia
+
+' The windows that the add-in's ribbon opens, used in the example host.
+Public Class ScreensTests
+    ''' <summary>Raises a control's Click or DoubleClick as the user's mouse does.</summary>
+    Private Shared Sub Press(control As Control, Optional handler As String = "OnClick")
+        GetType(Control).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Told(text As String) As Boolean
+        For i = 1 To 30
+            If Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Controls.Count > 0 AndAlso f.Controls(0).Text.Contains(text)) Then Return True
+            Threading.Thread.Sleep(100)
+        Next
+        Return False
+    End Function
+
+    <Fact>
+    Public Sub SettingsSaveTheColoursAndRecolourTheRibbon()
+        Using run As New HostRun()
+            Dim progress As Single
+            run.Click("setting", "A1",
+                      Function(dialog As Form)
+                          HostRun.Find(Of AntdUI.ColorPicker)(dialog, "ButtonSkinColor").Value = Color.FromArgb(200, 30, 30)
+                          Press(HostRun.Find(Of AntdUI.Button)(dialog, "ButtonOK"))
+                          Return True
+                      End Function,
+                      Function(dialog As Form)
+                          If Not HostRun.Find(Of AntdUI.Button)(dialog, "ButtonOK").Enabled Then Return False
+                          progress = HostRun.Find(Of AntdUI.Progress)(dialog, "ProgressBarSideIcon").Value
+                          dialog.Close()
+                          Return True
+                      End Function)
+            Assert.Equal("200,30,30", Ini.Gets("IconFont", "Skin", "", "", ""))
+            Assert.Equal(1.0F, progress)
+            Threading.Thread.Sleep(300)
+            Dim icon = run.Run(Function() CType(run.Host.Controls.OfType(Of FlowLayoutPanel)().First().Controls(0), Button).Image)
+            Assert.Equal(Color.FromArgb(200, 30, 30).ToArgb(), CType(icon, Bitmap).GetPixel(16, 16).ToArgb())
+        End Using
+    End Sub
+
+    Private Shared Function OpenUpload(run As HostRun) As UploadDoc
+        Auth.Auths("Resource_Upload") = 1
+        run.Click("Resource_Upload", "A1")
+        Return run.Run(Function() Application.OpenForms.OfType(Of UploadDoc)().Single())
+    End Function
+
+    <Fact>
+    Public Sub UploadSendsTheFormAndTheAttachmentToTheUploadService()
+        Dim server As New WebServices.Server(18331)
+        Ini.Sets("API_SERVER", "UPLOAD", "http://127.0.0.1:18331/upload/thumb", "", True)
+        Dim folder = Path.Combine(Path.GetTempPath(), "upload-test")
+        Directory.CreateDirectory(folder)
+        Dim notes = Path.Combine(folder, "notes.wps")
+        File.WriteAllText(notes, "notes")
+        Dim uploads = Path.Combine(Path.GetTempPath(), "WebServices", "uploads")
+        Dim before = If(Directory.Exists(uploads), Directory.GetDirectories(uploads).Length, 0)
+        Try
+            Using run As New HostRun()
+                run.Run(Function()
+                            run.Host.App.ActiveWorkbook.SaveAs(Path.Combine(folder, "report.xlsx"))
+                            Return True
+                        End Function)
+                Dim form = OpenUpload(run)
+                ' "Copy current file" names the upload after the workbook; the attachment is then picked.
+                run.Answering(Sub()
+                                  Press(HostRun.Find(Of AntdUI.Button)(form, "CopyButton"))
+                                  HostRun.Find(Of AntdUI.Input)(form, "PathInput").Text = "example"
+                                  Press(HostRun.Find(Of AntdUI.Input)(form, "FilePathInput"), "OnDoubleClick")
+                                  Press(HostRun.Find(Of AntdUI.Button)(form, "SubmitButton"))
+                              End Sub, notes)
+                For i = 1 To 50
+                    If Directory.Exists(uploads) AndAlso Directory.GetDirectories(uploads).Length > before Then Exit For
+                    Threading.Thread.Sleep(100)
+                Next
+                Dim stored = Directory.GetDirectories(uploads).OrderBy(Function(d) d).Last()
+                Assert.Equal("notes", File.ReadAllText(Path.Combine(stored, "notes.wps")))
+                Dim fields = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(Path.Combine(stored, "fields.json")))
+                Assert.Equal({"report", "example", "notes.wps", "False"}, {CStr(fields("Title")), CStr(fields("Source")), CStr(fields("AttachmentName")), CStr(fields("Ism"))})
+                Assert.True(Told("《report》已上传"))
+            End Using
+        Finally
+            server.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UploadAsksForATitleAndRefusesFilesOver5MB()
+        Dim big = Path.Combine(Path.GetTempPath(), "big.wps")
+        File.WriteAllBytes(big, New Byte(5 * 1024 * 1024) {})
+        Using run As New HostRun()
+            Dim form = OpenUpload(run)
+            run.Answering(Sub() Press(HostRun.Find(Of AntdUI.Button)(form, "SubmitButton")))
+            Assert.True(Told("请先输入标题"))
+            run.Answering(Sub()
+                              HostRun.Find(Of AntdUI.Input)(form, "TitleInput").Text = "big"
+                              HostRun.Find(Of AntdUI.Input)(form, "PathInput").Text = "example"
+                              Press(HostRun.Find(Of AntdUI.Input)(form, "FilePathInput"), "OnDoubleClick")
+                              Press(HostRun.Find(Of AntdUI.Button)(form, "SubmitButton"))
+                          End Sub, big)
+            Assert.True(Told("您选择的文件过大"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WebPagesOpenInTheTaskPaneOrInOneReusedWindow()
+        Dim page = WebView2Helper.host & "401769945"
+        Using run As New HostRun()
+            run.Click("user", "A1")
+            Assert.Equal(page, run.Run(Function() run.Host.Controls.OfType(Of Panel)().Where(Function(p) p.Visible).SelectMany(Function(p) p.Controls.OfType(Of BaseControl)()).Single().Controls.OfType(Of gw)().Single().Text))
+        End Using
+        ' The setting that the looked-up names give sends pages to a window of their own.
+        Ini.Sets("401800472", "401800461", 0, "", True)
+        Try
+            Using run As New HostRun()
+                run.Click("nav", "A1")
+                run.Click("user", "A1")
+                Dim windows = run.Run(Function() Application.OpenForms.OfType(Of gw)().ToList())
+                Assert.Single(windows)
+                Assert.Equal(New Uri(page), run.Run(Function() windows(0).Controls.OfType(Of Microsoft.Web.WebView2.WinForms.WebView2)().Single().Source))
+            End Using
+        Finally
+            Ini.Sets("401800472", "401800461", 1, "", True)
+        End Try
+    End Sub
+End Class
