@@ -55,7 +55,7 @@ Public Class HostWindow
         Dim ui = XDocument.Parse(AddIn.GetCustomUI("Microsoft.Excel.Workbook"))
         For Each button In ui.Descendants().Where(Function(e) e.Name.LocalName = "button")
             Dim b As New Button With {.AutoSize = True, .TextImageRelation = TextImageRelation.ImageAboveText, .Tag = button.Attribute("id").Value}
-            ribbonControls(b) = New RibbonControl(button.Attribute("id").Value, If(button.Attribute("tag")?.Value, String.Empty), Me)
+            ribbonControls(b) = New RibbonControl(button.Attribute("id").Value, If(button.Attribute("tag")?.Value, String.Empty))
             AddHandler b.Click, AddressOf ButtonClicked
             buttons.Add(New KeyValuePair(Of Button, XElement)(b, button))
             ribbonBar.Controls.Add(b)

@@ -4,15 +4,13 @@ Imports Microsoft.Office.Core
 Public Class RibbonControl
     Implements IRibbonControl
 
-    Public Sub New(id As String, tag As String, context As Object)
+    Public Sub New(id As String, tag As String)
         Me.Id = id
         Me.Tag = tag
-        Me.Context = context
     End Sub
 
     Public ReadOnly Property Id As String Implements IRibbonControl.Id
     Public ReadOnly Property Tag As String Implements IRibbonControl.Tag
-    Public ReadOnly Property Context As Object Implements IRibbonControl.Context
 End Class
 
 ''' <summary>The loaded ribbon: invalidating it makes the host ask the getters again.</summary>
@@ -27,9 +25,5 @@ Public Class RibbonUI
 
     Public Sub Invalidate() Implements IRibbonUI.Invalidate
         host.BeginInvoke(Sub() host.RefreshRibbon())
-    End Sub
-
-    Public Sub InvalidateControl(controlId As String) Implements IRibbonUI.InvalidateControl
-        Invalidate()
     End Sub
 End Class

@@ -22,7 +22,6 @@ Public Class TaskPane
     Private ReadOnly panel As New Panel With {.Dock = DockStyle.Right, .Width = 420, .Visible = False}
 
     Public Sub New(host As HostWindow, content As Control, title As String)
-        Me.Title = title
         ContentControl = content
         content.Dock = DockStyle.Fill
         panel.Controls.Add(content)
@@ -30,7 +29,6 @@ Public Class TaskPane
         host.AddPane(panel)
     End Sub
 
-    Public ReadOnly Property Title As String Implements CustomTaskPane.Title
     Public ReadOnly Property ContentControl As Object Implements CustomTaskPane.ContentControl
 
     Public Property Visible As Boolean Implements CustomTaskPane.Visible
@@ -44,29 +42,7 @@ Public Class TaskPane
         End Set
     End Property
 
-    Public Property Width As Integer Implements CustomTaskPane.Width
-        Get
-            Return panel.Width
-        End Get
-        Set(value As Integer)
-            panel.Width = value
-        End Set
-    End Property
-
-    Public Property Height As Integer Implements CustomTaskPane.Height
-        Get
-            Return panel.Height
-        End Get
-        Set(value As Integer)
-        End Set
-    End Property
-
     Public Property DockPosition As MsoCTPDockPosition Implements CustomTaskPane.DockPosition
-
-    Public Sub Delete() Implements CustomTaskPane.Delete
-        panel.Parent?.Controls.Remove(panel)
-        panel.Dispose()
-    End Sub
 
     Public Event VisibleStateChange As CustomTaskPaneVisibleStateChangeHandler Implements CustomTaskPane.VisibleStateChange
 End Class

@@ -73,11 +73,12 @@ Public Class ScreensTests
                                   Press(HostRun.Find(Of AntdUI.Input)(form, "FilePathInput"), "OnDoubleClick")
                                   Press(HostRun.Find(Of AntdUI.Button)(form, "SubmitButton"))
                               End Sub, notes)
+                Dim stored As String = Nothing
                 For i = 1 To 50
-                    If Directory.Exists(uploads) AndAlso Directory.GetDirectories(uploads).Length > before Then Exit For
+                    stored = If(Directory.Exists(uploads), Directory.GetDirectories(uploads).OrderBy(Function(d) d).Skip(before).FirstOrDefault(Function(d) File.Exists(Path.Combine(d, "fields.json"))), Nothing)
+                    If stored IsNot Nothing Then Exit For
                     Threading.Thread.Sleep(100)
                 Next
-                Dim stored = Directory.GetDirectories(uploads).OrderBy(Function(d) d).Last()
                 Assert.Equal("notes", File.ReadAllText(Path.Combine(stored, "notes.wps")))
                 Dim fields = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(Path.Combine(stored, "fields.json")))
                 Assert.Equal({"report", "example", "notes.wps", "False"}, {CStr(fields("Title")), CStr(fields("Source")), CStr(fields("AttachmentName")), CStr(fields("Ism"))})

@@ -18,9 +18,6 @@ namespace Microsoft.Office.Core
 
         /// <summary>The control's tag from the ribbon XML.</summary>
         string Tag { get; }
-
-        /// <summary>The host window or object the control belongs to.</summary>
-        object Context { get; }
     }
 
     /// <summary>The loaded ribbon, handed to the add-in's onLoad callback.</summary>
@@ -28,8 +25,5 @@ namespace Microsoft.Office.Core
     {
         /// <summary>Makes the host call every ribbon callback again.</summary>
         void Invalidate();
-
-        /// <summary>Makes the host call the callbacks of one control again.</summary>
-        void InvalidateControl(string controlId);
     }
 }

@@ -17,22 +17,12 @@ namespace Microsoft.Office.Core
     /// <summary>A task pane made by an <see cref="ICTPFactory"/>.</summary>
     public interface CustomTaskPane
     {
-        /// <summary>The title shown on the pane.</summary>
-        string Title { get; }
-
         /// <summary>The control shown inside the pane.</summary>
         object ContentControl { get; }
 
         bool Visible { get; set; }
 
-        int Width { get; set; }
-
-        int Height { get; set; }
-
         MsoCTPDockPosition DockPosition { get; set; }
-
-        /// <summary>Closes the pane and releases it.</summary>
-        void Delete();
 
         /// <summary>Raised after <see cref="Visible"/> changed.</summary>
         event CustomTaskPaneVisibleStateChangeHandler VisibleStateChange;

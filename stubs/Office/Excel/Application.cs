@@ -9,10 +9,10 @@ using Microsoft.Vbe.Interop;
 namespace Microsoft.Office.Interop.Excel
 {
     /// <summary>
-    /// A spreadsheet application held in memory: workbooks of worksheets whose cells hold values,
-    /// formulas (stored, never calculated) and formats. It starts with no workbook; a host makes
-    /// one with <c>Workbooks.Add()</c>, adds sheets with <c>Sheets.Add()</c> and sets the
-    /// selection with <c>Range.Select()</c>. It raises no events.
+    /// A spreadsheet application held in memory: workbooks of worksheets whose cells hold values
+    /// and formats. It starts with no workbook; a host makes one with <c>Workbooks.Add()</c>,
+    /// adds sheets with <c>Sheets.Add()</c> and sets the selection with <c>Range.Select()</c>.
+    /// It raises no events.
     /// </summary>
     public class Application
     {
@@ -27,7 +27,6 @@ namespace Microsoft.Office.Interop.Excel
             window = new Window(this);
             StatusBar = false;
             ScreenUpdating = true;
-            DisplayAlerts = true;
         }
 
         public Workbooks Workbooks
@@ -54,12 +53,6 @@ namespace Microsoft.Office.Interop.Excel
             get { return ActiveSheet == null ? null : ActiveSheet.Selection; }
         }
 
-        /// <summary>The active cell of the active sheet; null when no workbook is open.</summary>
-        public Range ActiveCell
-        {
-            get { return ActiveSheet == null ? null : ActiveSheet.ActiveCell; }
-        }
-
         /// <summary>The sheets of the active workbook; null when no workbook is open.</summary>
         public Sheets Sheets
         {
@@ -82,9 +75,6 @@ namespace Microsoft.Office.Interop.Excel
 
         /// <summary>Stored only: nothing is drawn either way.</summary>
         public bool ScreenUpdating { get; set; }
-
-        /// <summary>Stored only: the stand-in shows no alerts.</summary>
-        public bool DisplayAlerts { get; set; }
 
         /// <summary>The version number as text.</summary>
         public string Version

@@ -76,16 +76,6 @@ namespace Microsoft.Office.Interop.Excel
             return row >= Top && row <= Bottom && column >= Left && column <= Right;
         }
 
-        public bool Contains(CellArea other)
-        {
-            return other.Top >= Top && other.Bottom <= Bottom && other.Left >= Left && other.Right <= Right;
-        }
-
-        public bool Intersects(CellArea other)
-        {
-            return other.Top <= Bottom && other.Bottom >= Top && other.Left <= Right && other.Right >= Left;
-        }
-
         /// <summary>The smallest area that holds both areas.</summary>
         public CellArea Union(CellArea other)
         {

@@ -1,6 +1,5 @@
 // Part of a stand-in for the Office interop assemblies, written from this project's callers.
-// The in-memory contents of one worksheet: cell values, formulas, formats, column widths and
-// merged areas.
+// The in-memory contents of one worksheet: cell values, formats and column widths.
 
 using System;
 using System.Collections.Generic;
@@ -11,18 +10,15 @@ namespace Microsoft.Office.Interop.Excel
     /// <summary>One stored cell. A cell that holds nothing is removed from the store.</summary>
     internal sealed class Cell
     {
-        /// <summary>A string, double, DateTime or Boolean; null when empty or a formula.</summary>
+        /// <summary>A string, double, DateTime or Boolean; null when empty.</summary>
         public object Value;
-
-        /// <summary>The formula text, starting with "="; null when the cell holds no formula.</summary>
-        public string Formula;
 
         /// <summary>Formats set on this cell, by <see cref="FormatKeys"/> name; null when none.</summary>
         public Dictionary<string, object> Formats;
 
         public bool HasContent
         {
-            get { return Value != null || Formula != null; }
+            get { return Value != null; }
         }
 
         public bool IsBlank
@@ -35,7 +31,6 @@ namespace Microsoft.Office.Interop.Excel
             return new Cell
             {
                 Value = Value,
-                Formula = Formula,
                 Formats = Formats == null ? null : new Dictionary<string, object>(Formats)
             };
         }
@@ -47,14 +42,6 @@ namespace Microsoft.Office.Interop.Excel
         public const string NumberFormat = "NumberFormat";
         public const string HorizontalAlignment = "HorizontalAlignment";
         public const string InteriorColor = "Interior.Color";
-        public const string FontName = "Font.Name";
-        public const string FontSize = "Font.Size";
-        public const string FontBold = "Font.Bold";
-        public const string FontItalic = "Font.Italic";
-        public const string FontColor = "Font.Color";
-        public const string BorderLineStyle = "Borders.LineStyle";
-        public const string BorderWeight = "Borders.Weight";
-        public const string BorderColor = "Borders.Color";
     }
 
     /// <summary>Cells taken by a copy, kept until they are pasted.</summary>
@@ -95,7 +82,6 @@ namespace Microsoft.Office.Interop.Excel
         private readonly Dictionary<int, Dictionary<string, object>> rowFormats = new Dictionary<int, Dictionary<string, object>>();
         private readonly Dictionary<int, Dictionary<string, object>> columnFormats = new Dictionary<int, Dictionary<string, object>>();
         private readonly Dictionary<int, double> columnWidths = new Dictionary<int, double>();
-        private readonly List<CellArea> merged = new List<CellArea>();
         private double standardWidth = DefaultColumnWidth;
 
         /// <summary>Held while the store changes, and by readers on other threads.</summary>
@@ -132,8 +118,8 @@ namespace Microsoft.Office.Interop.Excel
             return cell != null && cell.HasContent;
         }
 
-        /// <summary>Stores a value and formula for a cell; both null empties it but keeps formats.</summary>
-        public void SetContent(int row, int column, object value, string formula)
+        /// <summary>Stores a value for a cell; null empties it but keeps formats.</summary>
+        public void SetContent(int row, int column, object value)
         {
             lock (sync)
             {
@@ -141,7 +127,7 @@ namespace Microsoft.Office.Interop.Excel
                 Cell cell;
                 if (!cells.TryGetValue(key, out cell))
                 {
-                    if (value == null && formula == null)
+                    if (value == null)
                     {
                         return;
                     }
@@ -149,7 +135,6 @@ namespace Microsoft.Office.Interop.Excel
                     cells[key] = cell;
                 }
                 cell.Value = value;
-                cell.Formula = formula;
                 if (cell.IsBlank)
                 {
                     cells.Remove(key);
@@ -223,7 +208,7 @@ namespace Microsoft.Office.Interop.Excel
             return found;
         }
 
-        /// <summary>Removes values and formulas inside an area, keeping formats.</summary>
+        /// <summary>Removes values inside an area, keeping formats.</summary>
         public void ClearContents(CellArea area)
         {
             lock (sync)
@@ -231,7 +216,6 @@ namespace Microsoft.Office.Interop.Excel
                 foreach (KeyValuePair<long, Cell> pair in CellsIn(area))
                 {
                     pair.Value.Value = null;
-                    pair.Value.Formula = null;
                     if (pair.Value.IsBlank)
                     {
                         cells.Remove(pair.Key);
@@ -478,85 +462,43 @@ namespace Microsoft.Office.Interop.Excel
             return 0;
         }
 
-        // ---- Merged areas ----
-
-        /// <summary>Merges an area: the top-left cell keeps its content and the others are emptied.</summary>
-        public void Merge(CellArea area)
-        {
-            lock (sync)
-            {
-                foreach (KeyValuePair<long, Cell> pair in CellsIn(area))
-                {
-                    if (pair.Key != Key(area.Top, area.Left))
-                    {
-                        pair.Value.Value = null;
-                        pair.Value.Formula = null;
-                        if (pair.Value.IsBlank)
-                        {
-                            cells.Remove(pair.Key);
-                        }
-                    }
-                }
-                merged.RemoveAll(area.Intersects);
-                merged.Add(area);
-            }
-        }
-
-        // ---- Moving cells ----
+        // ---- Deleting cells ----
 
         /// <summary>
-        /// Moves the cells of the columns <paramref name="left"/> to <paramref name="right"/> that lie
-        /// at or below <paramref name="fromRow"/> by <paramref name="delta"/> rows. A negative delta
-        /// first removes the rows it moves over; cells pushed past the last row are lost. When the
-        /// band spans every column, row formats move too.
+        /// Deletes <paramref name="count"/> rows of the columns <paramref name="left"/> to
+        /// <paramref name="right"/> from <paramref name="top"/> down: the cells below move up. When
+        /// the band spans every column, row formats move too.
         /// </summary>
-        public void ShiftRows(int left, int right, int fromRow, int delta)
+        public void RemoveRows(int left, int right, int top, int count)
         {
             lock (sync)
             {
-                var band = new CellArea(fromRow, left, CellArea.MaxRows, right);
-                Func<int, int> move = row => delta < 0 && row < fromRow - delta ? 0 : row + delta;
-                MoveCells(band, key => Key(move(RowOf(key)), ColumnOf(key)), key => move(RowOf(key)) >= 1 && move(RowOf(key)) <= CellArea.MaxRows);
+                Func<int, int> move = row => row < top + count ? 0 : row - count;
+                MoveCells(new CellArea(top, left, CellArea.MaxRows, right), key => Key(move(RowOf(key)), ColumnOf(key)));
                 if (left == 1 && right == CellArea.MaxColumns)
                 {
-                    MoveLines(rowFormats, fromRow, move, CellArea.MaxRows);
+                    MoveLines(rowFormats, top, move);
                 }
-                MoveMerged(band, area => new CellArea(move(area.Top), area.Left, move(area.Bottom), area.Right),
-                    area => move(area.Top) >= 1 && move(area.Bottom) <= CellArea.MaxRows);
             }
         }
 
-        /// <summary>The same as <see cref="ShiftRows"/>, sideways: moves cells right of a column.</summary>
-        public void ShiftColumns(int top, int bottom, int fromColumn, int delta)
+        /// <summary>The same as <see cref="RemoveRows"/>, sideways: the cells to the right move left.</summary>
+        public void RemoveColumns(int top, int bottom, int left, int count)
         {
             lock (sync)
             {
-                var band = new CellArea(top, fromColumn, bottom, CellArea.MaxColumns);
-                Func<int, int> move = column => delta < 0 && column < fromColumn - delta ? 0 : column + delta;
-                MoveCells(band, key => Key(RowOf(key), move(ColumnOf(key))), key => move(ColumnOf(key)) >= 1 && move(ColumnOf(key)) <= CellArea.MaxColumns);
+                Func<int, int> move = column => column < left + count ? 0 : column - count;
+                MoveCells(new CellArea(top, left, bottom, CellArea.MaxColumns), key => Key(RowOf(key), move(ColumnOf(key))));
                 if (top == 1 && bottom == CellArea.MaxRows)
                 {
-                    MoveLines(columnFormats, fromColumn, move, CellArea.MaxColumns);
-                    var widths = columnWidths.Where(pair => pair.Key >= fromColumn).ToList();
-                    foreach (KeyValuePair<int, double> width in widths)
-                    {
-                        columnWidths.Remove(width.Key);
-                    }
-                    foreach (KeyValuePair<int, double> width in widths)
-                    {
-                        int column = move(width.Key);
-                        if (column >= 1 && column <= CellArea.MaxColumns)
-                        {
-                            columnWidths[column] = width.Value;
-                        }
-                    }
+                    MoveLines(columnFormats, left, move);
+                    MoveLines(columnWidths, left, move);
                 }
-                MoveMerged(band, area => new CellArea(area.Top, move(area.Left), area.Bottom, move(area.Right)),
-                    area => move(area.Left) >= 1 && move(area.Right) <= CellArea.MaxColumns);
             }
         }
 
-        private void MoveCells(CellArea band, Func<long, long> newKey, Func<long, bool> survives)
+        /// <summary>Moves the cells of a band to new keys; a cell whose new key has row or column 0 is lost.</summary>
+        private void MoveCells(CellArea band, Func<long, long> newKey)
         {
             List<KeyValuePair<long, Cell>> moving = CellsIn(band);
             foreach (KeyValuePair<long, Cell> pair in moving)
@@ -565,48 +507,27 @@ namespace Microsoft.Office.Interop.Excel
             }
             foreach (KeyValuePair<long, Cell> pair in moving)
             {
-                if (survives(pair.Key))
+                long key = newKey(pair.Key);
+                if (RowOf(key) >= 1 && ColumnOf(key) >= 1)
                 {
-                    cells[newKey(pair.Key)] = pair.Value;
+                    cells[key] = pair.Value;
                 }
             }
         }
 
-        private static void MoveLines(Dictionary<int, Dictionary<string, object>> lines, int from, Func<int, int> move, int max)
+        private static void MoveLines<T>(Dictionary<int, T> lines, int from, Func<int, int> move)
         {
             var moving = lines.Where(pair => pair.Key >= from).ToList();
-            foreach (KeyValuePair<int, Dictionary<string, object>> pair in moving)
+            foreach (KeyValuePair<int, T> pair in moving)
             {
                 lines.Remove(pair.Key);
             }
-            foreach (KeyValuePair<int, Dictionary<string, object>> pair in moving)
+            foreach (KeyValuePair<int, T> pair in moving)
             {
                 int index = move(pair.Key);
-                if (index >= 1 && index <= max)
+                if (index >= 1)
                 {
                     lines[index] = pair.Value;
-                }
-            }
-        }
-
-        private void MoveMerged(CellArea band, Func<CellArea, CellArea> moved, Func<CellArea, bool> survives)
-        {
-            for (int i = merged.Count - 1; i >= 0; i--)
-            {
-                if (band.Contains(merged[i]))
-                {
-                    if (survives(merged[i]))
-                    {
-                        merged[i] = moved(merged[i]);
-                    }
-                    else
-                    {
-                        merged.RemoveAt(i);
-                    }
-                }
-                else if (band.Intersects(merged[i]))
-                {
-                    merged.RemoveAt(i);
                 }
             }
         }
@@ -737,7 +658,6 @@ namespace Microsoft.Office.Interop.Excel
                 {
                     store.columnWidths[pair.Key] = pair.Value;
                 }
-                store.merged.AddRange(merged);
             }
             return store;
         }

@@ -23,14 +23,12 @@ namespace Microsoft.Office.Interop.Excel
         }
 
         /// <summary>
-        /// Turns a written value into cell content. Numbers of any type become doubles. Text that
-        /// starts with "=" becomes a formula, and text that reads as a number becomes that number,
-        /// unless the cell has the text format "@". Empty text empties the cell.
+        /// Turns a written value into cell content; null empties the cell. Numbers of any type
+        /// become doubles. Text that reads as a number becomes that number, unless the cell has
+        /// the text format "@". Empty text empties the cell.
         /// </summary>
-        public static void ToContent(object input, string numberFormat, out object value, out string formula)
+        public static object ToContent(object input, string numberFormat)
         {
-            value = null;
-            formula = null;
             var range = input as Range;
             if (range != null)
             {
@@ -38,9 +36,8 @@ namespace Microsoft.Office.Interop.Excel
             }
             if (IsMissing(input))
             {
-                return;
+                return null;
             }
-            bool keepText = numberFormat == TextFormat;
             var text = input as string;
             if (text == null && input is char)
             {
@@ -51,33 +48,23 @@ namespace Microsoft.Office.Interop.Excel
                 double number;
                 if (text.Length == 0)
                 {
-                    return;
+                    return null;
                 }
-                if (!keepText && text.Length > 1 && text[0] == '=')
+                if (numberFormat != TextFormat && HasDigit(text) && double.TryParse(text, NumberStyles.Float, CultureInfo.CurrentCulture, out number))
                 {
-                    formula = text;
+                    return number;
                 }
-                else if (!keepText && HasDigit(text) && double.TryParse(text, NumberStyles.Float, CultureInfo.CurrentCulture, out number))
-                {
-                    value = number;
-                }
-                else
-                {
-                    value = text;
-                }
-                return;
+                return text;
             }
             if (input is bool || input is DateTime)
             {
-                value = input;
-                return;
+                return input;
             }
             if (input is IConvertible && IsNumber(((IConvertible)input).GetTypeCode()))
             {
-                value = Convert.ToDouble(input, CultureInfo.InvariantCulture);
-                return;
+                return Convert.ToDouble(input, CultureInfo.InvariantCulture);
             }
-            value = input.ToString();
+            return input.ToString();
         }
 
         private static bool HasDigit(string text)
@@ -97,43 +84,9 @@ namespace Microsoft.Office.Interop.Excel
             return code >= TypeCode.SByte && code <= TypeCode.Decimal;
         }
 
-        /// <summary>A stored value as Value2 reads it: dates become serial numbers.</summary>
-        public static object ToValue2(object value)
-        {
-            return value is DateTime ? (object)((DateTime)value).ToOADate() : value;
-        }
-
-        /// <summary>A cell as Formula reads it: the formula, or the value as text.</summary>
-        public static string ToFormulaText(Cell cell)
-        {
-            if (cell == null)
-            {
-                return string.Empty;
-            }
-            if (cell.Formula != null)
-            {
-                return cell.Formula;
-            }
-            return InvariantText(cell.Value);
-        }
-
-        private static string InvariantText(object value)
-        {
-            if (value == null)
-            {
-                return string.Empty;
-            }
-            if (value is bool)
-            {
-                return (bool)value ? "TRUE" : "FALSE";
-            }
-            return Convert.ToString(value, CultureInfo.InvariantCulture);
-        }
-
         /// <summary>
-        /// A value as a cell shows it. Formulas are not calculated, so a formula cell shows
-        /// nothing. Number formats made only of 0 # . , and % are applied; any other format shows
-        /// the number in general form.
+        /// A value as a cell shows it. Number formats made only of 0 # . , and % are applied; any
+        /// other format shows the number in general form.
         /// </summary>
         public static string ToDisplayText(object value, string numberFormat)
         {

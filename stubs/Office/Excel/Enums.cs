@@ -20,7 +20,7 @@ namespace Microsoft.Office.Interop.Excel
     /// <summary>What <see cref="Range.PasteSpecial"/> pastes.</summary>
     public enum XlPasteType
     {
-        /// <summary>Values, formulas and formats.</summary>
+        /// <summary>Values and formats.</summary>
         xlPasteAll = 1
     }
 

@@ -23,19 +23,19 @@ namespace Microsoft.Office.Interop.Excel
 
         /// <summary>
         /// The value of a single cell, or a 1-based object[rows, columns] for several cells.
-        /// Empty cells and formula cells read as null (formulas are not calculated), numbers as
-        /// Double, and dates as DateTime. Writing a value fills every cell; writing an array fills
-        /// cells by position, and a one-row or one-column array repeats across the range.
+        /// Empty cells read as null, numbers as Double, and dates as DateTime. Writing a value
+        /// fills every cell; writing an array fills cells by position, and a one-row or one-column
+        /// array repeats across the range.
         /// </summary>
         /// <param name="RangeValueDataType">Accepted and ignored.</param>
         [IndexerName("Value")]
         public object this[[Optional] object RangeValueDataType]
         {
-            get { return GetValue(false); }
+            get { return GetValue(); }
             set { SetValue(value); }
         }
 
-        internal abstract object GetValue(bool asValue2);
+        internal abstract object GetValue();
 
         internal abstract void SetValue(object value);
     }
@@ -141,66 +141,6 @@ namespace Microsoft.Office.Interop.Excel
 
         // ---- Contents ----
 
-        /// <summary>As Value, except that dates read as serial numbers (Doubles).</summary>
-        public object Value2
-        {
-            get { return GetValue(true); }
-            set { SetValue(value); }
-        }
-
-        /// <summary>
-        /// The cell's content as shown: formatted by the number format (see
-        /// <see cref="NumberFormat"/>). Null when the cells of the range show different texts.
-        /// </summary>
-        public string Text
-        {
-            get
-            {
-                string common = null;
-                bool first = true;
-                foreach (long key in Positions())
-                {
-                    string text = DisplayText(CellStore.RowOf(key), CellStore.ColumnOf(key));
-                    if (first)
-                    {
-                        common = text;
-                        first = false;
-                    }
-                    else if (common != text)
-                    {
-                        return null;
-                    }
-                }
-                return common;
-            }
-        }
-
-        /// <summary>
-        /// The formula of a single cell, or its value as text when it holds no formula; a 1-based
-        /// object[rows, columns] of those for several cells. Formulas are stored, not calculated.
-        /// Writing works as for Value: text starting with "=" becomes a formula.
-        /// </summary>
-        public object Formula
-        {
-            get
-            {
-                if (IsSingleCell)
-                {
-                    return CellValues.ToFormulaText(Store.Find(area.Top, area.Left));
-                }
-                Array formulas = NewArray();
-                for (int row = area.Top; row <= area.Bottom; row++)
-                {
-                    for (int column = area.Left; column <= area.Right; column++)
-                    {
-                        formulas.SetValue(CellValues.ToFormulaText(Store.Find(row, column)), row - area.Top + 1, column - area.Left + 1);
-                    }
-                }
-                return formulas;
-            }
-            set { SetValue(value); }
-        }
-
         /// <summary>
         /// The number format: "General" unless set, "@" for text. Null when the cells differ.
         /// </summary>
@@ -247,18 +187,6 @@ namespace Microsoft.Office.Interop.Excel
         public Interior Interior
         {
             get { return new Interior(this); }
-        }
-
-        /// <summary>Font of the cells.</summary>
-        public Font Font
-        {
-            get { return new Font(this); }
-        }
-
-        /// <summary>Borders around the cells.</summary>
-        public Borders Borders
-        {
-            get { return new Borders(this); }
         }
 
         // ---- Position and size ----
@@ -320,26 +248,6 @@ namespace Microsoft.Office.Interop.Excel
         public Range EntireColumn
         {
             get { return new Range(sheet, new CellArea(1, area.Left, CellArea.MaxRows, area.Right), RangeShape.Columns); }
-        }
-
-        /// <summary>A range of the same size, moved by rows and columns (0 when missing).</summary>
-        public Range Offset([Optional] object RowOffset, [Optional] object ColumnOffset)
-        {
-            int rows = CellValues.IsMissing(RowOffset) ? 0 : CellValues.ToInt(RowOffset, "RowOffset");
-            int columns = CellValues.IsMissing(ColumnOffset) ? 0 : CellValues.ToInt(ColumnOffset, "ColumnOffset");
-            return new Range(sheet, new CellArea(area.Top + rows, area.Left + columns, area.Bottom + rows, area.Right + columns));
-        }
-
-        /// <summary>A range with the same top-left cell and a new size (the old one when missing).</summary>
-        public Range Resize([Optional] object RowSize, [Optional] object ColumnSize)
-        {
-            int rows = CellValues.IsMissing(RowSize) ? area.RowCount : CellValues.ToInt(RowSize, "RowSize");
-            int columns = CellValues.IsMissing(ColumnSize) ? area.ColumnCount : CellValues.ToInt(ColumnSize, "ColumnSize");
-            if (rows < 1 || columns < 1)
-            {
-                throw new ArgumentOutOfRangeException(null, "A range has at least one row and one column.");
-            }
-            return new Range(sheet, new CellArea(area.Top, area.Left, area.Top + rows - 1, area.Left + columns - 1));
         }
 
         /// <summary>
@@ -411,27 +319,23 @@ namespace Microsoft.Office.Interop.Excel
 
         // ---- Actions ----
 
-        /// <summary>Makes the range the selection, with its top-left cell active. The sheet must be active.</summary>
+        /// <summary>Makes the range the selection. The sheet must be active.</summary>
         public void Select()
         {
             sheet.RequireActive("Select");
-            sheet.SetSelection(area, area.Top, area.Left);
+            sheet.SelectionArea = area;
         }
 
         /// <summary>
-        /// Makes a single cell inside the selection the active cell, keeping the selection;
-        /// otherwise selects the range. The sheet must be active.
+        /// Keeps the selection when the range is a single cell inside it (no active cell is
+        /// tracked); otherwise selects the range. The sheet must be active.
         /// </summary>
         public void Activate()
         {
             sheet.RequireActive("Activate");
-            if (IsSingleCell && sheet.SelectionArea.Contains(area.Top, area.Left))
+            if (!IsSingleCell || !sheet.SelectionArea.Contains(area.Top, area.Left))
             {
-                sheet.SetSelection(sheet.SelectionArea, area.Top, area.Left);
-            }
-            else
-            {
-                sheet.SetSelection(area, area.Top, area.Left);
+                sheet.SelectionArea = area;
             }
         }
 
@@ -482,48 +386,16 @@ namespace Microsoft.Office.Interop.Excel
         {
             if (area.IsEntireColumns && !area.IsEntireRows)
             {
-                Store.ShiftColumns(1, CellArea.MaxRows, area.Left, -area.ColumnCount);
+                Store.RemoveColumns(1, CellArea.MaxRows, area.Left, area.ColumnCount);
             }
             else if (area.IsEntireRows)
             {
-                Store.ShiftRows(1, CellArea.MaxColumns, area.Top, -area.RowCount);
+                Store.RemoveRows(1, CellArea.MaxColumns, area.Top, area.RowCount);
             }
             else
             {
-                Store.ShiftRows(area.Left, area.Right, area.Top, -area.RowCount);
+                Store.RemoveRows(area.Left, area.Right, area.Top, area.RowCount);
             }
-        }
-
-        /// <summary>
-        /// Inserts empty cells in the range's place: whole rows move down, whole columns move
-        /// right, and other ranges move the cells from their top row down.
-        /// </summary>
-        public void Insert()
-        {
-            if (area.IsEntireColumns && !area.IsEntireRows)
-            {
-                Store.ShiftColumns(1, CellArea.MaxRows, area.Left, area.ColumnCount);
-            }
-            else if (area.IsEntireRows)
-            {
-                Store.ShiftRows(1, CellArea.MaxColumns, area.Top, area.RowCount);
-            }
-            else
-            {
-                Store.ShiftRows(area.Left, area.Right, area.Top, area.RowCount);
-            }
-        }
-
-        /// <summary>Removes values and formulas, keeping formats.</summary>
-        public void ClearContents()
-        {
-            Store.ClearContents(area);
-        }
-
-        /// <summary>Merges the cells into one; only the top-left cell's content is kept.</summary>
-        public void Merge()
-        {
-            Store.Merge(area);
         }
 
         /// <summary>
@@ -635,18 +507,16 @@ namespace Microsoft.Office.Interop.Excel
             Store.SetFormat(area, key, value);
         }
 
-        internal override object GetValue(bool asValue2)
+        internal override object GetValue()
         {
             if (IsSingleCell)
             {
-                object value = CellValue(area.Top, area.Left);
-                return asValue2 ? CellValues.ToValue2(value) : value;
+                return CellValue(area.Top, area.Left);
             }
             Array values = NewArray();
             foreach (KeyValuePair<long, Cell> pair in Store.CellsIn(area))
             {
-                object value = asValue2 ? CellValues.ToValue2(pair.Value.Value) : pair.Value.Value;
-                values.SetValue(value, CellStore.RowOf(pair.Key) - area.Top + 1, CellStore.ColumnOf(pair.Key) - area.Left + 1);
+                values.SetValue(pair.Value.Value, CellStore.RowOf(pair.Key) - area.Top + 1, CellStore.ColumnOf(pair.Key) - area.Left + 1);
             }
             return values;
         }
@@ -656,10 +526,7 @@ namespace Microsoft.Office.Interop.Excel
             var array = value as Array;
             if (array == null)
             {
-                object content;
-                string formula;
-                CellValues.ToContent(value, null, out content, out formula);
-                if (content == null && formula == null)
+                if (CellValues.ToContent(value, null) == null)
                 {
                     Store.ClearContents(area);
                     return;
@@ -674,10 +541,7 @@ namespace Microsoft.Office.Interop.Excel
                 for (int column = area.Left; column <= area.Right; column++)
                 {
                     object input = array == null ? value : ElementFor(array, row - area.Top, column - area.Left);
-                    object content;
-                    string formula;
-                    CellValues.ToContent(input, NumberFormatAt(row, column), out content, out formula);
-                    Store.SetContent(row, column, content, formula);
+                    Store.SetContent(row, column, CellValues.ToContent(input, NumberFormatAt(row, column)));
                 }
             }
         }

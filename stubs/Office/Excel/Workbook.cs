@@ -97,11 +97,7 @@ namespace Microsoft.Office.Interop.Excel
                                 text.Append('\t');
                             }
                             Cell cell = store.Find(row, column);
-                            if (cell != null && cell.Formula != null)
-                            {
-                                text.Append(cell.Formula);
-                            }
-                            else if (cell != null)
+                            if (cell != null)
                             {
                                 string format = store.GetFormat(row, column, FormatKeys.NumberFormat) as string;
                                 text.Append(CellValues.ToDisplayText(cell.Value, format));

@@ -6,8 +6,8 @@ using System.Runtime.InteropServices;
 namespace Microsoft.Office.Interop.Excel
 {
     /// <summary>
-    /// A worksheet of a workbook, held in memory. Each worksheet keeps its own selection and
-    /// active cell, starting at A1.
+    /// A worksheet of a workbook, held in memory. Each worksheet keeps its own selection,
+    /// starting at A1.
     /// </summary>
     public sealed class Worksheet
     {
@@ -21,8 +21,6 @@ namespace Microsoft.Office.Interop.Excel
             this.name = name;
             this.store = store;
             SelectionArea = CellArea.Cell(1, 1);
-            ActiveRow = 1;
-            ActiveColumn = 1;
         }
 
         internal Workbook Workbook
@@ -40,11 +38,7 @@ namespace Microsoft.Office.Interop.Excel
             get { return store; }
         }
 
-        internal CellArea SelectionArea { get; private set; }
-
-        internal int ActiveRow { get; private set; }
-
-        internal int ActiveColumn { get; private set; }
+        internal CellArea SelectionArea { get; set; }
 
         /// <summary>
         /// The sheet's name: unique in its workbook (ignoring case), 1 to 31 characters, none of
@@ -76,12 +70,6 @@ namespace Microsoft.Office.Interop.Excel
         public Range Columns
         {
             get { return new Range(this, CellArea.WholeSheet, RangeShape.Columns); }
-        }
-
-        /// <summary>From the first to the last cell that holds a value, formula or format; A1 on an empty sheet.</summary>
-        public Range UsedRange
-        {
-            get { return new Range(this, UsedArea); }
         }
 
         /// <summary>
@@ -128,6 +116,7 @@ namespace Microsoft.Office.Interop.Excel
             copy.Activate();
         }
 
+        /// <summary>From the first to the last cell that holds a value or format; A1 on an empty sheet.</summary>
         internal CellArea UsedArea
         {
             get { return store.UsedArea() ?? CellArea.Cell(1, 1); }
@@ -146,21 +135,9 @@ namespace Microsoft.Office.Interop.Excel
             }
         }
 
-        internal void SetSelection(CellArea area, int activeRow, int activeColumn)
-        {
-            SelectionArea = area;
-            ActiveRow = activeRow;
-            ActiveColumn = activeColumn;
-        }
-
         internal Range Selection
         {
             get { return new Range(this, SelectionArea); }
-        }
-
-        internal Range ActiveCell
-        {
-            get { return new Range(this, CellArea.Cell(ActiveRow, ActiveColumn)); }
         }
 
         private CellArea Resolve(object reference, string parameter)
