@@ -13,7 +13,7 @@ namespace JalneVel
     {
         private static readonly object gate = new object();
 
-        private static string FilePath
+        internal static string FilePath
         {
             get { return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "JalneVel", "JalneVel.ini"); }
         }

@@ -12,7 +12,7 @@ namespace JalneVel
 
         private static string FilePath
         {
-            get { return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "JalneVel", "Log.txt"); }
+            get { return Path.Combine(Path.GetDirectoryName(Ini.FilePath), "Log.txt"); }
         }
 
         /// <summary>Appends e (an Exception or a message) to the log on a pool thread; with notify the user sees a notice.</summary>
