@@ -41,8 +41,13 @@ Public Class HostWindow
         AddHandler Grid.CellEndEdit, AddressOf StoreCell
         AddHandler Grid.SelectionChanged, AddressOf SelectCells
         App.Workbooks.Add()
+    End Sub
+
+    ''' <summary>As Office does, loads the add-in once its window is there.</summary>
+    Protected Overrides Sub OnLoad(e As EventArgs)
         Connect()
         ShowSheet()
+        MyBase.OnLoad(e)
     End Sub
 
     ''' <summary>Loads the add-in as Office does: creates it by its ProgId and calls its start-up in order.</summary>

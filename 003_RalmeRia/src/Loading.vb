@@ -1,42 +1,29 @@
 ''' <summary>
-''' One shared, non-modal busy notice. It lives on a thread of its own, so any thread may show,
-''' change or close it without waiting for the UI.
+''' One shared, non-modal busy notice, on the thread of the job that shows it. The job keeps that
+''' thread busy, so each change is painted at once. (Mono's Windows Forms does not take a second
+''' message loop beside the host's well.)
 ''' </summary>
 Friend NotInheritable Class Loading
-    Private Shared ReadOnly gate As New Object
     Private Shared form As Form
     Private Shared label As Label
 
     ''' <summary>Shows the notice with msg, or changes the message of the one shown.</summary>
     Public Shared Sub ShowLoading(msg As String)
-        SyncLock gate
-            If form IsNot Nothing AndAlso Not form.IsDisposed Then
-                Dim shownLabel = label
-                form.BeginInvoke(Sub() shownLabel.Text = msg)
-                Return
-            End If
-            label = New Label With {.Text = msg, .Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleCenter}
+        If form Is Nothing OrElse form.IsDisposed Then
+            label = New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleCenter}
             form = New Form With {.FormBorderStyle = FormBorderStyle.None, .ShowInTaskbar = False, .TopMost = True,
                 .StartPosition = FormStartPosition.CenterScreen, .Size = New Size(300, 70), .BackColor = Color.White}
             form.Controls.Add(label)
-            Dim shown As New Threading.ManualResetEvent(False)
-            Dim current = form
-            AddHandler current.Shown, Sub() shown.Set()
-            Dim t As New Threading.Thread(Sub() Application.Run(current))
-            t.IsBackground = True
-            t.SetApartmentState(Threading.ApartmentState.STA)
-            t.Start()
-            shown.WaitOne(5000)
-        End SyncLock
+            form.Show()
+        End If
+        label.Text = msg
+        form.Refresh()
     End Sub
 
     ''' <summary>Closes the notice if one is shown.</summary>
     Public Shared Sub CloseLoading()
-        SyncLock gate
-            Dim current = form
-            If current IsNot Nothing AndAlso Not current.IsDisposed Then current.BeginInvoke(Sub() current.Close())
-            form = Nothing
-        End SyncLock
+        If form IsNot Nothing AndAlso Not form.IsDisposed Then form.Close()
+        form = Nothing
     End Sub
 
     Public Shared Sub Show(msg As String)

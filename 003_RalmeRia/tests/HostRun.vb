@@ -8,14 +8,16 @@ Public NotInheritable Class HostRun
     Implements IDisposable
 
     Public Host As HostWindow
-    Private Shared ReadOnly ui As Control = StartUiThread()
+    ' As Office's own window, a window, shown once and hidden, stays on that thread for the whole run.
+    Private Shared ReadOnly ui As Form = StartUiThread()
 
-    Private Shared Function StartUiThread() As Control
-        Dim control As Control = Nothing
+    Private Shared Function StartUiThread() As Form
+        Dim control As Form = Nothing
         Dim ready As New Threading.ManualResetEvent(False)
         Dim thread As New Threading.Thread(Sub()
-                                               control = New Control()
-                                               control.CreateControl()
+                                               control = New Form With {.ShowInTaskbar = False, .Opacity = 0}
+                                               control.Show()
+                                               control.Hide()
                                                ready.Set()
                                                Application.Run()
                                            End Sub) With {.IsBackground = True}
@@ -117,7 +119,7 @@ Public NotInheritable Class HostRun
         ' Closing Excel closes the add-in's windows with it.
         If Not Host.IsDisposed Then Host.Invoke(Sub()
                                                     For Each form In Application.OpenForms.Cast(Of Form)().ToList()
-                                                        If form IsNot Host AndAlso Not form.InvokeRequired Then form.Close()
+                                                        If form IsNot Host AndAlso form IsNot ui AndAlso Not form.InvokeRequired Then form.Close()
                                                     Next
                                                     Host.Close()
                                                 End Sub)
