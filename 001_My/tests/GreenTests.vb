@@ -8,8 +8,13 @@ Public Class GreenTests
     Private ReadOnly server As LicenceServer.Server
 
     Public Sub New()
-        server = New LicenceServer.Server(18319)
-        Ini.Sets("API_SERVER", "AUTH", "http://127.0.0.1:18319/", "", True)
+        ' A port that nothing listens on now.
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        server = New LicenceServer.Server(port)
+        Ini.Sets("API_SERVER", "AUTH", $"http://127.0.0.1:{port}/", "", True)
         Auth.Auths.Clear()
     End Sub
 

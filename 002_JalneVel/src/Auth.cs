@@ -14,6 +14,12 @@ namespace JalneVel
     /// </summary>
     public class Auth
     {
+        /// <summary>
+        /// The vendor's secret, which its server mixes into md5code. This source does not hold it: a random one,
+        /// new at each start, stands for it, so no answer matches and no server grants a licence here.
+        /// </summary>
+        private static readonly string secret = Guid.NewGuid().ToString("N");
+
         /// <summary>Feature or control id → the level the licence grants it.</summary>
         public static Dictionary<string, int> Auths = new Dictionary<string, int>();
 
@@ -46,7 +52,7 @@ namespace JalneVel
                     json = JObject.Parse(reader.ReadToEnd());
                 if ((int)json["code"] != 0)
                     return new object[] { false, (string)json["mess"] ?? string.Empty };
-                if (Md5(d + token + Info.AppV + d) != ((string)json["md5code"] ?? string.Empty).ToUpperInvariant())
+                if (Md5(secret + d + token + Info.AppV + d) != ((string)json["md5code"] ?? string.Empty).ToUpperInvariant())
                     return new object[] { false, string.Empty };
                 lock (Auths)
                 {

@@ -6,7 +6,7 @@ using System.Text;
 
 namespace JalneVel
 {
-    /// <summary>Temporary files of the program. ScriptObject.vb's RenraVel.* calls are these under their full name.</summary>
+    /// <summary>Temporary files of the program.</summary>
     public class BKFile
     {
         /// <summary>The program's own temporary folder (created if missing), ending with a separator.</summary>

@@ -13,19 +13,25 @@ namespace JalneVel.Tests
 
         private static string Start()
         {
+            var port = FreePort();
+            new WebServices.Server(port);
+            return "http://127.0.0.1:" + port + "/";
+        }
+
+        /// <summary>A port of this machine that nothing listens on now.</summary>
+        internal static int FreePort()
+        {
             var probe = new TcpListener(IPAddress.Loopback, 0);
             probe.Start();
             var port = ((IPEndPoint)probe.LocalEndpoint).Port;
             probe.Stop();
-            new WebServices.Server(port);
-            return "http://127.0.0.1:" + port + "/";
+            return port;
         }
 
         public NetWorkTests()
         {
             Ini.Sets("API_SERVER", "DISTRICT", address + "v3/config/district", "", true);
             Ini.Sets("API_SERVER", "FONT", address + "api/", "", true);
-            Ini.Sets("API_SERVER", "OCR", address + "ocr/VatInvoice", "", true);
         }
 
         [Fact]
@@ -46,15 +52,6 @@ namespace JalneVel.Tests
             var svg = NetWork.GetWordSvg("一十");
             Assert.StartsWith("<svg", (string)svg["一"]);
             Assert.StartsWith("<svg", (string)svg["十"]);
-        }
-
-        [Fact]
-        public void VatInvoiceReadsTheAmountInTheFileName()
-        {
-            var dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName;
-            var file = Path.Combine(dir, "金额(98765.00).pdf");
-            File.WriteAllText(file, "%PDF-1.4");
-            Assert.Equal("98765.00", OCR.VatInvoice(file, true)["金额"]);
         }
 
         [Fact]

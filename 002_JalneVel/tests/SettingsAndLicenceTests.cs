@@ -28,38 +28,27 @@ namespace JalneVel.Tests
         }
 
         [Fact]
-        public void TheLicenceServerStandInRefuses()
+        public void AnAnswerProvedFromWhatThisSourceHoldsGrantsNothing()
         {
-            var server = new LicenceServer.Server(18320);
-            try
-            {
-                Ini.Sets("API_SERVER", "AUTH", "http://127.0.0.1:18320/", "", true);
-                var answer = Auth.getAuth();
-                Assert.Equal(new object[] { false, "No licence for this user." }, answer);
-                Assert.Equal(0, Auth.getAccess("", false));
-            }
-            finally
-            {
-                server.Stop();
-            }
-        }
-
-        [Fact]
-        public void AnAnswerWithoutTheRightMd5CodeGrantsNothing()
-        {
+            var address = "http://127.0.0.1:" + NetWorkTests.FreePort() + "/";
             var listener = new HttpListener();
-            listener.Prefixes.Add("http://127.0.0.1:18321/");
+            listener.Prefixes.Add(address);
             listener.Start();
             ThreadPool.QueueUserWorkItem(_ =>
             {
                 var context = listener.GetContext();
-                var body = Encoding.UTF8.GetBytes("{\"code\":0,\"md5code\":\"00\",\"mess\":\"\",\"auths\":{\"x\":1}}");
+                // The proof that a server could build without the vendor's secret: date, token and version.
+                var d = (long)(DateTime.Now.Date - new DateTime(2021, 8, 8)).TotalDays;
+                string md5;
+                using (var hash = System.Security.Cryptography.MD5.Create())
+                    md5 = BitConverter.ToString(hash.ComputeHash(Encoding.UTF8.GetBytes(d + Ini.Gets("user", "token", "", "", "") + Info.AppV + d))).Replace("-", "");
+                var body = Encoding.UTF8.GetBytes("{\"code\":0,\"md5code\":\"" + md5 + "\",\"mess\":\"\",\"auths\":{\"x\":1}}");
                 context.Response.OutputStream.Write(body, 0, body.Length);
                 context.Response.Close();
             });
             try
             {
-                Ini.Sets("API_SERVER", "AUTH", "http://127.0.0.1:18321/", "", true);
+                Ini.Sets("API_SERVER", "AUTH", address, "", true);
                 Assert.Equal(false, Auth.getAuth()[0]);
                 Assert.Equal(0, Auth.getAccess("x", false));
             }

@@ -34,7 +34,7 @@ Public Class ScriptObjectPPT
     ''' <summary>
     '''  粘贴
     ''' </summary>
-    Public Sub Paste()
+    Public Sub Pasate()
         CObj(PowerPointApp).CommandBars.ExecuteMso()
     End Sub
 

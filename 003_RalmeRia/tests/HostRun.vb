@@ -10,6 +10,19 @@ Public NotInheritable Class HostRun
     Public Host As HostWindow
     ' As Office's own window, a window, shown once and hidden, stays on that thread for the whole run.
     Private Shared ReadOnly ui As Form = StartUiThread()
+    ''' <summary>The address of the web services' stand-in, started for the whole run on a free port.</summary>
+    Public Shared ReadOnly Services As String = StartServer(Function(port) New WebServices.Server(port))
+    Private Shared ReadOnly licence As String = StartServer(Function(port) New LicenceServer.Server(port))
+
+    ''' <summary>Starts a stand-in server on a port that nothing listens on now and gives its address.</summary>
+    Private Shared Function StartServer(start As Func(Of Integer, Object)) As String
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        start(port)
+        Return $"http://127.0.0.1:{port}/"
+    End Function
 
     Private Shared Function StartUiThread() As Form
         Dim control As Form = Nothing
@@ -28,6 +41,11 @@ Public NotInheritable Class HostRun
     End Function
 
     Public Sub New()
+        ' Every server that the add-in reaches is a stand-in on this machine, whatever ran before.
+        For Each setting In New Dictionary(Of String, String) From {{"AUTH", licence}, {"DISTRICT", Services & "v3/config/district"},
+                {"FONT", Services & "api/"}, {"OCR", Services & "ocr/VatInvoice"}, {"UPLOAD", Services & "upload/thumb"}, {"HOST", Services}}
+            JalneVel.Ini.Sets("API_SERVER", setting.Key, setting.Value, "", True)
+        Next
         Dim ready As New Threading.ManualResetEvent(False)
         ui.Invoke(Sub()
                       Host = New HostWindow()

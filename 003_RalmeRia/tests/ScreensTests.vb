@@ -51,42 +51,36 @@ Public Class ScreensTests
 
     <Fact>
     Public Sub UploadSendsTheFormAndTheAttachmentToTheUploadService()
-        Dim server As New WebServices.Server(18331)
-        Ini.Sets("API_SERVER", "UPLOAD", "http://127.0.0.1:18331/upload/thumb", "", True)
         Dim folder = Path.Combine(Path.GetTempPath(), "upload-test")
         Directory.CreateDirectory(folder)
         Dim notes = Path.Combine(folder, "notes.wps")
         File.WriteAllText(notes, "notes")
         Dim uploads = Path.Combine(Path.GetTempPath(), "WebServices", "uploads")
         Dim before = If(Directory.Exists(uploads), Directory.GetDirectories(uploads).Length, 0)
-        Try
-            Using run As New HostRun()
-                run.Run(Function()
-                            run.Host.App.ActiveWorkbook.SaveAs(Path.Combine(folder, "report.xlsx"))
-                            Return True
-                        End Function)
-                Dim form = OpenUpload(run)
-                ' "Copy current file" names the upload after the workbook; the attachment is then picked.
-                run.Answering(Sub()
-                                  Press(HostRun.Find(Of AntdUI.Button)(form, "CopyButton"))
-                                  HostRun.Find(Of AntdUI.Input)(form, "PathInput").Text = "example"
-                                  Press(HostRun.Find(Of AntdUI.Input)(form, "FilePathInput"), "OnDoubleClick")
-                                  Press(HostRun.Find(Of AntdUI.Button)(form, "SubmitButton"))
-                              End Sub, notes)
-                Dim stored As String = Nothing
-                For i = 1 To 50
-                    stored = If(Directory.Exists(uploads), Directory.GetDirectories(uploads).OrderBy(Function(d) d).Skip(before).FirstOrDefault(Function(d) File.Exists(Path.Combine(d, "fields.json"))), Nothing)
-                    If stored IsNot Nothing Then Exit For
-                    Threading.Thread.Sleep(100)
-                Next
-                Assert.Equal("notes", File.ReadAllText(Path.Combine(stored, "notes.wps")))
-                Dim fields = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(Path.Combine(stored, "fields.json")))
-                Assert.Equal({"report", "example", "notes.wps", "False"}, {CStr(fields("Title")), CStr(fields("Source")), CStr(fields("AttachmentName")), CStr(fields("Ism"))})
-                Assert.True(Told("《report》已上传"))
-            End Using
-        Finally
-            server.Stop()
-        End Try
+        Using run As New HostRun()
+            run.Run(Function()
+                        run.Host.App.ActiveWorkbook.SaveAs(Path.Combine(folder, "report.xlsx"))
+                        Return True
+                    End Function)
+            Dim form = OpenUpload(run)
+            ' "Copy current file" names the upload after the workbook; the attachment is then picked.
+            run.Answering(Sub()
+                              Press(HostRun.Find(Of AntdUI.Button)(form, "CopyButton"))
+                              HostRun.Find(Of AntdUI.Input)(form, "PathInput").Text = "example"
+                              Press(HostRun.Find(Of AntdUI.Input)(form, "FilePathInput"), "OnDoubleClick")
+                              Press(HostRun.Find(Of AntdUI.Button)(form, "SubmitButton"))
+                          End Sub, notes)
+            Dim stored As String = Nothing
+            For i = 1 To 50
+                stored = If(Directory.Exists(uploads), Directory.GetDirectories(uploads).OrderBy(Function(d) d).Skip(before).FirstOrDefault(Function(d) File.Exists(Path.Combine(d, "fields.json"))), Nothing)
+                If stored IsNot Nothing Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Equal("notes", File.ReadAllText(Path.Combine(stored, "notes.wps")))
+            Dim fields = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(Path.Combine(stored, "fields.json")))
+            Assert.Equal({"report", "example", "notes.wps", "False"}, {CStr(fields("Title")), CStr(fields("Source")), CStr(fields("AttachmentName")), CStr(fields("Ism"))})
+            Assert.True(Told("《report》已上传"))
+        End Using
     End Sub
 
     <Fact>
