@@ -10,10 +10,10 @@ Friend Module FontIcon
     Private Const PlaceholderSvg As String = "<svg xmlns=""http://www.w3.org/2000/svg"" viewBox=""0 0 32 32""><rect x=""3"" y=""3"" width=""26"" height=""26"" rx=""6"" fill=""currentColor""/></svg>"
     Private icons As Dictionary(Of String, String)
 
-    ''' <summary>Button id → the SVG of its icon, for every button of the ribbon XML.</summary>
+    ''' <summary>Button id → the SVG of its icon, for every button of the ribbon XML of each host.</summary>
     Public Function FontIconsSVG() As Dictionary(Of String, String)
         If icons Is Nothing Then
-            icons = XDocument.Parse(ImageResources.get_xmlstr()).Descendants().Where(Function(e) e.Name.LocalName = "button").ToDictionary(Function(e) e.Attribute("id").Value, Function(e) PlaceholderSvg)
+            icons = {ImageResources.get_xmlstr(), ImageResources.get_xmlstrWord(), ImageResources.get_xmlstrPowerPoint()}.SelectMany(Function(xml) XDocument.Parse(xml).Descendants()).Where(Function(e) e.Name.LocalName = "button").Select(Function(e) e.Attribute("id").Value).Distinct().ToDictionary(Function(id) id, Function(id) PlaceholderSvg)
         End If
         Return icons
     End Function

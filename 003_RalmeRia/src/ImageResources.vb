@@ -1,5 +1,5 @@
 ''' <summary>
-''' The add-in's resources (ImageResources.resx): the ribbon XML, the splash font and images.
+''' The add-in's resources (ImageResources.resx): the ribbon XML of each host, the splash font and images.
 ''' </summary>
 Friend NotInheritable Class ImageResources
     Private Shared manager As Resources.ResourceManager
@@ -13,6 +13,16 @@ Friend NotInheritable Class ImageResources
 
     Friend Shared Function get_xmlstr() As String
         Return ResourceManager.GetString("xmlstr")
+    End Function
+
+    ''' <summary>The ribbon XML of the add-in in Word.</summary>
+    Friend Shared Function get_xmlstrWord() As String
+        Return ResourceManager.GetString("xmlstrWord")
+    End Function
+
+    ''' <summary>The ribbon XML of the add-in in PowerPoint.</summary>
+    Friend Shared Function get_xmlstrPowerPoint() As String
+        Return ResourceManager.GetString("xmlstrPowerPoint")
     End Function
 
     Friend Shared Function Automation() As Bitmap

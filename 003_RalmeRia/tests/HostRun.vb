@@ -40,7 +40,8 @@ Public NotInheritable Class HostRun
         Return control
     End Function
 
-    Public Sub New()
+    ''' <summary>Starts the example host of host (Excel, Word or PowerPoint) and waits until it is shown.</summary>
+    Public Sub New(Optional host As String = "Excel")
         ' Every server that the add-in reaches is a stand-in on this machine, whatever ran before.
         For Each setting In New Dictionary(Of String, String) From {{"AUTH", licence}, {"DISTRICT", Services & "v3/config/district"},
                 {"FONT", Services & "api/"}, {"OCR", Services & "ocr/VatInvoice"}, {"UPLOAD", Services & "upload/thumb"}, {"HOST", Services}}
@@ -48,9 +49,9 @@ Public NotInheritable Class HostRun
         Next
         Dim ready As New Threading.ManualResetEvent(False)
         ui.Invoke(Sub()
-                      Host = New HostWindow()
-                      AddHandler Host.Shown, Sub() ready.Set()
-                      Host.Show()
+                      Me.Host = New HostWindow(host)
+                      AddHandler Me.Host.Shown, Sub() ready.Set()
+                      Me.Host.Show()
                   End Sub)
         Assert.True(ready.WaitOne(60000), "the host did not start")
     End Sub
@@ -67,11 +68,22 @@ Public NotInheritable Class HostRun
 
     ''' <summary>Selects address on the active sheet and clicks the ribbon button id, answering its dialogs.</summary>
     Public Sub Click(id As String, address As String, ParamArray answers As Object())
-        Answering(Sub()
-                      Host.App.ActiveSheet.Range(address).Select()
-                      Host.ButtonClicked(Host.Controls.OfType(Of FlowLayoutPanel)().SelectMany(Function(p) p.Controls.OfType(Of Button)()).First(Function(b) CStr(b.Tag) = id), EventArgs.Empty)
-                  End Sub, answers)
+        Run(Function()
+                Host.App.ActiveSheet.Range(address).Select()
+                Return True
+            End Function)
+        Press(id, answers)
     End Sub
+
+    ''' <summary>Clicks the ribbon button id, answering its dialogs.</summary>
+    Public Sub Press(id As String, ParamArray answers As Object())
+        Answering(Sub() Host.ButtonClicked(RibbonButton(id), EventArgs.Empty), answers)
+    End Sub
+
+    ''' <summary>The ribbon's button id.</summary>
+    Public Function RibbonButton(id As String) As Button
+        Return Host.Controls.OfType(Of FlowLayoutPanel)().First().Controls.OfType(Of Button)().First(Function(b) CStr(b.Tag) = id)
+    End Function
 
     ''' <summary>
     ''' Runs action on the window's thread. The modal dialogs it opens get the answers in order: a text is
