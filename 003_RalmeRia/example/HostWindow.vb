@@ -22,12 +22,10 @@ Public Class HostWindow
     End Sub
 
     Public Sub New(Optional host As String = "Excel")
-        Select Case host
-            Case "Excel"
-                View = New ExcelView()
-            Case Else
-                Throw New ArgumentException($"No host {host}: Excel, Word or PowerPoint.")
-        End Select
+        ' Each host's view is the class named after it: ExcelView, WordView, PowerPointView.
+        Dim viewType = Type.GetType(host & "View")
+        If viewType Is Nothing OrElse Not GetType(DocumentView).IsAssignableFrom(viewType) Then Throw New ArgumentException($"No host {host}: Excel, Word or PowerPoint.")
+        View = CType(Activator.CreateInstance(viewType), DocumentView)
         Text = $"{View.Text} - example host"
         Size = New Size(1280, 760)
         View.Dock = DockStyle.Fill

@@ -140,4 +140,11 @@ Public MustInherit Class OfficeAddIn
             RibbonUi.Invalidate()
         End If
     End Sub
+
+    Sub Button_Activation(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then
+            Dim frm As New ActivationForm
+            frm.Show()
+        End If
+    End Sub
 End Class
