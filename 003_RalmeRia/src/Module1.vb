@@ -47,7 +47,8 @@ Module Module1
                         Dim w = DirectCast(form, gw)
                         w.bwc()
                         w.BringToFront()
-                        w.__n50cf278c456243fb4bc5a13a.Source = New Uri(url)
+                        SourceUrl = url
+                        LoadSource()
                         Exit Sub
                     End If
                 Next
@@ -165,6 +166,8 @@ Module Module1
                 lang = WebView2Helper.host + lang
             End If
         End If
+        ' Without the browser runtime no page can show: the check asks the user and nothing opens.
+        If Not EnsureWebView2Runtime() Then Return
         Dim t2 As New gw(lang)
         ' webUrl goes to the target parameter, and the page address lang goes to url.
         If webUrl.Length > 0 Then

@@ -347,7 +347,7 @@ Public Class ScriptObject
     ''' <returns></returns>
     Public Function SaveBase64Image(base64Image As String) As String
         Dim rad As Integer = New Random().Next(10000, 999999)
-        Dim fileName As Object = BKFile.CreateTempDir() & "\" & rad & ".jpg"
+        Dim fileName As Object = BKFile.CreateTempDir() & rad & ".jpg"
         Dim bytes As Byte() = Convert.FromBase64String(base64Image)
         Dim img As Image = Image.FromStream(New MemoryStream(bytes))
         img.Save(fileName, ImageFormat.Jpeg)

@@ -67,18 +67,26 @@ Module WebViewBootstrap
     Private Sub OnWebViewInitialized(sender As Object, e As CoreWebView2InitializationCompletedEventArgs)
         CoreWebView = WebView.CoreWebView2
         CoreWebView.Settings.UserAgent = If(WebView.CoreWebView2.Settings.UserAgent & StringTable.Lookup(401749761) & Info.AppV, String.Empty)
-        If WordApp IsNot Nothing Then '启用word宏
-            CoreWebView.AddHostObjectToScript(StringTable.Lookup(401749808), New ScriptObjectWord)
+        Dim host = HostObject()
+        If host IsNot Nothing Then
+            CoreWebView.AddHostObjectToScript(StringTable.Lookup(401749808), host)
             CoreWebView.AddScriptToExecuteOnDocumentCreatedAsync(StringTable.Lookup(401749796)) '使用HostObject提供的自动化接口
-        ElseIf ExcelApp IsNot Nothing Then '启用excel宏
-            CoreWebView.AddHostObjectToScript(StringTable.Lookup(401749808), New ScriptObjectExcel)
-            CoreWebView.AddScriptToExecuteOnDocumentCreatedAsync(StringTable.Lookup(401749796))
-        ElseIf PowerPointApp IsNot Nothing Then '启用PPT宏
-            CoreWebView.AddHostObjectToScript(StringTable.Lookup(401749808), New ScriptObjectPPT)
-            CoreWebView.AddScriptToExecuteOnDocumentCreatedAsync(StringTable.Lookup(401749796))
         End If
         CoreWebView.AddScriptToExecuteOnDocumentCreatedAsync(StringTable.Lookup(401748222)) '增加一个备用的修复
+        ' The address is loaded once the WebView is ready: set before, it would start the WebView a second way.
+        LoadSource()
     End Sub
+    ''' <summary>What the page's scripts reach the host through: the object of the host that is set, Nothing without one.</summary>
+    Public Function HostObject() As ScriptObject
+        If WordApp IsNot Nothing Then '启用word宏
+            Return New ScriptObjectWord
+        ElseIf ExcelApp IsNot Nothing Then '启用excel宏
+            Return New ScriptObjectExcel
+        ElseIf PowerPointApp IsNot Nothing Then '启用PPT宏
+            Return New ScriptObjectPPT
+        End If
+        Return Nothing
+    End Function
     Public Async Function ReadCookiesAsync(webViewObject As Object, url As String) As Task
         Dim ocookies = Await webViewObject.Core.CookieManager.GetCookiesAsync(url)
         Dim cookie As String = String.Empty

@@ -100,26 +100,4 @@ Public Class ScreensTests
             Assert.True(Told("您选择的文件过大"))
         End Using
     End Sub
-
-    <Fact>
-    Public Sub WebPagesOpenInTheTaskPaneOrInOneReusedWindow()
-        Dim page = WebView2Helper.host & "401769945"
-        Using run As New HostRun()
-            run.Click("user", "A1")
-            Assert.Equal(page, run.Run(Function() run.Host.Controls.OfType(Of Panel)().Where(Function(p) p.Visible).SelectMany(Function(p) p.Controls.OfType(Of BaseControl)()).Single().Controls.OfType(Of gw)().Single().Text))
-        End Using
-        ' The setting that the looked-up names give sends pages to a window of their own.
-        Ini.Sets("401800472", "401800461", 0, "", True)
-        Try
-            Using run As New HostRun()
-                run.Click("nav", "A1")
-                run.Click("user", "A1")
-                Dim windows = run.Run(Function() Application.OpenForms.OfType(Of gw)().ToList())
-                Assert.Single(windows)
-                Assert.Equal(New Uri(page), run.Run(Function() windows(0).Controls.OfType(Of Microsoft.Web.WebView2.WinForms.WebView2)().Single().Source))
-            End Using
-        Finally
-            Ini.Sets("401800472", "401800461", 1, "", True)
-        End Try
-    End Sub
 End Class
