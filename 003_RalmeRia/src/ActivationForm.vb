@@ -3,7 +3,7 @@ Imports JalneVel
 Partial Class ActivationForm
 
     Private Sub ConfirmButton_Click(sender As Object, e As EventArgs) Handles ConfirmButton.Click
-        Ini.Gets(StringTable.Lookup(401782563), StringTable.Lookup(401786088), InputBox.Text, String.Empty, String.Empty)
+        Ini.Sets(StringTable.Lookup(401782563), StringTable.Lookup(401786088), InputBox.Text, String.Empty, True)
         Dim result As Object = RibbonVisible.CheckForUpdate()
         ' Element 0 False means failure; the toast then shows a default message unless element 1
         ' supplies one.

@@ -313,4 +313,24 @@ Partial Public Class Excel
         End If
     End Sub
 
+    Sub Button_SpotLight(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then
+            ' The button toggles one band: laid over the sheet, or taken away when there is one.
+            If CurrentSpotLight Is Nothing Then
+                CurrentSpotLight = New SpotLight
+                CurrentSpotLight.StartSpotLight(False)
+            Else
+                CurrentSpotLight.StartSpotLight(True)
+                CurrentSpotLight = Nothing
+            End If
+        End If
+    End Sub
+
+    Sub Button_GridForm(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then
+            Dim frm As New GridForm
+            frm.Show()
+        End If
+    End Sub
+
 End Class

@@ -41,24 +41,25 @@ Friend NotInheritable Class GridForm
         If types.Length > 0 Then
             For index As Object = 0 To types.Length - 2
                 Me.DataGrid.Rows.Add()
-                Me.DataGrid.Rows(index).Cells(0).Value = types(index).Content
-                Me.DataGrid.Rows(index).Cells(1).Value = types(index).Replace
-                Me.DataGrid.Rows(index).Cells(2).Value = types(index).EnQuantity
-                Me.DataGrid.Rows(index).Cells(3).Value = types(index).EnColor
-                Me.DataGrid.Rows(index).Cells(4).Value = types(index).Japanese
-                Me.DataGrid.Rows(index).Cells(5).Value = types(index).JpQuantity
-                Me.DataGrid.Rows(index).Cells(6).Value = types(index).Enter
-                Me.DataGrid.Rows(index).Cells(7).Value = types(index).Comma
-                ' Any Colour other than 0 or 1 shows as 全颜色, and the text must match a NinthColumn
+                ' Each column shows the TypeSet field at its own position.
+                Me.DataGrid.Rows(index).Cells(0).Value = types(index).Name
+                Me.DataGrid.Rows(index).Cells(1).Value = types(index).Reg
+                Me.DataGrid.Rows(index).Cells(2).Value = types(index).NameEast
+                Me.DataGrid.Rows(index).Cells(3).Value = types(index).NameOther
+                Me.DataGrid.Rows(index).Cells(4).Value = types(index).Size
+                Me.DataGrid.Rows(index).Cells(5).Value = types(index).LineHeight
+                Me.DataGrid.Rows(index).Cells(6).Value = types(index).Bold
+                Me.DataGrid.Rows(index).Cells(7).Value = types(index).Italic
+                ' Any Align other than 0 or 1 shows as 全颜色, and the text must match a NinthColumn
                 ' item.
-                If types(index).Colour = 0 Then
+                If types(index).Align = 0 Then
                     Me.DataGrid.Rows(index).Cells(8).Value = "原色"
-                ElseIf types(index).Colour = 1 Then
+                ElseIf types(index).Align = 1 Then
                     Me.DataGrid.Rows(index).Cells(8).Value = "填充"
                 Else
                     Me.DataGrid.Rows(index).Cells(8).Value = "全颜色"
                 End If
-                Me.DataGrid.Rows(index).Cells(9).Value = types(index).JpColor
+                Me.DataGrid.Rows(index).Cells(9).Value = types(index).Indent
             Next
             ' Locked cells reach row 5, so at least six rows must exist here or Rows() throws.
             For i As Integer = 0 To 8

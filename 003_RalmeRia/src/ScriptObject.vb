@@ -27,7 +27,7 @@ Friend NotInheritable Class RibbonVisible
         System.Net.ServicePointManager.Expect100Continue = True
         System.Net.ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
         Dim d As Long = DateDiff("d", "2021-8-8", Now)
-        request = WebRequest.Create(New Uri("https://search.318." + Info.AppV + ".com/usercenter/v2/Auth.aspx?v=" + CStr(d) + "&u=" + Ini.Gets("user", "token", String.Empty, String.Empty, String.Empty)))
+        request = WebRequest.Create(New Uri(Ini.Gets("API_SERVER", "AUTH", "https://search.318." + Info.AppV + ".com/usercenter/v2/Auth.aspx", String.Empty, String.Empty) + "?v=" + CStr(d) + "&u=" + Ini.Gets("user", "token", String.Empty, String.Empty, String.Empty)))
         request.Credentials = CredentialCache.DefaultCredentials
 
         Try

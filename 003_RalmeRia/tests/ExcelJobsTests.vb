@@ -101,6 +101,44 @@ Public Class ExcelJobsTests
     End Sub
 
     <Fact>
+    Public Sub SpotLightTogglesTheBandOverTheSheet()
+        Dim current = GetType(RalmeRia.Excel).GetField("CurrentSpotLight", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Using run As New HostRun()
+            ' The band's window is made; laying it over the sheet needs user32's calls, which Mono lacks: the start stops there.
+            run.Click("SpotLight", "C5")
+            Dim band = current.GetValue(Nothing)
+            Assert.NotNull(band.MaskForm)
+            run.Click("SpotLight", "C5")
+            Assert.Null(current.GetValue(Nothing))
+            Assert.Null(band.MaskForm)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GridFormShowsTheSpecificationsAndSavesTheTable()
+        ' The specifications as TypeSet reads them; its separators are hidden texts, given back as their numbers here.
+        Dim records = Enumerable.Range(0, 6).Select(Function(i) String.Join("401791605", {$"n{i}", $"r{i}", "e", "o", CStr(10 + i), "1.5", "True", "False", "401791154", CStr(i)}) & ";")
+        Ini.Sets("401799897", "401792880", String.Join("401791612", records) & ";", "", True)
+        RalmeRia.TypeSet.Types = Nothing
+        Using run As New HostRun()
+            run.Click("GridForm", "A1")
+            Dim form = run.Run(Function() Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "GridForm"))
+            Dim grid = HostRun.Find(Of DataGridView)(form, "DataGrid")
+            Dim row = Function(r As Integer) run.Run(Function() String.Join("|", grid.Rows(r).Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.Value)))
+            Assert.Equal("n0|r0|e|o|10|1.5|True|False|填充|0", row(0))
+            Assert.True(run.Run(Function() grid.Rows(5).Cells(0).ReadOnly))
+            run.Run(Function()
+                        grid.Rows(3).Cells(1).Value = "r3b"
+                        HostRun.Find(Of Button)(form, "SaveButton").PerformClick()
+                        Return True
+                    End Function)
+            Dim saved = Ini.Gets("ActivitySet.ini", "规格", "", "", "").Split({vbCrLf}, StringSplitOptions.None)
+            Assert.Equal("n0" & vbTab & "r0" & vbTab & "e" & vbTab & "o" & vbTab & "10" & vbTab & "1.5" & vbTab & "True" & vbTab & "False" & vbTab & "填充" & vbTab & "0" & vbTab, saved(0))
+            Assert.StartsWith("n3" & vbTab & "r3b" & vbTab, saved(3))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AGatedButtonWithoutALicenceOnlyTellsTheUser()
         Using run = Fill(New HostRun(), {"设计", #1/1/2026#, #1/11/2026#})
             run.Click("gantetu", "A1:C1")

@@ -100,4 +100,23 @@ Public Class ScreensTests
             Assert.True(Told("您选择的文件过大"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ActivationStoresTheCodeAndTheLicenceServerRefusesIt()
+        Using run As New HostRun()
+            run.Press("Activation")
+            Dim form = run.Run(Function() Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "ActivationForm"))
+            ' Refused, the window asks a hidden member of the server's answer which notice to give: the job stops there.
+            Dim stopped = Assert.ThrowsAny(Of Exception)(Sub() run.Run(Function()
+                                                                             HostRun.Find(Of TextBox)(form, "InputBox").Text = "CODE-1"
+                                                                             HostRun.Find(Of Button)(form, "ConfirmButton").PerformClick()
+                                                                             Return True
+                                                                         End Function))
+            Assert.IsType(Of MissingMemberException)(stopped.GetBaseException())
+            Assert.Equal("CODE-1", Ini.Gets("401782563", "401786088", "", "", ""))
+            ' The licence server of the settings answered, and refused.
+            Dim check = GetType(ScriptObject).Assembly.GetType("RalmeRia.RibbonVisible").GetMethod("CheckForUpdate")
+            Assert.Equal(New Object() {False, "No licence for this user."}, CType(check.Invoke(Nothing, Nothing), Object()))
+        End Using
+    End Sub
 End Class
