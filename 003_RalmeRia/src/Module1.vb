@@ -13,7 +13,9 @@ Module Module1
 
     Private Declare Function GetActiveWindow Lib "user32.dll" () As IntPtr
     Public ComAddIn As Microsoft.Office.Core.COMAddIn
-    Public LookupText As String = StringTable.Lookup(401800575)
+    ' The vendor's secret in the licence proof (RibbonVisible.CheckForUpdate) is a hidden text that this source
+    ' lacks, and the stand-in's text is known: a random part, new at each start, keeps any server from proving it.
+    Public LookupText As String = StringTable.Lookup(401800575) & Guid.NewGuid().ToString("N")
     Public RibbonData
     Public RibbonUi As IRibbonUI
     Public DisabledFlag = False
