@@ -98,8 +98,6 @@ Public Class PPTImageClip
                                            End Sub)
                         Next
                     Next
-                    ' 收回独占锁
-                    LockFlag = NewFormFunctions.SetButtonState(Button1, NewFormFunctions.ButtonStaute.EndWork, "开始执行")
                 Else
                     ShowToast("两个步骤：1.点选要等分拆分的图片。2.让PowerPoint窗口获得焦点。", "提示")
                 End If
@@ -108,6 +106,9 @@ Public Class PPTImageClip
             End If
         Catch ex As Exception
             Log.Err(ex, True)
+        Finally
+            ' 收回独占锁
+            LockFlag = NewFormFunctions.SetButtonState(Button1, NewFormFunctions.ButtonStaute.EndWork, "开始执行")
         End Try
     End Sub
 

@@ -44,4 +44,20 @@ Partial Public Class PowerPointAddIn
 
     Public Sub OnBeginShutdown(ByRef custom As Array) Implements IDTExtensibility2.OnBeginShutdown
     End Sub
+
+    Sub Button_PPTImageClip(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then
+            Dim frm As New PPTImageClip
+            frm.Show()
+        End If
+    End Sub
+
+    Sub Button_Prototype(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then
+            ' One window: a second click brings the open one forward.
+            If Prototype.PrototypeWindow Is Nothing Then Prototype.PrototypeWindow = New Prototype
+            Prototype.PrototypeWindow.Show()
+            Prototype.PrototypeWindow.Activate()
+        End If
+    End Sub
 End Class

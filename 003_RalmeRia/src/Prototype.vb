@@ -32,7 +32,7 @@ Public Class Prototype
         Finally
             ' Released in Finally so the selection's COM reference is freed even if reading the
             ' slide range throws.
-            Marshal.ReleaseComObject(sel)
+            If Marshal.IsComObject(sel) Then Marshal.ReleaseComObject(sel)
         End Try
         PPTPath = Ini.Gets("PowerPoint", "PPTPath", Info.AppPath & "\Prototype.ini", "", "")
         Input2.Text = PPTPath
@@ -229,7 +229,7 @@ Public Class Prototype
         Dim index As Integer = 0
         For Each item As String In empty
             Dim t = index
-            If Strings.Left(item, 6) = "Picture" Then
+            If Strings.Left(item, 7) = "Picture" Then
                 t = BKMath.Str2Int(item.Replace("Picture ", String.Empty)) - 1
                 If t < 0 Then
                     Continue For

@@ -35,7 +35,7 @@ Public Class ScriptObjectPPT
     '''  粘贴
     ''' </summary>
     Public Sub Pasate()
-        CObj(PowerPointApp).CommandBars.ExecuteMso()
+        CObj(PowerPointApp).CommandBars.ExecuteMso("Paste")
     End Sub
 
     ''' <summary>

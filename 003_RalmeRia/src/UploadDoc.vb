@@ -241,7 +241,7 @@ Public Class UploadDoc
         Dim randomNum As Integer = (New Random()).[Next](10000, 999999)
         Dim eduPath As String = JalneVel.BKFile.CreateTempDir() & randomNum & ".png"
         ' Slides is indexed from 1, so page 1 is the first slide.
-        PowerPointApp.ActivePresentation.Slides(page).Export(eduPath, "pot", 0, 0)
+        PowerPointApp.ActivePresentation.Slides(page).Export(eduPath, "png", 0, 0)
 
         '更新素材路径
         fsiFile = eduPath
