@@ -90,7 +90,8 @@ Public Class PowerPointJobsTests
             Assert.True(Until(run, Function() HostRun.Find(Of AntdUI.Progress)(form, "Progress1").Value = 1))
             Dim slide = run.Run(Function() Deck(run).Slides(3))
             Assert.Equal({"Picture 3", "Picture 1"}, run.Run(Function() slide.Shapes.Cast(Of PowerPoint.Shape)().Select(Function(s) s.Name).ToArray()))
-            Dim colours = {0.1, 0.5}.Select(Function(x) ColourAt(Sub(file) slide.Export(file, "png"), x, 0.2)).ToList()
+            ' The same place in each shape: 30% across and down.
+            Dim colours = {90, 490}.Select(Function(x) ColourAt(Sub(file) slide.Export(file, "png"), x / 960, 60 / 540)).ToList()
             Assert.NotEqual(Color.White.ToArgb(), colours(0))
             Assert.Equal(colours(0), colours(1))
         End Using

@@ -39,7 +39,7 @@ namespace Microsoft.Office.Interop.PowerPoint
         public string Name { get; private set; }
 
         /// <summary>The folder of the presentation's file; empty before it is saved.</summary>
-        public string Path { get; private set; }
+        internal string Path { get; private set; }
 
         /// <summary>The file's full path, or just the name before the presentation is saved.</summary>
         public string FullName

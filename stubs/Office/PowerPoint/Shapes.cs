@@ -133,11 +133,6 @@ namespace Microsoft.Office.Interop.PowerPoint
             this.items = items;
         }
 
-        public int Count
-        {
-            get { return items.Count; }
-        }
-
         public IEnumerator GetEnumerator()
         {
             return items.ToArray().GetEnumerator();
