@@ -11,10 +11,10 @@ Friend NotInheritable Class Auto2Real
     Friend Shared Sub ApplyPageMargins(e As Object)
         ' A failure is logged, not raised; margins set before it stay applied.
         Try
-            Module1.WordApp.ActiveDocument.PageSetup.TopMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(e(StringTable.Lookup(401782974))(StringTable.Lookup(401782956)) / 10))
-            Module1.WordApp.ActiveDocument.PageSetup.BottomMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(e(StringTable.Lookup(401782974))(StringTable.Lookup(401782870)) / 10))
-            Module1.WordApp.ActiveDocument.PageSetup.LeftMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(e(StringTable.Lookup(401782974))(StringTable.Lookup(401782853)) / 10))
-            Module1.WordApp.ActiveDocument.PageSetup.RightMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(e(StringTable.Lookup(401782974))(StringTable.Lookup(401782862)) / 10))
+            Module1.WordApp.ActiveDocument.PageSetup.TopMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(e(StringTable.Lookup(401782974))(StringTable.Lookup(401782956))) / 10)
+            Module1.WordApp.ActiveDocument.PageSetup.BottomMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(e(StringTable.Lookup(401782974))(StringTable.Lookup(401782870))) / 10)
+            Module1.WordApp.ActiveDocument.PageSetup.LeftMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(e(StringTable.Lookup(401782974))(StringTable.Lookup(401782853))) / 10)
+            Module1.WordApp.ActiveDocument.PageSetup.RightMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(e(StringTable.Lookup(401782974))(StringTable.Lookup(401782862))) / 10)
         Catch ex As Exception
             Log.Err(ex, True)
         End Try

@@ -22,7 +22,7 @@ Friend Class PageExportForm
 
     Private Sub btnOfd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
         FolderDialog.Description = StringTable.Lookup(401744773)
-        If savePath.Path > 1 Then FolderDialog.SelectedPath = WordApp.ActiveDocument.Path
+        If savePath.Length > 1 Then FolderDialog.SelectedPath = WordApp.ActiveDocument.Path
         FolderDialog.RootFolder = Environment.SpecialFolder.Desktop
         FolderDialog.ShowNewFolderButton = True
         'set..save path

@@ -263,15 +263,15 @@ Public Class ScriptObjectWord
                 Item.Old = Item.Old.Replace(vbCrLf, vbLf)
                 Item.NewText = Item.NewText.Replace(vbCrLf, vbLf)
                 If Item.IsRegex = False Then
-                    GetActiveWordTarget().Content.Find.Execute(FindText:=Item.Old,
+                    GetActiveWordTarget().Range.Find.Execute(FindText:=Item.Old,
                         ReplaceWith:=Item.NewText, MatchCase:=False, MatchWildcards:=False, Replace:=WdReplace.wdReplaceAll)
                 Else
-                    Dim itemMatch = CType(GetActiveWordTarget().Content, Range).Text
+                    Dim itemMatch = CType(GetActiveWordTarget().Range, Range).Text
                     Dim mc = Regex.Matches(itemMatch, Item.Old)
                     For Each m As Match In mc
                         If m.Value <> String.Empty Then
                             Trace.WriteLine(m.Value)
-                            GetActiveWordTarget().Content.Find.Execute(FindText:=m.Value,
+                            GetActiveWordTarget().Range.Find.Execute(FindText:=m.Value,
                                  ReplaceWith:=Item.NewText, MatchCase:=False, MatchWildcards:=False, Replace:=WdReplace.wdReplaceAll)
 
                         End If

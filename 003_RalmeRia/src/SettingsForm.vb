@@ -61,17 +61,17 @@ Friend NotInheritable Class SettingsForm
             For a = 0 To workArr.length - 2
                 With GridView
                     .Rows.Add()
-                    .Rows(a).Cells(0).Value = workArr(a).sName
-                    .Rows(a).Cells(1).Value = workArr(a).sDisplayName
-                    .Rows(a).Cells(2).Value = workArr(a).sContentName
-                    .Rows(a).Cells(3).Value = workArr(a).sXWFont
-                    .Rows(a).Cells(4).Value = workArr(a).sBGFont
-                    .Rows(a).Cells(5).Value = workArr(a).iSize
-                    .Rows(a).Cells(6).Value = workArr(a).iMargin
-                    .Rows(a).Cells(7).Value = workArr(a).iRh
+                    .Rows(a).Cells(0).Value = workArr(a).Name
+                    .Rows(a).Cells(1).Value = workArr(a).Reg
+                    .Rows(a).Cells(2).Value = workArr(a).NameEast
+                    .Rows(a).Cells(3).Value = workArr(a).NameOther
+                    .Rows(a).Cells(4).Value = workArr(a).Size
+                    .Rows(a).Cells(5).Value = workArr(a).LineHeight
+                    .Rows(a).Cells(6).Value = workArr(a).Bold
+                    .Rows(a).Cells(7).Value = workArr(a).Italic
                     ' These texts must match the FontColumn items exactly. Any value other than 0,
                     ' 1 or 2 shows as the fourth item.
-                    Select Case workArr(a).bStartup
+                    Select Case workArr(a).Align
                         Case 0
                             .Rows(a).Cells(8).Value = "是"
                         Case 1
@@ -81,7 +81,7 @@ Friend NotInheritable Class SettingsForm
                         Case Else
                             .Rows(a).Cells(8).Value = "在其他路径但兼容计算机"
                     End Select
-                    .Rows(a).Cells(9).Value = workArr(a).sPath
+                    .Rows(a).Cells(9).Value = workArr(a).Indent
                 End With
             Next
             ' The upper bound 8 matches the 9 pairs in myrowArr.

@@ -10,9 +10,10 @@ Public Class Speech
     ''' <summary>
     ''' Loads the native speech libraries from the folder matching the process bitness before any
     ''' synthesizer is created, so the SDK finds them already in the process. Return values are
-    ''' ignored, so a missing file is not reported here.
+    ''' ignored, so a missing file is not reported here. kernel32 is Windows' own: elsewhere nothing is preloaded.
     ''' </summary>
     Shared Sub New()
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return
         If Environment.Is64BitProcess Then
             LoadLibrary(JalneVel.Info.AppPath & "x64\Microsoft.CognitiveServices.Speech.core.dll")
             LoadLibrary(JalneVel.Info.AppPath & "x64\SpeechSDK-Windows.dll")
@@ -615,7 +616,7 @@ Public Class Speech
         ' A separate synthesizer writes to the file, so the shared one used for playback is not
         ' touched.
         Dim Synthesizer = New SpeechSynthesizer(config, OutputConfig)
-        Await Synthesizer.SpeakSsmlAsync(GetssmlString(SelectText))
+        ShowSynthesisResult(Await Synthesizer.SpeakSsmlAsync(GetssmlString(SelectText)))
         If FilePath Is Nothing Then
             Process.Start(StringTable.Lookup(401771247), StringTable.Lookup(401797956) & OutputPath)
         End If

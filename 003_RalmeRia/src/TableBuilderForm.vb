@@ -85,7 +85,7 @@ Friend NotInheritable Class TableBuilderForm
     '求模运算
     Private Function S5(ByVal fooA, fooB)
         If fooA Mod fooB = 0 Then
-            Return {fooA()}
+            Return {fooA, fooB}
         ElseIf S6(fooA) Then
             ShowToast(S6(fooA), StringTable.Lookup(401783296))
             Return {fooA, fooB}

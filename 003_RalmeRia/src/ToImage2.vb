@@ -88,7 +88,10 @@ Friend NotInheritable Class ToImage2
                 Case ".bmp"
                     iFormat = Imaging.ImageFormat.Bmp
             End Select
-            aaa.Save(String.Format(vPath & "\{0}" & v格式, e), iFormat)
+            ' Written through a file stream, which finds the folder by the same path as MkDir did.
+            Using target = IO.File.Create(String.Format(vPath & "\{0}" & v格式, e))
+                aaa.Save(target, iFormat)
+            End Using
         Catch ex As Exception
             ' A failing page is logged and skipped while the other pages go on.
             JalneVel.Log.Err(ex, True)

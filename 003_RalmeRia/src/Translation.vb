@@ -205,8 +205,9 @@ Public Class Translation
             End If
             Dim currentP_Text = data.Translate(wd.Paragraphs(Current_index).Range.Text, 目标, 原语言A)
             If BeginType = 0 Then
-                wd.Paragraphs(Current_index).Range.Collapse(Microsoft.Office.Interop.Word.WdCollapseDirection.wdCollapseEnd)
-                wd.Paragraphs(Current_index).Range.InsertBefore(currentP_Text)
+                Dim paragraphEnd = wd.Paragraphs(Current_index).Range
+                paragraphEnd.Collapse(Microsoft.Office.Interop.Word.WdCollapseDirection.wdCollapseEnd)
+                paragraphEnd.InsertBefore(currentP_Text)
             Else
                 translatedParts.Add(currentP_Text)
             End If
@@ -223,8 +224,9 @@ Public Class Translation
             For i As Integer = translatedParts.Count - 1 To 0 Step -1
                 builder &= translatedParts(i)
             Next
-            wd.Range.Collapse(Microsoft.Office.Interop.Word.WdCollapseDirection.wdCollapseEnd)
-            wd.Range.InsertBefore(builder)
+            Dim targetEnd = wd.Range
+            targetEnd.Collapse(Microsoft.Office.Interop.Word.WdCollapseDirection.wdCollapseEnd)
+            targetEnd.InsertBefore(builder)
         End If
         CurrentUndoRecord.EndCustomRecord()
         _button1_is_run = SetButtonState(Button1, ButtonStaute.EndWork, "UpDate")

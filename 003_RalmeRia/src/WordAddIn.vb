@@ -46,4 +46,69 @@ Partial Public Class WordAddIn
 
     Public Sub OnBeginShutdown(ByRef custom As Array) Implements IDTExtensibility2.OnBeginShutdown
     End Sub
+
+    Sub Button_Word2ImagePdf(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then WordFrunctions.Word2ImagePdf()
+    End Sub
+
+    Sub Button_StartWriting(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then ZhiNengXieZuo.StartWriting()
+    End Sub
+
+    Sub Button_Translation(Control As IRibbonControl)
+        ' The window's own load checks the same licence id.
+        If ShuoMingShu.OpenHelpForTag(Control) = False AndAlso InvokeHostWithFlag("翻译", False) = True Then
+            Dim frm As New Translation
+            frm.Show()
+        End If
+    End Sub
+
+    Sub Button_Speech(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then
+            Dim frm As New Speech
+            frm.Show()
+        End If
+    End Sub
+
+    Sub Button_TableBuilderForm(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then
+            Dim frm As New TableBuilderForm
+            frm.Show()
+        End If
+    End Sub
+
+    Sub Button_PageExportForm(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then
+            Dim frm As New PageExportForm
+            frm.Show()
+        End If
+    End Sub
+
+    Sub Button_SuperReplace(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then
+            Dim frm As New SuperReplace
+            frm.Show()
+        End If
+    End Sub
+
+    Sub Button_SlidePanelForm(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then
+            Dim frm As New SlidePanelForm
+            frm.Show()
+        End If
+    End Sub
+
+    Sub Button_SettingsForm(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then
+            Dim frm As New SettingsForm
+            frm.Show()
+        End If
+    End Sub
+
+    Sub Button_frmSportSet(Control As IRibbonControl)
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then
+            Dim frm As New frmSportSet
+            frm.Show()
+        End If
+    End Sub
 End Class

@@ -67,10 +67,10 @@ Public Class WordFrunctions
                         Dim pdfImage = PdfSharp.Drawing.XImage.FromFile(tempFile)
 
                         page = pdfDoc.AddPage()
-                        ' Points = pixels × 72 / resolution of the source page image; for example,
-                        ' 3000 px at 96 dpi gives 2250 pt.
-                        page.Width = pdfImage.PixelWidth * 72 / pageImage.HorizontalResolution
-                        page.Height = pdfImage.PixelHeight * 72 / pageImage.VerticalResolution
+                        ' Points = pixels × 72 / resolution the page was drawn at; for example,
+                        ' 3000 px at 300 dpi gives 720 pt.
+                        page.Width = pdfImage.PixelWidth * 72 / pageBitmap.HorizontalResolution
+                        page.Height = pdfImage.PixelHeight * 72 / pageBitmap.VerticalResolution
 
                         Dim gfx As PdfSharp.Drawing.XGraphics = PdfSharp.Drawing.XGraphics.FromPdfPage(page)
                         gfx.DrawImage(pdfImage, 0, 0, page.Width, page.Height)

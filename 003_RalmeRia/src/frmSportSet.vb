@@ -9,8 +9,8 @@ Public Class frmSportSet
     Sub LoadRegistrySettings()
         ' Keys are opened writable because the defaults and the Apply button write into them.
         StudentTimer = Registry.CurrentUser.OpenSubKey("Software\SportTimer", True) '存放设置的键
-        StudentSetting = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows", True)
-        StudentRegistry = Registry.CurrentUser.OpenSubKey("Software\SportTimer\StartSetting", True)
+        StudentSetting = Registry.CurrentUser.OpenSubKey("Software\SportTimer\Settings", True)
+        StudentRegistry = Registry.CurrentUser.OpenSubKey("Software\SportTimer\Settings\StartSetting", True)
 
         ' TypeName returns "Nothing" when OpenSubKey found no key, so this branch builds the whole
         ' key tree and writes the defaults.
@@ -20,28 +20,28 @@ Public Class frmSportSet
             StudentRegistry = StudentSetting.CreateSubKey("StartSetting")
                 ' Defaults are mode 3 (picture and text), background colour 255, 230, 153 and a
                 ' limit of 30, all stored as strings.
-                StudentRegistry.SetValue("NumberMode", 3, RegistryValueKind.String)
-                StudentRegistry.SetValue("BackColorR", 255, RegistryValueKind.String) '默认背景色红255
-                StudentRegistry.SetValue("BackColorG", 230, RegistryValueKind.String) '默认背景色绿230
-                StudentRegistry.SetValue("BackColorB", 153, RegistryValueKind.String) '默认背景色蓝153
-                StudentRegistry.SetValue("Max_nJG_MaxLimit", 30, RegistryValueKind.String) '  默认30秒
+                StudentRegistry.SetValue("NumberMode", "3", RegistryValueKind.String)
+                StudentRegistry.SetValue("BackColorR", "255", RegistryValueKind.String) '默认背景色红255
+                StudentRegistry.SetValue("BackColorG", "230", RegistryValueKind.String) '默认背景色绿230
+                StudentRegistry.SetValue("BackColorB", "153", RegistryValueKind.String) '默认背景色蓝153
+                StudentRegistry.SetValue("Max_nJG_MaxLimit", "30", RegistryValueKind.String) '  默认30秒
                 Exit Sub
             ElseIf TypeName(StudentSetting) = "Nothing" Then '如果不存在这个值
             StudentTimer = Registry.CurrentUser.OpenSubKey("Software\SportTimer", True)
             StudentSetting = StudentTimer.CreateSubKey("Settings")
             StudentRegistry = StudentSetting.CreateSubKey("StartSetting")
-                StudentRegistry.SetValue("NumberMode", 3, RegistryValueKind.String)
-                StudentRegistry.SetValue("BackColorR", 255, RegistryValueKind.String) '默认背景色红255
-                StudentRegistry.SetValue("BackColorG", 230, RegistryValueKind.String) '默认背景色绿230
-                StudentRegistry.SetValue("BackColorB", 153, RegistryValueKind.String) '默认背景色蓝153
-                StudentRegistry.SetValue("Max_nJG_MaxLimit", 30, RegistryValueKind.String) '默认30秒
+                StudentRegistry.SetValue("NumberMode", "3", RegistryValueKind.String)
+                StudentRegistry.SetValue("BackColorR", "255", RegistryValueKind.String) '默认背景色红255
+                StudentRegistry.SetValue("BackColorG", "230", RegistryValueKind.String) '默认背景色绿230
+                StudentRegistry.SetValue("BackColorB", "153", RegistryValueKind.String) '默认背景色蓝153
+                StudentRegistry.SetValue("Max_nJG_MaxLimit", "30", RegistryValueKind.String) '默认30秒
             ElseIf TypeName(StudentRegistry) = "Nothing" Then '如果只是本身不存在
             StudentRegistry = StudentSetting.CreateSubKey("StartSetting")
-                StudentRegistry.SetValue("NumberMode", 3, RegistryValueKind.String)
-                StudentRegistry.SetValue("BackColorR", 255, RegistryValueKind.String)
-                StudentRegistry.SetValue("BackColorG", 230, RegistryValueKind.String)
-                StudentRegistry.SetValue("BackColorB", 153, RegistryValueKind.String)
-                StudentRegistry.SetValue("Max_nJG_MaxLimit", 30, RegistryValueKind.String)
+                StudentRegistry.SetValue("NumberMode", "3", RegistryValueKind.String)
+                StudentRegistry.SetValue("BackColorR", "255", RegistryValueKind.String)
+                StudentRegistry.SetValue("BackColorG", "230", RegistryValueKind.String)
+                StudentRegistry.SetValue("BackColorB", "153", RegistryValueKind.String)
+                StudentRegistry.SetValue("Max_nJG_MaxLimit", "30", RegistryValueKind.String)
 
             End If
     End Sub
@@ -54,17 +54,17 @@ Public Class frmSportSet
 
         ' Mode 1 is text only, 2 picture only and 3 both, matching what the load step reads back.
         If SecondaryOnlyRadio.Checked Then
-            StudentRegistry.SetValue("NumberMode", 1, RegistryValueKind.String)
+            StudentRegistry.SetValue("NumberMode", "1", RegistryValueKind.String)
         ElseIf PrimaryOnlyRadio.Checked Then
-            StudentRegistry.SetValue("NumberMode", 2, RegistryValueKind.String)
+            StudentRegistry.SetValue("NumberMode", "2", RegistryValueKind.String)
         ElseIf ShowBothRadio.Checked Then
-            StudentRegistry.SetValue("NumberMode", 3, RegistryValueKind.String)
+            StudentRegistry.SetValue("NumberMode", "3", RegistryValueKind.String)
         End If
-        StudentRegistry.SetValue("Max_nJG_MaxLimit", LevelTrackBar.Value * 1 * 1, RegistryValueKind.String)
+        StudentRegistry.SetValue("Max_nJG_MaxLimit", CStr(LevelTrackBar.Value * 1 * 1), RegistryValueKind.String)
         ' Both colour boxes always hold the same colour, so reading it from one box is enough.
-        StudentRegistry.SetValue("BackColorR", SecondaryBox.BackColor.R, RegistryValueKind.String)
-        StudentRegistry.SetValue("BackColorG", SecondaryBox.BackColor.G, RegistryValueKind.String)
-        StudentRegistry.SetValue("BackColorB", SecondaryBox.BackColor.B, RegistryValueKind.String)
+        StudentRegistry.SetValue("BackColorR", CStr(SecondaryBox.BackColor.R), RegistryValueKind.String)
+        StudentRegistry.SetValue("BackColorG", CStr(SecondaryBox.BackColor.G), RegistryValueKind.String)
+        StudentRegistry.SetValue("BackColorB", CStr(SecondaryBox.BackColor.B), RegistryValueKind.String)
     End Sub
 
 

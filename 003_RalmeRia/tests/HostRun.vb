@@ -44,7 +44,7 @@ Public NotInheritable Class HostRun
     Public Sub New(Optional host As String = "Excel")
         ' Every server that the add-in reaches is a stand-in on this machine, whatever ran before.
         For Each setting In New Dictionary(Of String, String) From {{"AUTH", licence}, {"DISTRICT", Services & "v3/config/district"},
-                {"FONT", Services & "api/"}, {"OCR", Services & "ocr/VatInvoice"}, {"UPLOAD", Services & "upload/thumb"}, {"HOST", Services}}
+                {"FONT", Services & "api/"}, {"OCR", Services & "ocr/VatInvoice"}, {"UPLOAD", Services & "upload/thumb"}, {"HOST", Services}, {"TRANSLATE", Services & "translate"}}
             JalneVel.Ini.Sets("API_SERVER", setting.Key, setting.Value, "", True)
         Next
         Dim ready As New Threading.ManualResetEvent(False)

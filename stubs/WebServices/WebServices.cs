@@ -3,10 +3,12 @@
 //   /api/WebApiFontListMgr.ashx  the vendor's font notes of NetWork.GetFontCopyRight (setting API_SERVER/FONT),
 //   /api/WebApiWordSvg.ashx      the vendor's word SVG of NetWork.GetWordSvg (setting API_SERVER/FONT),
 //   /ocr/VatInvoice              the invoice-recognition service of OCR.VatInvoice (setting API_SERVER/OCR),
-//   /upload/thumb                the vendor's document upload of the add-in's UploadDoc (setting API_SERVER/UPLOAD).
+//   /upload/thumb                the vendor's document upload of the add-in's UploadDoc (setting API_SERVER/UPLOAD),
+//   /translate                   the translation service of the add-in's BKTranslate (setting API_SERVER/TRANSLATE).
 // It looks up the small tables below. Having no recognition, the invoice service reads only what the file
 // name says: an amount written as 金额(98765.00). An upload is stored in a folder of its own under
-// <temp>/WebServices/uploads: its files as sent and its other fields in fields.json.
+// <temp>/WebServices/uploads: its files as sent and its other fields in fields.json. The translation service
+// translates word by word from a small table and leaves every other character as it is.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -44,6 +46,14 @@ namespace WebServices
             { "二", "<svg xmlns=\"http://www.w3.org/2000/svg\" viewBox=\"0 0 100 100\"><path d=\"M20 35H80M10 70H90\" stroke=\"#000\" stroke-width=\"8\"/></svg>" },
             { "十", "<svg xmlns=\"http://www.w3.org/2000/svg\" viewBox=\"0 0 100 100\"><path d=\"M10 45H90M50 10V95\" stroke=\"#000\" stroke-width=\"8\"/></svg>" },
         };
+
+        // The languages as the add-in's translation window names them, and the words the service knows in each.
+        private static readonly string[] languages = { "中文", "英文", "日语" };
+        private static readonly string[][] words = new[]
+        {
+            "你好,hello,こんにちは", "世界,world,世界", "今天,today,今日", "天气,weather,天気", "很,very,とても", "好,good,良い",
+            "这,this,これ", "是,is,です", "一个,a,一つの", "测试,test,テスト", "文档,document,文書", "翻译,translation,翻訳",
+        }.Select(line => line.Split(',')).ToArray();
 
         private readonly HttpListener listener = new HttpListener();
 
@@ -94,6 +104,9 @@ namespace WebServices
                     break;
                 case "/upload/thumb":
                     body = Upload(context.Request).ToString();
+                    break;
+                case "/translate":
+                    body = Translate(query["q"] ?? string.Empty, query["from"], query["to"]).ToString();
                     break;
                 default:
                     context.Response.StatusCode = 404;
@@ -146,6 +159,33 @@ namespace WebServices
             return string.IsNullOrEmpty(title)
                 ? new JObject(new JProperty("code", 0), new JProperty("msg", "缺少标题"))
                 : new JObject(new JProperty("code", 1), new JProperty("msg", "《" + title + "》已上传"));
+        }
+
+        /// <summary>text in language to, each word of the table in language from replaced; an error for a language the table lacks.</summary>
+        private static JObject Translate(string text, string from, string to)
+        {
+            int source = Array.IndexOf(languages, from), target = Array.IndexOf(languages, to);
+            if (source < 0 || target < 0)
+                return new JObject(new JProperty("error_code", "58001"), new JProperty("error_msg", "UNSUPPORTED_LANGUAGE"));
+            Func<int, bool> latinAt = i => i >= 0 && i < text.Length && text[i] < 128 && char.IsLetter(text[i]);
+            var result = new StringBuilder();
+            for (var i = 0; i < text.Length;)
+            {
+                // The longest word found here; a Latin word only as a whole word.
+                var word = words.Where(w => string.Compare(text, i, w[source], 0, w[source].Length, StringComparison.OrdinalIgnoreCase) == 0
+                    && (w[source][0] >= 128 || !latinAt(i - 1) && !latinAt(i + w[source].Length))).OrderByDescending(w => w[source].Length).FirstOrDefault();
+                if (word == null)
+                {
+                    result.Append(text[i++]);
+                    continue;
+                }
+                if (word[target][0] < 128 && result.Length > 0 && char.IsLetterOrDigit(result[result.Length - 1]))
+                    result.Append(' ');
+                result.Append(word[target]);
+                i += word[source].Length;
+            }
+            return new JObject(new JProperty("from", from), new JProperty("to", to),
+                new JProperty("trans_result", new JArray(new JObject(new JProperty("src", text), new JProperty("dst", result.ToString())))));
         }
 
         private static int IndexOf(byte[] data, byte[] part, int from)

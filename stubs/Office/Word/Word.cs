@@ -1,9 +1,12 @@
 // Part of a stand-in for the Office interop assemblies, written from this project's callers.
-// The word processor's object model as contracts only: the add-in's Word part has no host yet,
-// so nothing here is implemented. Only the members the add-in uses are declared.
+// The word processor held in memory: an application with one document of characters (Document.cs),
+// ranges, the selection and find (Range.cs), and tables (Tables.cs). Only the members the add-in and
+// the example host call are declared.
 
-using System.Collections;
-using System.Runtime.InteropServices;
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Reflection;
 using Microsoft.Office.Core;
 using Microsoft.Vbe.Interop;
 
@@ -83,289 +86,119 @@ namespace Microsoft.Office.Interop.Word
         wdAlignRowCenter = 1
     }
 
-    /// <summary>The word processor.</summary>
-    public interface Application
+    /// <summary>
+    /// The word processor. It starts with one new document; the host opens another with
+    /// <c>Documents.Open</c>. It raises no events and runs no macros.
+    /// </summary>
+    public class Application
     {
-        Document ActiveDocument { get; }
+        private readonly VBE vbe = new VBE();
 
-        Selection Selection { get; }
+        public Application()
+        {
+            Documents = new Documents(this);
+            UndoRecord = new UndoRecord();
+            Documents.Add();
+        }
+
+        public Documents Documents { get; private set; }
+
+        /// <summary>The document being worked on.</summary>
+        public Document ActiveDocument { get; internal set; }
+
+        /// <summary>The active document's selection or insertion point.</summary>
+        public Selection Selection
+        {
+            get { return new Selection(ActiveDocument); }
+        }
 
         /// <summary>The undo stack, where several edits can be grouped into one step.</summary>
-        UndoRecord UndoRecord { get; }
+        public UndoRecord UndoRecord { get; private set; }
 
-        string StatusBar { get; set; }
+        /// <summary>The text the host shows in its status line.</summary>
+        public string StatusBar { get; set; }
 
-        VBE VBE { get; }
+        /// <summary>The macro editor and its project of code modules.</summary>
+        public VBE VBE
+        {
+            get { return vbe; }
+        }
 
-        float CentimetersToPoints(float Centimeters);
+        /// <summary>The characters last copied, waiting to be pasted.</summary>
+        internal List<Letter> Copied { get; set; }
 
-        /// <summary>Runs a macro by name.</summary>
-        object Run(string MacroName);
+        public float CentimetersToPoints(float Centimeters)
+        {
+            return Centimeters * 72 / 2.54f;
+        }
+
+        /// <summary>Runs a macro by name: the stand-in has no macro language, so it refuses.</summary>
+        public object Run(string MacroName)
+        {
+            throw new NotSupportedException("The word processor stand-in runs no macros: " + MacroName);
+        }
+
+        /// <summary>True for the values callers pass to mean "no argument".</summary>
+        internal static bool IsMissing(object value)
+        {
+            return value == null || value is Missing;
+        }
     }
 
-    /// <summary>Groups edits into one undo step.</summary>
-    public interface UndoRecord
+    /// <summary>The documents of the application; the last one made or opened is the active one.</summary>
+    public class Documents
     {
-        void StartCustomRecord([Optional] object Name);
+        private readonly Application application;
+        private int made;
 
-        void EndCustomRecord();
+        internal Documents(Application application)
+        {
+            this.application = application;
+        }
+
+        /// <summary>Makes a new, empty document named "Document" and a number.</summary>
+        public Document Add()
+        {
+            return application.ActiveDocument = new Document(application, "Document" + ++made);
+        }
+
+        /// <summary>Opens a document that <see cref="Document.SaveAs"/> wrote.</summary>
+        public Document Open(object FileName)
+        {
+            var document = new Document(application, string.Empty);
+            document.Read(Path.GetFullPath(Convert.ToString(FileName)));
+            return application.ActiveDocument = document;
+        }
     }
 
-    /// <summary>A background task of the word processor.</summary>
+    /// <summary>
+    /// Groups edits into one undo step. The stand-in keeps no undo history, so a record only marks
+    /// where its edits begin and end.
+    /// </summary>
+    public class UndoRecord
+    {
+        public void StartCustomRecord([System.Runtime.InteropServices.Optional] object Name)
+        {
+        }
+
+        public void EndCustomRecord()
+        {
+        }
+    }
+
+    /// <summary>A background task of the word processor; none is ever made.</summary>
     public interface Task
     {
     }
 
-    public interface Document
-    {
-        string Name { get; }
-
-        string Path { get; }
-
-        string FullName { get; }
-
-        PageSetup PageSetup { get; }
-
-        Window ActiveWindow { get; }
-
-        Tables Tables { get; }
-
-        Paragraphs Paragraphs { get; }
-
-        /// <summary>The whole text of the document.</summary>
-        Range Content { get; }
-
-        bool EmbedTrueTypeFonts { get; set; }
-
-        bool SaveSubsetFonts { get; set; }
-
-        bool DoNotEmbedSystemFonts { get; set; }
-
-        /// <summary>The text between two character positions; the whole document when both are missing.</summary>
-        Range Range([Optional] object Start, [Optional] object End);
-    }
-
-    public interface PageSetup
-    {
-        float TopMargin { get; set; }
-
-        float BottomMargin { get; set; }
-
-        float LeftMargin { get; set; }
-
-        float RightMargin { get; set; }
-
-        WdOrientation Orientation { get; set; }
-    }
-
-    public interface Window
-    {
-        Pane ActivePane { get; }
-    }
-
-    public interface Pane
-    {
-        Pages Pages { get; }
-    }
-
-    /// <summary>The laid-out pages, counted from 1.</summary>
-    public interface Pages : IEnumerable
-    {
-        int Count { get; }
-
-        Page this[int Index] { get; }
-    }
-
-    public interface Page
-    {
-        /// <summary>The page drawn as an enhanced metafile, as bytes.</summary>
-        object EnhMetaFileBits { get; }
-    }
-
-    /// <summary>The current selection or insertion point.</summary>
-    public interface Selection
-    {
-        WdSelectionType Type { get; }
-
-        Range Range { get; }
-
-        string Text { get; }
-
-        Paragraphs Paragraphs { get; }
-
-        Cells Cells { get; }
-
-        Font Font { get; }
-
-        ParagraphFormat ParagraphFormat { get; }
-
-        Find Find { get; }
-
-        /// <summary>A fact about the selection, such as whether it lies in a table.</summary>
-        object Information(WdInformation Type);
-
-        void TypeText(string Text);
-
-        void TypeParagraph();
-
-        int MoveRight([Optional] object Unit, [Optional] object Count, [Optional] object Extend);
-
-        int MoveLeft([Optional] object Unit, [Optional] object Count, [Optional] object Extend);
-
-        void Copy();
-
-        void Paste();
-    }
-
-    /// <summary>A stretch of text between two character positions.</summary>
-    public interface Range
-    {
-        int Start { get; }
-
-        int End { get; }
-
-        string Text { get; set; }
-
-        Find Find { get; }
-
-        Font Font { get; }
-
-        ParagraphFormat ParagraphFormat { get; }
-
-        WdTextOrientation Orientation { get; set; }
-
-        void SetRange(int Start, int End);
-
-        int MoveEnd([Optional] object Unit, [Optional] object Count);
-
-        void Collapse([Optional] object Direction);
-
-        void InsertBefore(string Text);
-
-        void Select();
-    }
-
-    /// <summary>Paragraphs, counted from 1.</summary>
-    public interface Paragraphs : IEnumerable
-    {
-        int Count { get; }
-
-        Paragraph this[int Index] { get; }
-    }
-
-    public interface Paragraph
-    {
-        Range Range { get; }
-    }
-
-    public interface Font
-    {
-        float Size { get; set; }
-
-        string Name { get; set; }
-
-        /// <summary>Raise (positive) or lowering (negative) of the text, in points.</summary>
-        float Position { get; set; }
-
-        /// <summary>Extra space between characters, in points.</summary>
-        float Spacing { get; set; }
-    }
-
-    public interface ParagraphFormat
-    {
-        WdParagraphAlignment Alignment { get; set; }
-
-        WdLineSpacing LineSpacingRule { get; set; }
-    }
-
-    /// <summary>A search, and optionally a replacement, in a range or the selection.</summary>
-    public interface Find
-    {
-        string Text { get; set; }
-
-        Replacement Replacement { get; }
-
-        bool Forward { get; set; }
-
-        WdFindWrap Wrap { get; set; }
-
-        bool Format { get; set; }
-
-        bool MatchCase { get; set; }
-
-        bool MatchWholeWord { get; set; }
-
-        bool MatchByte { get; set; }
-
-        bool MatchWildcards { get; set; }
-
-        bool MatchSoundsLike { get; set; }
-
-        bool MatchAllWordForms { get; set; }
-
-        void ClearFormatting();
-
-        /// <summary>Runs the search; true when the text was found.</summary>
-        bool Execute([Optional] object FindText, [Optional] object MatchCase, [Optional] object MatchWildcards,
-            [Optional] object ReplaceWith, [Optional] object Replace);
-    }
-
-    public interface Replacement
-    {
-        string Text { get; set; }
-
-        void ClearFormatting();
-    }
-
-    public interface Tables
-    {
-        Table Add(Range Range, int NumRows, int NumColumns, [Optional] object DefaultTableBehavior, [Optional] object AutoFitBehavior);
-    }
-
-    public interface Table
-    {
-        Borders Borders { get; }
-
-        Rows Rows { get; }
-
-        Range Range { get; }
-    }
-
-    public interface Borders
-    {
-        int OutsideLineStyle { get; set; }
-    }
-
-    public interface Rows
-    {
-        WdRowAlignment Alignment { get; set; }
-    }
-
-    /// <summary>Table cells, counted from 1.</summary>
-    public interface Cells
-    {
-        Cell this[int Index] { get; }
-    }
-
-    public interface Cell
-    {
-        float Width { get; set; }
-
-        float Height { get; set; }
-
-        int VerticalAlignment { get; set; }
-
-        void Select();
-    }
-
-    /// <summary>A field in the text.</summary>
+    /// <summary>A field in the text; the stand-in's documents hold none.</summary>
     public interface Field
     {
         /// <summary>The field's code.</summary>
         Range Code { get; }
     }
 
-    /// <summary>A floating shape.</summary>
+    /// <summary>A floating shape; the stand-in's documents hold none.</summary>
     public interface Shape
     {
         MsoShapeType Type { get; }
