@@ -219,6 +219,7 @@ Public Class WordJobsTests
             Assert.True(run.Run(Function() HostRun.Find(Of RadioButton)(form, "SecondaryOnlyRadio").Checked))
             Assert.Equal(55, run.Run(Function() HostRun.Find(Of TrackBar)(form, "LevelTrackBar").Value))
         End Using
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\SportTimer", False)
     End Sub
 
     <Fact>

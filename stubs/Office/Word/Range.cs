@@ -64,13 +64,13 @@ namespace Microsoft.Office.Interop.Word
         }
 
         /// <summary>The paragraphs the range touches; at an insertion point, the one that holds it.</summary>
-        public Paragraphs Paragraphs
+        internal Paragraphs Paragraphs
         {
             get { return new Paragraphs(this); }
         }
 
         /// <summary>Each character of the range as a range of its own.</summary>
-        public Characters Characters
+        internal Characters Characters
         {
             get { return new Characters(this); }
         }

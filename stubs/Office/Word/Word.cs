@@ -87,7 +87,7 @@ namespace Microsoft.Office.Interop.Word
     }
 
     /// <summary>
-    /// The word processor. It starts with one new document; the host opens another with
+    /// The word processor. It starts with one new document, "Document1"; the host opens another with
     /// <c>Documents.Open</c>. It raises no events and runs no macros.
     /// </summary>
     public class Application
@@ -98,7 +98,7 @@ namespace Microsoft.Office.Interop.Word
         {
             Documents = new Documents(this);
             UndoRecord = new UndoRecord();
-            Documents.Add();
+            ActiveDocument = new Document(this, "Document1");
         }
 
         public Documents Documents { get; private set; }
@@ -145,21 +145,14 @@ namespace Microsoft.Office.Interop.Word
         }
     }
 
-    /// <summary>The documents of the application; the last one made or opened is the active one.</summary>
+    /// <summary>The documents of the application; the last one opened is the active one.</summary>
     public class Documents
     {
         private readonly Application application;
-        private int made;
 
         internal Documents(Application application)
         {
             this.application = application;
-        }
-
-        /// <summary>Makes a new, empty document named "Document" and a number.</summary>
-        public Document Add()
-        {
-            return application.ActiveDocument = new Document(application, "Document" + ++made);
         }
 
         /// <summary>Opens a document that <see cref="Document.SaveAs"/> wrote.</summary>
