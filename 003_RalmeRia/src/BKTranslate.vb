@@ -16,8 +16,8 @@ Public Class BKTranslate
     End Sub
 
     ''' <summary>
-    ''' The text translated from one language code to another. The request is signed with the MD5 of
-    ''' app id, text, salt and key.
+    ''' The text translated from one language to another, each named as the translation window hands it
+    ''' (中文, 英文, …). The request is signed with the MD5 of app id, text, salt and key.
     ''' </summary>
     Public Function Translate(text As String, from As String, [to] As String) As String
         Dim salt = DateTime.Now.Ticks.ToString()
