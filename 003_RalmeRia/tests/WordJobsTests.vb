@@ -191,6 +191,7 @@ Public Class WordJobsTests
         ' The type list as TypeSet reads it: records and fields split by looked-up texts, each closed by one more character.
         Dim record = Function(name As String) String.Join("401791605", {name, "^" & name, "宋体", "Arial", "12", "1.5", "True", "False", "401791143", "2"}) & ";"
         Ini.Sets("401799897", "401792880", String.Join("401791612", Enumerable.Range(1, 6).Select(Function(i) record("T" & i))) & ";", "", True)
+        RalmeRia.TypeSet.Types = Nothing
         Using run = Open(String.Empty)
             run.Press("SettingsForm")
             Dim grid = HostRun.Find(Of DataGridView)(Window(run, "SettingsForm"), "GridView")
