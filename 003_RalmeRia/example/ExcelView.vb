@@ -1,6 +1,6 @@
 Imports Excel = Microsoft.Office.Interop.Excel
 
-''' <summary>Excel's part: a stand-in workbook whose active sheet a grid shows and edits, and its sheets as tabs.</summary>
+''' <summary>Excel's part: a stand-in workbook whose active sheet a grid shows and edits, its sheets as tabs, and Save….</summary>
 Public Class ExcelView
     Inherits DocumentView
 
@@ -8,6 +8,7 @@ Public Class ExcelView
     Private ReadOnly Grid As New DataGridView With {.Dock = DockStyle.Fill, .ColumnCount = 12, .RowCount = 40,
         .AllowUserToAddRows = False, .RowHeadersWidth = 56}
     Private ReadOnly sheetBar As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True}
+    Private ReadOnly saveButton As New Button With {.Text = "Save…", .AutoSize = True}
     Private showing As Boolean
 
     Public Sub New()
@@ -20,6 +21,11 @@ Public Class ExcelView
         Me.Controls.Add(sheetBar)
         AddHandler Grid.CellEndEdit, AddressOf StoreCell
         AddHandler Grid.SelectionChanged, AddressOf SelectCells
+        AddHandler saveButton.Click, Sub()
+                                         Using dialog As New SaveFileDialog
+                                             If dialog.ShowDialog() = DialogResult.OK Then workbookApp.ActiveWorkbook.SaveAs(dialog.FileName)
+                                         End Using
+                                     End Sub
         workbookApp.Workbooks.Add()
     End Sub
 
@@ -67,6 +73,7 @@ Public Class ExcelView
                                   End Sub
             sheetBar.Controls.Add(tab)
         Next
+        sheetBar.Controls.Add(saveButton)
         showing = False
     End Sub
 

@@ -10,7 +10,7 @@ Public Class TaskPaneFactory
         Me.host = host
     End Sub
 
-    Public Function CreateCTP(progId As String, title As String, Optional parentWindow As Object = Nothing) As CustomTaskPane Implements ICTPFactory.CreateCTP
+    Public Function CreateCTP(progId As String, title As String) As CustomTaskPane Implements ICTPFactory.CreateCTP
         Return New TaskPane(host, CType(CreateObject(progId), Control), title)
     End Function
 End Class

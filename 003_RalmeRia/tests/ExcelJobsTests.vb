@@ -93,7 +93,7 @@ Public Class ExcelJobsTests
         Using run = Fill(New HostRun(), {"城市", "数"}, {"北京", 1}, {"上海", 2}, {"北京", 3})
             Auth.Auths("401770501") = 1
             run.Click("SplitByCopyingSheet", "A1", "A", "1", "0")
-            Dim sheet = Function(name As String, address As String) run.Run(Function() run.Host.App.ActiveWorkbook.Sheets(name).Range(address).Value)
+            Dim sheet = Function(name As String, address As String) run.Run(Function() CType(run.Host.App.ActiveWorkbook.Sheets, IEnumerable).Cast(Of Object)().Single(Function(s) s.Name = name).Range(address).Value)
             Assert.Equal({"北京", "北京", Nothing}, {sheet("北京", "A2"), sheet("北京", "A3"), sheet("北京", "A4")})
             Assert.Equal(3.0, sheet("北京", "B3"))
             Assert.Equal({"上海", Nothing}, {sheet("上海", "A2"), sheet("上海", "A3")})

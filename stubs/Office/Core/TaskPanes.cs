@@ -33,10 +33,9 @@ namespace Microsoft.Office.Core
     {
         /// <summary>
         /// Makes a pane that shows a new instance of the control registered under
-        /// <paramref name="progId"/>, with the given title, in the given host window (or the
-        /// active one when it is null).
+        /// <paramref name="progId"/>, with the given title, in the active host window.
         /// </summary>
-        CustomTaskPane CreateCTP(string progId, string title, object parentWindow = null);
+        CustomTaskPane CreateCTP(string progId, string title);
     }
 
     /// <summary>Implemented by an add-in that wants a task pane factory from its host.</summary>

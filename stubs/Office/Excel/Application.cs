@@ -10,23 +10,18 @@ namespace Microsoft.Office.Interop.Excel
 {
     /// <summary>
     /// A spreadsheet application held in memory: workbooks of worksheets whose cells hold values
-    /// and formats. It starts with no workbook; a host makes one with <c>Workbooks.Add()</c>,
-    /// adds sheets with <c>Sheets.Add()</c> and sets the selection with <c>Range.Select()</c>.
-    /// It raises no events.
+    /// and formats. It starts with no workbook; a host makes one with <c>Workbooks.Add()</c>
+    /// and sets the selection with <c>Range.Select()</c>. It raises no events.
     /// </summary>
     public class Application
     {
         private readonly Workbooks workbooks;
-        private readonly Window window;
         private readonly VBE vbe = new VBE();
         private Workbook activeWorkbook;
 
         public Application()
         {
             workbooks = new Workbooks(this);
-            window = new Window(this);
-            StatusBar = false;
-            ScreenUpdating = true;
         }
 
         public Workbooks Workbooks
@@ -41,22 +36,22 @@ namespace Microsoft.Office.Interop.Excel
             internal set { activeWorkbook = value; }
         }
 
-        /// <summary>The active workbook's active sheet; null when no workbook is open.</summary>
+        /// <summary>The active workbook's active sheet.</summary>
         public Worksheet ActiveSheet
         {
-            get { return activeWorkbook == null ? null : activeWorkbook.ActiveSheet; }
+            get { return activeWorkbook.ActiveSheet; }
         }
 
-        /// <summary>The selected cells of the active sheet; null when no workbook is open.</summary>
+        /// <summary>The selected cells of the active sheet.</summary>
         public Range Selection
         {
-            get { return ActiveSheet == null ? null : ActiveSheet.Selection; }
+            get { return ActiveSheet.Selection; }
         }
 
-        /// <summary>The sheets of the active workbook; null when no workbook is open.</summary>
+        /// <summary>The sheets of the active workbook.</summary>
         public Sheets Sheets
         {
-            get { return activeWorkbook == null ? null : activeWorkbook.Sheets; }
+            get { return activeWorkbook.Sheets; }
         }
 
         /// <summary>The same as <see cref="Sheets"/>: every sheet is a worksheet.</summary>
@@ -65,12 +60,10 @@ namespace Microsoft.Office.Interop.Excel
             get { return Sheets; }
         }
 
-        public Window ActiveWindow
-        {
-            get { return window; }
-        }
+        /// <summary>Declared only: see <see cref="Window"/>.</summary>
+        public Window ActiveWindow { get; }
 
-        /// <summary>The status bar text, or False when the application shows its own.</summary>
+        /// <summary>The status bar text.</summary>
         public object StatusBar { get; set; }
 
         /// <summary>Stored only: nothing is drawn either way.</summary>
@@ -88,7 +81,7 @@ namespace Microsoft.Office.Interop.Excel
             get { return 0; }
         }
 
-        /// <summary>The macro editor and its project of code modules.</summary>
+        /// <summary>The macro editor, declared only.</summary>
         public VBE VBE
         {
             get { return vbe; }
@@ -110,64 +103,35 @@ namespace Microsoft.Office.Interop.Excel
         }
 
         /// <summary>
-        /// Asks the user for a value in a small modal dialog and returns it, or False when the
-        /// user cancels. With <paramref name="Type"/> 8 the user types a cell reference ("B2",
-        /// "B2:D9", "Sheet2!B2") and the Range it names is returned; the box starts with
-        /// <paramref name="Default"/> or, without one, the selection's address. With any other
-        /// type the text is returned.
+        /// Asks the user in a small modal dialog for a cell reference of the active sheet ("B2",
+        /// "B2:D9"), starting with the selection's address, and returns the Range it names, or
+        /// False when the user cancels. The add-in asks only for references (Type 8), so the
+        /// other arguments are accepted and ignored.
         /// </summary>
-        /// <param name="Left">Accepted and ignored: the dialog is centred.</param>
-        /// <param name="Top">Accepted and ignored.</param>
-        /// <param name="HelpFile">Accepted and ignored.</param>
-        /// <param name="HelpContextID">Accepted and ignored.</param>
         public object InputBox(string Prompt, [Optional] object Title, [Optional] object Default, [Optional] object Left,
             [Optional] object Top, [Optional] object HelpFile, [Optional] object HelpContextID, [Optional] object Type)
         {
-            bool wantsRange = !CellValues.IsMissing(Type) && CellValues.ToInt(Type, "Type") == 8;
-            string title = CellValues.IsMissing(Title) ? "Input" : Convert.ToString(Title);
-            string initial;
-            if (!CellValues.IsMissing(Default))
-            {
-                var range = Default as Range;
-                initial = range != null ? range.Address(false, false) : Convert.ToString(Default);
-            }
-            else
-            {
-                initial = wantsRange && Selection != null ? Selection.Address(false, false) : string.Empty;
-            }
-
             Range picked = null;
-            Func<string, bool> accepts = text => !wantsRange || TryFindRange(text, out picked);
-            using (var dialog = new InputBoxDialog(Prompt, title, initial, accepts, "The reference is not valid."))
+            Func<string, bool> accepts = text => TryFindRange(text, out picked);
+            using (var dialog = new InputBoxDialog(Prompt, Convert.ToString(Title), Selection.Area.ToAddress(), accepts, "The reference is not valid."))
             {
-                if (dialog.ShowDialog() != DialogResult.OK)
-                {
-                    return false;
-                }
-                return wantsRange ? (object)picked : dialog.Answer;
+                return dialog.ShowDialog() == DialogResult.OK ? (object)picked : false;
             }
         }
 
-        /// <summary>The cells last copied without a destination, waiting to be pasted.</summary>
+        /// <summary>The cells last copied, waiting to be pasted.</summary>
         internal CopiedCells CopiedCells { get; set; }
 
-        /// <summary>Finds the range a typed reference names, on the active sheet unless it names a sheet.</summary>
+        /// <summary>Finds the range of the active sheet that a typed reference names.</summary>
         private bool TryFindRange(string text, out Range range)
         {
             range = null;
-            if (activeWorkbook == null || string.IsNullOrWhiteSpace(text))
-            {
-                return false;
-            }
-            string sheetName, address;
-            CellArea.SplitSheetName(text.Trim().TrimStart('='), out sheetName, out address);
-            Worksheet sheet = sheetName == null ? ActiveSheet : activeWorkbook.Sheets.Find(sheetName);
             CellArea area;
-            if (sheet == null || !CellArea.TryParse(address, out area))
+            if (!CellArea.TryParse(text.Trim().TrimStart('='), out area))
             {
                 return false;
             }
-            range = new Range(sheet, area);
+            range = new Range(ActiveSheet, area);
             return true;
         }
     }

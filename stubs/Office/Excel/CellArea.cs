@@ -65,12 +65,6 @@ namespace Microsoft.Office.Interop.Excel
             get { return Left == 1 && Right == MaxColumns; }
         }
 
-        /// <summary>True when the area spans every row, as entire columns do.</summary>
-        public bool IsEntireColumns
-        {
-            get { return Top == 1 && Bottom == MaxRows; }
-        }
-
         public bool Contains(int row, int column)
         {
             return row >= Top && row <= Bottom && column >= Left && column <= Right;
@@ -83,28 +77,15 @@ namespace Microsoft.Office.Interop.Excel
                 Math.Max(Bottom, other.Bottom), Math.Max(Right, other.Right));
         }
 
-        /// <summary>
-        /// The A1-style address: "$A$1", "$A$1:$C$3", "$B:$B" for entire columns and "$1:$3" for
-        /// entire rows.
-        /// </summary>
-        public string ToAddress(bool rowAbsolute, bool columnAbsolute)
+        /// <summary>The A1-style address without "$" signs: "A1" or "A1:C3".</summary>
+        public string ToAddress()
         {
-            string r = rowAbsolute ? "$" : string.Empty;
-            string c = columnAbsolute ? "$" : string.Empty;
-            if (IsEntireRows)
-            {
-                return r + Top + ":" + r + Bottom;
-            }
-            if (IsEntireColumns)
-            {
-                return c + ColumnName(Left) + ":" + c + ColumnName(Right);
-            }
-            string first = c + ColumnName(Left) + r + Top;
+            string first = ColumnName(Left) + Top;
             if (Top == Bottom && Left == Right)
             {
                 return first;
             }
-            return first + ":" + c + ColumnName(Right) + r + Bottom;
+            return first + ":" + ColumnName(Right) + Bottom;
         }
 
         /// <summary>The letters of a column: 1 is "A", 28 is "AB".</summary>
@@ -140,11 +121,9 @@ namespace Microsoft.Office.Interop.Excel
         }
 
         private static readonly Regex CellPart = new Regex(@"^\$?([A-Za-z]{1,3})\$?([0-9]{1,7})$");
-        private static readonly Regex ColumnPart = new Regex(@"^\$?([A-Za-z]{1,3})$");
-        private static readonly Regex RowPart = new Regex(@"^\$?([0-9]{1,7})$");
 
         /// <summary>
-        /// Reads a reference without a sheet name: "A1", "$A$1", "A1:C3", "B:B" or "1:3".
+        /// Reads a reference: "A1", "$A$1" or "A1:C3".
         /// Returns false for anything else, including parts outside the worksheet.
         /// </summary>
         public static bool TryParse(string text, out CellArea area)
@@ -175,39 +154,7 @@ namespace Microsoft.Office.Interop.Excel
                 area = new CellArea(r1, c1, r2, c2);
                 return true;
             }
-            if (TryParseColumn(parts[0], out c1) && TryParseColumn(parts[1], out c2))
-            {
-                area = new CellArea(1, c1, MaxRows, c2);
-                return true;
-            }
-            if (TryParseRow(parts[0], out r1) && TryParseRow(parts[1], out r2))
-            {
-                area = new CellArea(r1, 1, r2, MaxColumns);
-                return true;
-            }
             return false;
-        }
-
-        /// <summary>
-        /// Splits "Sheet1!A1" or "'My sheet'!A1" into the sheet name and the reference. The sheet
-        /// name is null when the text has none.
-        /// </summary>
-        public static void SplitSheetName(string text, out string sheetName, out string reference)
-        {
-            sheetName = null;
-            reference = text.Trim();
-            int bang = reference.LastIndexOf('!');
-            if (bang < 0)
-            {
-                return;
-            }
-            string name = reference.Substring(0, bang).Trim();
-            reference = reference.Substring(bang + 1);
-            if (name.Length >= 2 && name[0] == '\'' && name[name.Length - 1] == '\'')
-            {
-                name = name.Substring(1, name.Length - 2).Replace("''", "'");
-            }
-            sheetName = name;
         }
 
         private static bool TryParseCell(string text, out int row, out int column)
@@ -218,20 +165,6 @@ namespace Microsoft.Office.Interop.Excel
             return match.Success
                 && TryColumn(match.Groups[1].Value, out column)
                 && TryRow(match.Groups[2].Value, out row);
-        }
-
-        private static bool TryParseColumn(string text, out int column)
-        {
-            column = 0;
-            Match match = ColumnPart.Match(text.Trim());
-            return match.Success && TryColumn(match.Groups[1].Value, out column);
-        }
-
-        private static bool TryParseRow(string text, out int row)
-        {
-            row = 0;
-            Match match = RowPart.Match(text.Trim());
-            return match.Success && TryRow(match.Groups[1].Value, out row);
         }
 
         private static bool TryColumn(string letters, out int column)

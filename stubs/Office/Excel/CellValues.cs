@@ -10,9 +10,6 @@ namespace Microsoft.Office.Interop.Excel
     /// <summary>Conversions between what callers write to cells and what cells hold.</summary>
     internal static class CellValues
     {
-        /// <summary>The number format of a cell no one has formatted.</summary>
-        public const string GeneralFormat = "General";
-
         /// <summary>The number format that keeps whatever is written as text.</summary>
         public const string TextFormat = "@";
 
@@ -29,20 +26,11 @@ namespace Microsoft.Office.Interop.Excel
         /// </summary>
         public static object ToContent(object input, string numberFormat)
         {
-            var range = input as Range;
-            if (range != null)
-            {
-                input = range.CellValue(range.Row, range.Column);
-            }
             if (IsMissing(input))
             {
                 return null;
             }
             var text = input as string;
-            if (text == null && input is char)
-            {
-                text = input.ToString();
-            }
             if (text != null)
             {
                 double number;
@@ -56,7 +44,7 @@ namespace Microsoft.Office.Interop.Excel
                 }
                 return text;
             }
-            if (input is bool || input is DateTime)
+            if (input is DateTime)
             {
                 return input;
             }
@@ -84,19 +72,12 @@ namespace Microsoft.Office.Interop.Excel
             return code >= TypeCode.SByte && code <= TypeCode.Decimal;
         }
 
-        /// <summary>
-        /// A value as a cell shows it. Number formats made only of 0 # . , and % are applied; any
-        /// other format shows the number in general form.
-        /// </summary>
-        public static string ToDisplayText(object value, string numberFormat)
+        /// <summary>A value as a cell shows it: dates as year/month/day, numbers in general form.</summary>
+        public static string ToDisplayText(object value)
         {
             if (value == null)
             {
                 return string.Empty;
-            }
-            if (value is bool)
-            {
-                return (bool)value ? "TRUE" : "FALSE";
             }
             if (value is DateTime)
             {
@@ -106,67 +87,9 @@ namespace Microsoft.Office.Interop.Excel
             }
             if (value is double)
             {
-                var number = (double)value;
-                if (numberFormat == TextFormat)
-                {
-                    return number.ToString(CultureInfo.CurrentCulture);
-                }
-                if (IsSimpleNumberFormat(numberFormat))
-                {
-                    return number.ToString(numberFormat, CultureInfo.CurrentCulture);
-                }
-                return number.ToString("G10", CultureInfo.CurrentCulture);
+                return ((double)value).ToString("G10", CultureInfo.CurrentCulture);
             }
             return value.ToString();
-        }
-
-        private static bool IsSimpleNumberFormat(string format)
-        {
-            if (string.IsNullOrEmpty(format) || format.IndexOfAny(new[] { '0', '#' }) < 0)
-            {
-                return false;
-            }
-            foreach (char ch in format)
-            {
-                if ("0#.,%".IndexOf(ch) < 0)
-                {
-                    return false;
-                }
-            }
-            return true;
-        }
-
-        /// <summary>
-        /// The width a column needs for a text, in characters: wide (East Asian) characters count
-        /// twice.
-        /// </summary>
-        public static double TextWidth(string text)
-        {
-            double width = 0;
-            foreach (char ch in text)
-            {
-                width += ch >= 0x1100 ? 2 : 1;
-            }
-            return width;
-        }
-
-        /// <summary>A whole number from a caller's argument, which may be any number or numeric text.</summary>
-        public static int ToInt(object value, string name)
-        {
-            try
-            {
-                return Convert.ToInt32(value, CultureInfo.InvariantCulture);
-            }
-            catch (Exception e) when (e is FormatException || e is InvalidCastException || e is OverflowException)
-            {
-                throw new ArgumentException(name + " must be a whole number.", name, e);
-            }
-        }
-
-        /// <summary>True or false from a caller's argument, or the fallback when it is missing.</summary>
-        public static bool ToBool(object value, bool fallback)
-        {
-            return IsMissing(value) ? fallback : Convert.ToBoolean(value, CultureInfo.InvariantCulture);
         }
     }
 }

@@ -27,9 +27,6 @@ namespace Microsoft.Office.Interop.Excel
     /// <summary>The state of a window.</summary>
     public enum XlWindowState
     {
-        /// <summary>Not minimized. The stand-in's window reports this unless told otherwise.</summary>
-        xlNormal = 1,
-
         xlMinimized = 2
     }
 }

@@ -23,12 +23,7 @@ namespace Microsoft.Office.Interop.Excel
         public object Color
         {
             get { return range.GetFormat(FormatKeys.InteriorColor, White); }
-            set { range.SetFormat(FormatKeys.InteriorColor, ToNumber(value)); }
-        }
-
-        private static object ToNumber(object value)
-        {
-            return CellValues.IsMissing(value) ? null : (object)Convert.ToDouble(value);
+            set { range.SetFormat(FormatKeys.InteriorColor, Convert.ToDouble(value)); }
         }
     }
 }

@@ -44,12 +44,6 @@ namespace Microsoft.Office.Interop.Excel
             CancelButton = cancel;
         }
 
-        /// <summary>The text in the box.</summary>
-        public string Answer
-        {
-            get { return answer.Text; }
-        }
-
         private void OnOk(object sender, EventArgs e)
         {
             if (accepts(answer.Text))

@@ -4,6 +4,7 @@
 using System;
 using System.Collections;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 
@@ -24,8 +25,7 @@ namespace Microsoft.Office.Interop.Excel
         /// <summary>
         /// The value of a single cell, or a 1-based object[rows, columns] for several cells.
         /// Empty cells read as null, numbers as Double, and dates as DateTime. Writing a value
-        /// fills every cell; writing an array fills cells by position, and a one-row or one-column
-        /// array repeats across the range.
+        /// fills every cell.
         /// </summary>
         /// <param name="RangeValueDataType">Accepted and ignored.</param>
         [IndexerName("Value")]
@@ -66,11 +66,6 @@ namespace Microsoft.Office.Interop.Excel
             this.shape = shape;
         }
 
-        internal Worksheet Sheet
-        {
-            get { return sheet; }
-        }
-
         internal CellArea Area
         {
             get { return area; }
@@ -90,23 +85,27 @@ namespace Microsoft.Office.Interop.Excel
         /// With two arguments, the cell at that row and column of the range, counted from 1 at the
         /// top-left; the column may be given by letters ("A"). With one argument, the n-th row of a
         /// Rows range, the n-th column of a Columns range, or else the n-th cell counting along
-        /// each row. Writing sets that cell's value.
+        /// each row.
         /// </summary>
         public object this[object RowIndex, [Optional] object ColumnIndex]
         {
             get { return Pick(RowIndex, ColumnIndex); }
-            set { Pick(RowIndex, ColumnIndex).SetValue(value); }
         }
 
         private Range Pick(object rowIndex, object columnIndex)
         {
             if (CellValues.IsMissing(columnIndex))
             {
-                return ItemAt(CellValues.ToInt(rowIndex, "RowIndex"));
+                return ItemAt(ToInt(rowIndex));
             }
-            int row = area.Top + CellValues.ToInt(rowIndex, "RowIndex") - 1;
+            int row = area.Top + ToInt(rowIndex) - 1;
             int column = area.Left + ColumnNumber(columnIndex) - 1;
             return new Range(sheet, CellArea.Cell(row, column));
+        }
+
+        private static int ToInt(object index)
+        {
+            return Convert.ToInt32(index, CultureInfo.InvariantCulture);
         }
 
         private static int ColumnNumber(object columnIndex)
@@ -116,15 +115,11 @@ namespace Microsoft.Office.Interop.Excel
             {
                 return CellArea.ColumnNumber(letters.Trim());
             }
-            return CellValues.ToInt(columnIndex, "ColumnIndex");
+            return ToInt(columnIndex);
         }
 
         private Range ItemAt(int index)
         {
-            if (index < 1)
-            {
-                throw new ArgumentOutOfRangeException("RowIndex", "The index counts from 1.");
-            }
             switch (shape)
             {
                 case RangeShape.Rows:
@@ -141,46 +136,22 @@ namespace Microsoft.Office.Interop.Excel
 
         // ---- Contents ----
 
-        /// <summary>
-        /// The number format: "General" unless set, "@" for text. Null when the cells differ.
-        /// </summary>
+        /// <summary>The number format: "@" keeps what is written as text.</summary>
         public object NumberFormat
         {
-            get { return GetFormat(FormatKeys.NumberFormat, CellValues.GeneralFormat); }
-            set { SetFormat(FormatKeys.NumberFormat, CellValues.IsMissing(value) ? null : Convert.ToString(value)); }
+            set { SetFormat(FormatKeys.NumberFormat, Convert.ToString(value)); }
         }
 
-        /// <summary>The horizontal alignment as it was set; null when not set or when the cells differ.</summary>
+        /// <summary>The horizontal alignment, kept as it was set.</summary>
         public object HorizontalAlignment
         {
-            get { return GetFormat(FormatKeys.HorizontalAlignment, null); }
-            set { SetFormat(FormatKeys.HorizontalAlignment, CellValues.IsMissing(value) ? null : value); }
+            set { SetFormat(FormatKeys.HorizontalAlignment, value); }
         }
 
-        /// <summary>The width of the range's columns in characters; null when they differ.</summary>
+        /// <summary>Accepted and ignored: nothing here draws columns, so no widths are kept.</summary>
         public object ColumnWidth
         {
-            get
-            {
-                double width = Store.GetColumnWidth(area.Left);
-                for (int column = area.Left + 1; column <= area.Right; column++)
-                {
-                    if (Store.GetColumnWidth(column) != width)
-                    {
-                        return null;
-                    }
-                }
-                return width;
-            }
-            set
-            {
-                double width = Convert.ToDouble(value);
-                if (width < 0 || width > 255)
-                {
-                    throw new ArgumentOutOfRangeException("value", "A column width lies between 0 and 255 characters.");
-                }
-                Store.SetColumnWidth(area, width);
-            }
+            set { }
         }
 
         /// <summary>Fill of the cells.</summary>
@@ -232,12 +203,6 @@ namespace Microsoft.Office.Interop.Excel
             get { return new Range(sheet, area, RangeShape.Columns); }
         }
 
-        /// <summary>The same cells, indexed, counted and enumerated by cell.</summary>
-        public Range Cells
-        {
-            get { return new Range(sheet, area); }
-        }
-
         /// <summary>The whole rows the range lies in.</summary>
         public Range EntireRow
         {
@@ -256,10 +221,6 @@ namespace Microsoft.Office.Interop.Excel
         /// </summary>
         public Range End(XlDirection Direction)
         {
-            if (Direction != XlDirection.xlUp)
-            {
-                throw new ArgumentOutOfRangeException("Direction");
-            }
             int row = area.Top;
             int column = area.Left;
             if (row > 1 && Store.HasContent(row, column) && Store.HasContent(row - 1, column))
@@ -279,116 +240,66 @@ namespace Microsoft.Office.Interop.Excel
         /// <summary>For xlCellTypeLastCell, the bottom-right cell of the used range.</summary>
         public Range SpecialCells(XlCellType Type)
         {
-            if (Type != XlCellType.xlCellTypeLastCell)
-            {
-                throw new ArgumentOutOfRangeException("Type");
-            }
             CellArea used = sheet.UsedArea;
             return new Range(sheet, CellArea.Cell(used.Bottom, used.Right));
         }
 
-        /// <summary>The A1-style address, such as "$A$1:$C$3"; the "$" signs are left out on request.</summary>
-        public string Address([Optional] object RowAbsolute, [Optional] object ColumnAbsolute)
-        {
-            return area.ToAddress(CellValues.ToBool(RowAbsolute, true), CellValues.ToBool(ColumnAbsolute, true));
-        }
+        /// <summary>Declared only: see <see cref="Window"/>.</summary>
+        public double Left { get; }
 
-        /// <summary>Distance in points from the sheet's left edge.</summary>
-        public double Left
-        {
-            get { return Store.ColumnLeft(area.Left); }
-        }
+        /// <summary>Declared only: see <see cref="Window"/>.</summary>
+        public double Top { get; }
 
-        /// <summary>Distance in points from the sheet's top edge.</summary>
-        public double Top
-        {
-            get { return (area.Top - 1) * CellStore.RowHeightPoints; }
-        }
+        /// <summary>Declared only: see <see cref="Window"/>.</summary>
+        public double Width { get; }
 
-        /// <summary>Width in points.</summary>
-        public double Width
-        {
-            get { return Store.ColumnLeft(area.Right + 1) - Store.ColumnLeft(area.Left); }
-        }
-
-        /// <summary>Height in points.</summary>
-        public double Height
-        {
-            get { return area.RowCount * CellStore.RowHeightPoints; }
-        }
+        /// <summary>Declared only: see <see cref="Window"/>.</summary>
+        public double Height { get; }
 
         // ---- Actions ----
 
-        /// <summary>Makes the range the selection. The sheet must be active.</summary>
+        /// <summary>Makes the range the selection of its sheet.</summary>
         public void Select()
         {
-            sheet.RequireActive("Select");
             sheet.SelectionArea = area;
         }
 
         /// <summary>
         /// Keeps the selection when the range is a single cell inside it (no active cell is
-        /// tracked); otherwise selects the range. The sheet must be active.
+        /// tracked); otherwise selects the range.
         /// </summary>
         public void Activate()
         {
-            sheet.RequireActive("Activate");
             if (!IsSingleCell || !sheet.SelectionArea.Contains(area.Top, area.Left))
             {
                 sheet.SelectionArea = area;
             }
         }
 
-        /// <summary>Copies the cells to a destination range's top-left cell, or, without one, for a later paste.</summary>
-        public void Copy([Optional] object Destination)
+        /// <summary>Copies the cells for a later paste.</summary>
+        public void Copy()
         {
-            CopiedCells copy = Store.Copy(area);
-            var target = Destination as Range;
-            if (target != null)
-            {
-                target.Store.Paste(copy, target.area.Top, target.area.Left);
-            }
-            else if (CellValues.IsMissing(Destination))
-            {
-                sheet.Application.CopiedCells = copy;
-            }
-            else
-            {
-                throw new ArgumentException("The destination must be a Range.", "Destination");
-            }
+            sheet.Application.CopiedCells = Store.Copy(area);
         }
 
         /// <summary>
         /// Pastes the cells last copied with <see cref="Copy"/> at the range's top-left cell. They
         /// stay available for more pastes.
         /// </summary>
-        /// <param name="Paste">What to paste; only everything is supported.</param>
+        /// <param name="Paste">What to paste: everything.</param>
         /// <param name="Operation">Accepted and ignored.</param>
         public void PasteSpecial(XlPasteType Paste = XlPasteType.xlPasteAll, object Operation = null)
         {
-            CopiedCells copy = sheet.Application.CopiedCells;
-            if (copy == null)
-            {
-                throw new InvalidOperationException("Nothing has been copied.");
-            }
-            if (Paste != XlPasteType.xlPasteAll)
-            {
-                throw new ArgumentOutOfRangeException("Paste");
-            }
-            Store.Paste(copy, area.Top, area.Left);
+            Store.Paste(sheet.Application.CopiedCells, area.Top, area.Left);
         }
 
         /// <summary>
-        /// Deletes the cells: whole rows move the rows below up, whole columns move the columns to
-        /// the right left, and other ranges move the cells below them up.
+        /// Deletes the cells: whole rows move the rows below up, and other ranges move the cells
+        /// below them up.
         /// </summary>
         public void Delete()
         {
-            if (area.IsEntireColumns && !area.IsEntireRows)
-            {
-                Store.RemoveColumns(1, CellArea.MaxRows, area.Left, area.ColumnCount);
-            }
-            else if (area.IsEntireRows)
+            if (area.IsEntireRows)
             {
                 Store.RemoveRows(1, CellArea.MaxColumns, area.Top, area.RowCount);
             }
@@ -398,43 +309,9 @@ namespace Microsoft.Office.Interop.Excel
             }
         }
 
-        /// <summary>
-        /// Sizes each column of a Columns range to its widest text (wide characters count twice);
-        /// an empty column gets the standard width. Rows keep their fixed height.
-        /// </summary>
+        /// <summary>Accepted and ignored, as <see cref="ColumnWidth"/> is.</summary>
         public void AutoFit()
         {
-            if (shape == RangeShape.Rows)
-            {
-                return;
-            }
-            if (shape != RangeShape.Columns)
-            {
-                throw new InvalidOperationException("AutoFit works on whole rows or columns.");
-            }
-            var widths = new Dictionary<int, double>();
-            foreach (KeyValuePair<long, Cell> pair in Store.CellsIn(area))
-            {
-                if (pair.Value.HasContent)
-                {
-                    int row = CellStore.RowOf(pair.Key), column = CellStore.ColumnOf(pair.Key);
-                    double width = CellValues.TextWidth(DisplayText(row, column));
-                    double known;
-                    widths[column] = widths.TryGetValue(column, out known) ? Math.Max(known, width) : width;
-                }
-            }
-            for (int column = area.Left; column <= area.Right; column++)
-            {
-                double width;
-                if (widths.TryGetValue(column, out width) && width > 0)
-                {
-                    Store.SetColumnWidth(CellArea.Cell(1, column), Math.Min(255, width + 1));
-                }
-                else
-                {
-                    Store.ResetColumnWidth(column);
-                }
-            }
         }
 
         /// <summary>Enumerates rows for a Rows range, columns for a Columns range, else cells row by row.</summary>
@@ -455,9 +332,12 @@ namespace Microsoft.Office.Interop.Excel
                     }
                     break;
                 default:
-                    foreach (long key in Positions())
+                    for (int row = area.Top; row <= area.Bottom; row++)
                     {
-                        yield return new Range(sheet, CellArea.Cell(CellStore.RowOf(key), CellStore.ColumnOf(key)));
+                        for (int column = area.Left; column <= area.Right; column++)
+                        {
+                            yield return new Range(sheet, CellArea.Cell(row, column));
+                        }
                     }
                     break;
             }
@@ -465,36 +345,20 @@ namespace Microsoft.Office.Interop.Excel
 
         // ---- Helpers ----
 
-        private IEnumerable<long> Positions()
-        {
-            for (int row = area.Top; row <= area.Bottom; row++)
-            {
-                for (int column = area.Left; column <= area.Right; column++)
-                {
-                    yield return CellStore.Key(row, column);
-                }
-            }
-        }
-
         private Array NewArray()
         {
             return Array.CreateInstance(typeof(object), new[] { area.RowCount, area.ColumnCount }, new[] { 1, 1 });
         }
 
-        internal object CellValue(int row, int column)
+        private object CellValue(int row, int column)
         {
             Cell cell = Store.Find(row, column);
             return cell == null ? null : cell.Value;
         }
 
-        private string DisplayText(int row, int column)
-        {
-            return CellValues.ToDisplayText(CellValue(row, column), NumberFormatAt(row, column));
-        }
-
         private string NumberFormatAt(int row, int column)
         {
-            return Store.GetFormat(row, column, FormatKeys.NumberFormat) as string ?? CellValues.GeneralFormat;
+            return Store.GetFormat(row, column, FormatKeys.NumberFormat) as string;
         }
 
         internal object GetFormat(string key, object fallback)
@@ -523,50 +387,18 @@ namespace Microsoft.Office.Interop.Excel
 
         internal override void SetValue(object value)
         {
-            var array = value as Array;
-            if (array == null)
+            if (CellValues.ToContent(value, null) == null)
             {
-                if (CellValues.ToContent(value, null) == null)
-                {
-                    Store.ClearContents(area);
-                    return;
-                }
-            }
-            else if (array.Rank > 2)
-            {
-                throw new ArgumentException("Only arrays of one or two dimensions can be written.", "value");
+                Store.ClearContents(area);
+                return;
             }
             for (int row = area.Top; row <= area.Bottom; row++)
             {
                 for (int column = area.Left; column <= area.Right; column++)
                 {
-                    object input = array == null ? value : ElementFor(array, row - area.Top, column - area.Left);
-                    Store.SetContent(row, column, CellValues.ToContent(input, NumberFormatAt(row, column)));
+                    Store.SetContent(row, column, CellValues.ToContent(value, NumberFormatAt(row, column)));
                 }
             }
-        }
-
-        /// <summary>
-        /// The element of an array written to the cell at a 0-based offset. A one-dimensional
-        /// array is one row. One row repeats down and one column repeats across; other cells
-        /// beyond the array get nothing.
-        /// </summary>
-        private static object ElementFor(Array array, int rowOffset, int columnOffset)
-        {
-            bool flat = array.Rank == 1;
-            int rows = flat ? 1 : array.GetLength(0);
-            int columns = flat ? array.GetLength(0) : array.GetLength(1);
-            int row = rows == 1 ? 0 : rowOffset;
-            int column = columns == 1 ? 0 : columnOffset;
-            if (rows == 0 || columns == 0 || row >= rows || column >= columns)
-            {
-                return null;
-            }
-            if (flat)
-            {
-                return array.GetValue(array.GetLowerBound(0) + column);
-            }
-            return array.GetValue(array.GetLowerBound(0) + row, array.GetLowerBound(1) + column);
         }
     }
 }

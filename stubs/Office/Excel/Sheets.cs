@@ -25,51 +25,20 @@ namespace Microsoft.Office.Interop.Excel
             get { return sheets.Count; }
         }
 
-        /// <summary>The sheet with a name (ignoring case) or at a position counted from 1.</summary>
+        /// <summary>The sheet at a position counted from 1.</summary>
         public Worksheet this[object Index]
         {
-            get
-            {
-                var name = Index as string;
-                if (name != null)
-                {
-                    Worksheet found = Find(name);
-                    if (found == null)
-                    {
-                        throw new ArgumentException("There is no sheet named '" + name + "'.", "Index");
-                    }
-                    return found;
-                }
-                int position = CellValues.ToInt(Index, "Index");
-                if (position < 1 || position > sheets.Count)
-                {
-                    throw new ArgumentOutOfRangeException("Index", "There is no sheet " + position + ".");
-                }
-                return sheets[position - 1];
-            }
+            get { return sheets[Convert.ToInt32(Index, CultureInfo.InvariantCulture) - 1]; }
         }
 
         /// <summary>
-        /// Adds empty worksheets named "Sheet" and a number, before or after a given sheet, or
-        /// before the active sheet when neither is given. The last one added becomes active and
-        /// is returned.
+        /// Adds an empty worksheet named "Sheet" and a number, after a given sheet, or before the
+        /// active sheet when none is given. It becomes active and is returned.
         /// </summary>
-        /// <param name="Count">How many to add; 1 when missing.</param>
-        /// <param name="Type">Accepted and ignored: every sheet is a worksheet.</param>
-        public Worksheet Add([Optional] object Before, [Optional] object After, [Optional] object Count, [Optional] object Type)
+        public Worksheet Add([Optional] object After)
         {
-            int count = CellValues.IsMissing(Count) ? 1 : CellValues.ToInt(Count, "Count");
-            if (count < 1)
-            {
-                throw new ArgumentOutOfRangeException("Count");
-            }
-            int index = InsertionIndex(Before, After);
-            Worksheet added = null;
-            for (int i = 0; i < count; i++)
-            {
-                added = new Worksheet(workbook, NewName(), new CellStore());
-                Insert(index + i, added);
-            }
+            var added = new Worksheet(workbook, NewName(), new CellStore());
+            Insert(InsertionIndex(After), added);
             added.Activate();
             return added;
         }
@@ -89,29 +58,14 @@ namespace Microsoft.Office.Interop.Excel
             sheets.Insert(index, sheet);
         }
 
-        /// <summary>The position a new sheet goes to, from 0, for the Before and After arguments.</summary>
-        internal int InsertionIndex(object before, object after)
+        /// <summary>The position a new sheet goes to, from 0, for the After argument.</summary>
+        internal int InsertionIndex(object after)
         {
-            if (!CellValues.IsMissing(before))
-            {
-                return IndexOf(before, "Before");
-            }
             if (!CellValues.IsMissing(after))
             {
-                return IndexOf(after, "After") + 1;
+                return sheets.IndexOf((Worksheet)after) + 1;
             }
-            int active = sheets.IndexOf(workbook.ActiveSheet);
-            return active < 0 ? sheets.Count : active;
-        }
-
-        private int IndexOf(object sheet, string parameter)
-        {
-            int index = sheets.IndexOf(sheet as Worksheet);
-            if (index < 0)
-            {
-                throw new ArgumentException("The sheet does not belong to this workbook.", parameter);
-            }
-            return index;
+            return sheets.IndexOf(workbook.ActiveSheet);
         }
 
         /// <summary>"Sheet" and the next number not used yet.</summary>

@@ -32,7 +32,7 @@ namespace Microsoft.Office.Interop.Excel
         public string Name { get; private set; }
 
         /// <summary>The folder the workbook was saved to; empty before it is saved.</summary>
-        public string Path { get; private set; }
+        private string Path { get; set; }
 
         /// <summary>The saved file's full path, or just the name before the workbook is saved.</summary>
         public string FullName
@@ -55,7 +55,7 @@ namespace Microsoft.Office.Interop.Excel
         public Worksheet ActiveSheet { get; internal set; }
 
         /// <summary>Makes this the application's active workbook.</summary>
-        public void Activate()
+        internal void Activate()
         {
             application.ActiveWorkbook = this;
         }
@@ -99,8 +99,7 @@ namespace Microsoft.Office.Interop.Excel
                             Cell cell = store.Find(row, column);
                             if (cell != null)
                             {
-                                string format = store.GetFormat(row, column, FormatKeys.NumberFormat) as string;
-                                text.Append(CellValues.ToDisplayText(cell.Value, format));
+                                text.Append(CellValues.ToDisplayText(cell.Value));
                             }
                         }
                         text.AppendLine();

@@ -23,11 +23,6 @@ namespace Microsoft.Office.Interop.Excel
             SelectionArea = CellArea.Cell(1, 1);
         }
 
-        internal Workbook Workbook
-        {
-            get { return workbook; }
-        }
-
         internal Application Application
         {
             get { return workbook.Application; }
@@ -66,16 +61,9 @@ namespace Microsoft.Office.Interop.Excel
             get { return new Range(this, CellArea.WholeSheet, RangeShape.Rows); }
         }
 
-        /// <summary>All columns of the sheet: Columns(n) is column n.</summary>
-        public Range Columns
-        {
-            get { return new Range(this, CellArea.WholeSheet, RangeShape.Columns); }
-        }
-
         /// <summary>
-        /// The cells named by an address ("A1", "$A$1", "A1:C3", "B:B", "1:3", optionally after
-        /// this sheet's name and "!") or by a Range of this sheet. With two arguments, the smallest
-        /// range that holds both.
+        /// The cells named by an address ("A1", "$A$1", "A1:C3") or by a Range of this sheet. With
+        /// two arguments, the smallest range that holds both.
         /// </summary>
         public Range Range(object Cell1, [Optional] object Cell2)
         {
@@ -95,24 +83,13 @@ namespace Microsoft.Office.Interop.Excel
         }
 
         /// <summary>
-        /// Copies the sheet, with its contents, before or after another sheet of the same
-        /// workbook; with neither, into a new workbook. The copy is named after this sheet with a
-        /// number, as "Sheet1 (2)", and becomes the active sheet.
+        /// Copies the sheet, with its contents, after another sheet of the same workbook. The copy
+        /// is named after this sheet with a number, as "Sheet1 (2)", and becomes the active sheet.
         /// </summary>
-        public void Copy([Optional] object Before, [Optional] object After)
+        public void Copy([Optional] object After)
         {
-            CellStore contents = store.Duplicate();
-            if (CellValues.IsMissing(Before) && CellValues.IsMissing(After))
-            {
-                Workbook book = Application.Workbooks.AddEmpty();
-                var lone = new Worksheet(book, name, contents);
-                book.Sheets.Insert(0, lone);
-                lone.Activate();
-                return;
-            }
-            int index = workbook.Sheets.InsertionIndex(Before, After);
-            var copy = new Worksheet(workbook, workbook.Sheets.CopyName(name), contents);
-            workbook.Sheets.Insert(index, copy);
+            var copy = new Worksheet(workbook, workbook.Sheets.CopyName(name), store.Duplicate());
+            workbook.Sheets.Insert(workbook.Sheets.InsertionIndex(After), copy);
             copy.Activate();
         }
 
@@ -120,19 +97,6 @@ namespace Microsoft.Office.Interop.Excel
         internal CellArea UsedArea
         {
             get { return store.UsedArea() ?? CellArea.Cell(1, 1); }
-        }
-
-        internal bool IsActive
-        {
-            get { return Application.ActiveWorkbook == workbook && workbook.ActiveSheet == this; }
-        }
-
-        internal void RequireActive(string action)
-        {
-            if (!IsActive)
-            {
-                throw new InvalidOperationException(action + " only works on cells of the active sheet.");
-            }
         }
 
         internal Range Selection
@@ -145,23 +109,12 @@ namespace Microsoft.Office.Interop.Excel
             var range = reference as Range;
             if (range != null)
             {
-                if (range.Sheet != this)
-                {
-                    throw new ArgumentException("The range lies on another sheet.", parameter);
-                }
                 return range.Area;
             }
-            var text = reference as string;
-            if (text != null)
+            CellArea area;
+            if (CellArea.TryParse(reference as string, out area))
             {
-                string sheetName, address;
-                CellArea.SplitSheetName(text, out sheetName, out address);
-                CellArea area;
-                if ((sheetName == null || string.Equals(sheetName, name, StringComparison.OrdinalIgnoreCase))
-                    && CellArea.TryParse(address, out area))
-                {
-                    return area;
-                }
+                return area;
             }
             throw new ArgumentException("'" + reference + "' is not a cell reference on sheet " + name + ".", parameter);
         }
