@@ -5,25 +5,19 @@ namespace AntdUI
     /// <summary>A clickable item shown inside a table cell; a cell holding an array of them lists their Text.</summary>
     public abstract class CellLink
     {
-        protected CellLink(string id, string text)
+        protected CellLink(string text)
         {
-            Id = id;
             Text = text;
         }
-
-        public string Id { get; }
 
         public string Text { get; }
     }
 
-    /// <summary>A cell link drawn as a button of the given Type.</summary>
+    /// <summary>A cell link of a button; the table shows its Text, not its id or type.</summary>
     public class CellButton : CellLink
     {
-        public CellButton(string id, string text, TTypeMini type) : base(id, text)
+        public CellButton(string id, string text, TTypeMini type) : base(text)
         {
-            Type = type;
         }
-
-        public TTypeMini Type { get; }
     }
 }

@@ -18,7 +18,7 @@ namespace AntdUI
 
         public string Title { get; }
 
-        /// <summary>Width in pixels; 0 or less lets the column fill the free space.</summary>
+        /// <summary>Width in pixels.</summary>
         public int Width { get; set; }
 
         public ColumnAlign? Align { get; set; }

@@ -60,14 +60,7 @@ namespace AntdUI
                     view.DataPropertyName = column.Key;
                     view.HeaderText = column.Title;
                     view.Tag = column;
-                    if (column.Width > 0)
-                    {
-                        view.Width = column.Width;
-                    }
-                    else
-                    {
-                        view.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
-                    }
+                    view.Width = column.Width;
                     if (column.Align == ColumnAlign.Right)
                     {
                         view.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight;

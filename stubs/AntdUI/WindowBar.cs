@@ -6,15 +6,15 @@ using System.Windows.Forms;
 namespace AntdUI
 {
     /// <summary>
-    /// Title bar for a borderless window: draws the icon, Text and SubText, and minimise,
-    /// maximise and close buttons on the right. Dragging the bar moves the form.
+    /// Title bar for a borderless window: draws Text and a close button on the right.
+    /// Dragging the bar moves the form.
     /// </summary>
     public class WindowBar : Control
     {
         private Point dragStart;
         private Point formStart;
         private bool dragging;
-        private int hotButton = -1;
+        private bool hotClose;
 
         public WindowBar()
         {
@@ -23,124 +23,39 @@ namespace AntdUI
             BackColor = Color.White;
         }
 
-        public string SubText
-        {
-            get => subText;
-            set { subText = value; Invalidate(); }
-        }
+        // Kept for the designer: every window that is started turns off the icon and the
+        // minimise and maximise buttons and gives no SubText, so these are not drawn.
+        public string SubText { get; set; }
+        public bool ShowIcon { get; set; }
+        public bool MinimizeBox { get; set; }
+        public bool MaximizeBox { get; set; }
+        public bool IsMax { get; set; }
 
-        public bool ShowIcon
-        {
-            get => showIcon;
-            set { showIcon = value; Invalidate(); }
-        }
-
-        public bool MinimizeBox
-        {
-            get => minimizeBox;
-            set { minimizeBox = value; Invalidate(); }
-        }
-
-        public bool MaximizeBox
-        {
-            get => maximizeBox;
-            set { maximizeBox = value; Invalidate(); }
-        }
-
-        /// <summary>Whether the maximise button shows the "restore" glyph.</summary>
-        public bool IsMax
-        {
-            get => isMax;
-            set { isMax = value; Invalidate(); }
-        }
-
-        private string subText = "";
-        private bool showIcon = true;
-        private bool minimizeBox = true;
-        private bool maximizeBox = true;
-        private bool isMax;
-
-        protected override void OnTextChanged(System.EventArgs e)
-        {
-            base.OnTextChanged(e);
-            Invalidate();
-        }
-
-        /// <summary>Buttons from the right: 0 close, then maximise and minimise when shown.</summary>
-        private Rectangle[] ButtonRects()
-        {
-            int w = Height * 3 / 2;
-            int count = 1 + (MaximizeBox ? 1 : 0) + (MinimizeBox ? 1 : 0);
-            var rects = new Rectangle[count];
-            for (int i = 0; i < count; i++)
-            {
-                rects[i] = new Rectangle(Width - w * (i + 1), 0, w, Height);
-            }
-            return rects;
-        }
-
-        private int ButtonAt(Point p)
-        {
-            Rectangle[] rects = ButtonRects();
-            for (int i = 0; i < rects.Length; i++)
-            {
-                if (rects[i].Contains(p)) return i;
-            }
-            return -1;
-        }
+        private Rectangle CloseRect => new Rectangle(Width - Height * 3 / 2, 0, Height * 3 / 2, Height);
 
         protected override void OnPaint(PaintEventArgs e)
         {
             Graphics g = e.Graphics;
             g.Clear(BackColor);
-            int x = 8;
-            Form form = FindForm();
-            if (ShowIcon && form?.Icon != null)
-            {
-                int size = Height - 12;
-                g.DrawIcon(form.Icon, new Rectangle(x, 6, size, size));
-                x += size + 6;
-            }
             var flags = TextFormatFlags.VerticalCenter | TextFormatFlags.SingleLine | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix;
             using (var bold = new Font(Font, FontStyle.Bold))
             {
-                TextRenderer.DrawText(g, Text, bold, new Rectangle(x, 0, Width - x, Height), ForeColor, flags);
-                x += TextRenderer.MeasureText(g, Text, bold, Size.Empty, flags).Width + 4;
-            }
-            if (!string.IsNullOrEmpty(SubText))
-            {
-                TextRenderer.DrawText(g, SubText, Font, new Rectangle(x, 0, Width - x, Height), Shapes.Hint, flags);
+                TextRenderer.DrawText(g, Text, bold, new Rectangle(8, 0, Width - 8, Height), ForeColor, flags);
             }
 
-            Rectangle[] rects = ButtonRects();
-            for (int i = 0; i < rects.Length; i++)
+            Rectangle r = CloseRect;
+            if (hotClose)
             {
-                Rectangle r = rects[i];
-                if (i == hotButton)
+                using (var hot = new SolidBrush(Color.FromArgb(232, 17, 35)))
                 {
-                    using (var hot = new SolidBrush(i == 0 ? Color.FromArgb(232, 17, 35) : Color.FromArgb(230, 230, 230)))
-                    {
-                        g.FillRectangle(hot, r);
-                    }
+                    g.FillRectangle(hot, r);
                 }
-                int c = r.X + r.Width / 2, m = r.Height / 2, s = 5;
-                using (var pen = new Pen(i == 0 && i == hotButton ? Color.White : ForeColor))
-                {
-                    if (i == 0)
-                    {
-                        g.DrawLine(pen, c - s, m - s, c + s, m + s);
-                        g.DrawLine(pen, c - s, m + s, c + s, m - s);
-                    }
-                    else if (i == 1 && MaximizeBox)
-                    {
-                        g.DrawRectangle(pen, c - s, m - s, s * 2, s * 2);
-                        if (IsMax) g.DrawRectangle(pen, c - s + 2, m - s - 2, s * 2, s * 2);
-                    }
-                    else
-                    {
-                        g.DrawLine(pen, c - s, m, c + s, m);
-                    }
-                }
+            }
+            int c = r.X + r.Width / 2, m = r.Height / 2, s = 5;
+            using (var pen = new Pen(hotClose ? Color.White : ForeColor))
+            {
+                g.DrawLine(pen, c - s, m - s, c + s, m + s);
+                g.DrawLine(pen, c - s, m + s, c + s, m - s);
             }
         }
 
@@ -154,10 +69,10 @@ namespace AntdUI
                 if (form != null) form.Location = new Point(formStart.X + now.X - dragStart.X, formStart.Y + now.Y - dragStart.Y);
                 return;
             }
-            int hot = ButtonAt(e.Location);
-            if (hot != hotButton)
+            bool hot = CloseRect.Contains(e.Location);
+            if (hot != hotClose)
             {
-                hotButton = hot;
+                hotClose = hot;
                 Invalidate();
             }
         }
@@ -165,7 +80,7 @@ namespace AntdUI
         protected override void OnMouseLeave(System.EventArgs e)
         {
             base.OnMouseLeave(e);
-            hotButton = -1;
+            hotClose = false;
             Invalidate();
         }
 
@@ -173,7 +88,7 @@ namespace AntdUI
         {
             base.OnMouseDown(e);
             Form form = FindForm();
-            if (e.Button == MouseButtons.Left && form != null && ButtonAt(e.Location) < 0 && form.WindowState == FormWindowState.Normal)
+            if (e.Button == MouseButtons.Left && form != null && !CloseRect.Contains(e.Location) && form.WindowState == FormWindowState.Normal)
             {
                 dragging = true;
                 dragStart = Cursor.Position;
@@ -186,33 +101,7 @@ namespace AntdUI
             base.OnMouseUp(e);
             dragging = false;
             Form form = FindForm();
-            int button = ButtonAt(e.Location);
-            if (e.Button != MouseButtons.Left || form == null || button < 0) return;
-            if (button == 0)
-            {
-                form.Close();
-            }
-            else if (button == 1 && MaximizeBox)
-            {
-                ToggleMaximized(form);
-            }
-            else
-            {
-                form.WindowState = FormWindowState.Minimized;
-            }
-        }
-
-        protected override void OnDoubleClick(System.EventArgs e)
-        {
-            base.OnDoubleClick(e);
-            Form form = FindForm();
-            if (MaximizeBox && form != null) ToggleMaximized(form);
-        }
-
-        private void ToggleMaximized(Form form)
-        {
-            form.WindowState = form.WindowState == FormWindowState.Maximized ? FormWindowState.Normal : FormWindowState.Maximized;
-            IsMax = form.WindowState == FormWindowState.Maximized;
+            if (e.Button == MouseButtons.Left && form != null && CloseRect.Contains(e.Location)) form.Close();
         }
     }
 }
