@@ -171,7 +171,7 @@ Public Class WordJobsTests
             run.Press("SuperReplace")
             Dim form = Window(run, "SuperReplace")
             Click(run, HostRun.Find(Of AntdUI.Button)(form, "GetConfirmButton"))
-            Assert.Equal(2, run.Run(Function() CType(HostRun.Find(Of AntdUI.Table)(form, "GetDataTable").DataSource, IList).Count))
+            Assert.Equal(2, run.Run(Function() HostRun.Find(Of AntdUI.Table)(form, "GetDataTable").Controls.OfType(Of DataGridView)().Single().Rows.Count))
         End Using
     End Sub
 

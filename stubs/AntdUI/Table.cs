@@ -74,7 +74,6 @@ namespace AntdUI
 
         public object DataSource
         {
-            get => binding.DataSource;
             set
             {
                 binding.DataSource = value;
