@@ -20,7 +20,6 @@ Public Class GreenTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Auth.Auths.Clear()
-        server.Stop()
     End Sub
 
     ' Runs the form's message loop on an STA thread; onTick runs every 200 ms inside it.

@@ -35,7 +35,7 @@ Public Class PowerPointJobsTests
     Public Sub ImageClipPutsTilesOfThePictureInItsPlace()
         Using run As New HostRun("PowerPoint")
             Dim slide = run.Run(Function() Deck(run).Slides(1))
-            run.Answering(Sub() slide.Shapes(1).Select())
+            run.Answering(Sub() slide.Shapes("Picture 1").Select())
             run.Press("PPTImageClip")
             Dim button = run.Run(Function()
                                      Dim form = Application.OpenForms.OfType(Of PPTImageClip)().Single()
@@ -49,7 +49,7 @@ Public Class PowerPointJobsTests
             Assert.Equal({60.0F, 300.0F, 60.0F, 300.0F}, tiles.Select(Function(t) t.Left))
             Assert.Equal({60.0F, 60.0F, 240.0F, 240.0F}, tiles.Select(Function(t) t.Top))
             Assert.All(tiles, Sub(t) Assert.Equal({240.0F, 180.0F}, {t.Width, t.Height}))
-            Dim colours = tiles.Select(Function(t) ColourAt(Sub(file) t.Export(file, PowerPoint.PpShapeFormat.ppShapeFormatPNG), 0.5, 0.5))
+            Dim colours = tiles.Select(Function(t) ColourAt(Sub(file) t.Export(file, PowerPoint.PpShapeFormat.ppShapeFormatPNG, 0, 0, PowerPoint.PpExportMode.ppRelativeToSlide), 0.5, 0.5))
             Assert.Equal({Color.Crimson, Color.SeaGreen, Color.RoyalBlue, Color.Gold}.Select(Function(c) c.ToArgb()), colours)
         End Using
     End Sub
@@ -57,7 +57,7 @@ Public Class PowerPointJobsTests
     <Fact>
     Public Sub ImageClipWithoutAPictureTellsTheUserAndFreesItsButton()
         Using run As New HostRun("PowerPoint")
-            run.Answering(Sub() Deck(run).Slides(1).Shapes(2).Select())
+            run.Answering(Sub() Deck(run).Slides(1).Shapes("TextBox 2").Select())
             run.Press("PPTImageClip")
             Dim button = run.Run(Function() HostRun.Find(Of AntdUI.Button)(Application.OpenForms.OfType(Of PPTImageClip)().Single(), "Button1"))
             run.Answering(Sub() button.PerformClick())
@@ -73,12 +73,14 @@ Public Class PowerPointJobsTests
             Dim app = CType(run.Host.App, PowerPoint.Application)
             ' Pictures are numbered by their names and wrap around: Picture 3 and Picture 1 of two slides take the same one.
             run.Answering(Sub()
-                              Dim t = app.Presentations.Add(MsoTriState.msoFalse)
+                              Dim sample = Deck(run).FullName
+                              Dim t = app.Presentations.Add()
                               Dim s = t.Slides.Add(1, PowerPoint.PpSlideLayout.ppLayoutBlank)
                               s.Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, 0, 0, 300, 200).Name = "Picture 3"
                               s.Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, 400, 0, 300, 200).Name = "Picture 1"
                               t.SaveAs(template)
                               t.Close()
+                              app.Presentations.Open(sample, MsoTriState.msoFalse, MsoTriState.msoFalse, MsoTriState.msoTrue)
                               Deck(run).Slides.Range(New Integer() {1, 2}).Select()
                           End Sub)
             Ini.Sets("PowerPoint", "PPTPath", template, "", True)
@@ -106,7 +108,7 @@ Public Class PowerPointJobsTests
             run.Answering(Sub()
                               page.TypeText("你好")
                               page.InsertWebBrowser(320, 180, "https://example.org/")
-                              shapes(3).Select()
+                              shapes("TextBox 3").Select()
                               page.CopySelect()
                               page.Pasate()
                               page.TypeText("再见")

@@ -10,17 +10,12 @@ namespace LicenceServer
     {
         private readonly HttpListener listener = new HttpListener();
 
-        /// <summary>Listens on http://127.0.0.1:port/ until Stop.</summary>
+        /// <summary>Listens on http://127.0.0.1:port/ while the process runs.</summary>
         public Server(int port)
         {
             listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
             listener.Start();
             listener.BeginGetContext(Answer, null);
-        }
-
-        public void Stop()
-        {
-            listener.Close();
         }
 
         private void Answer(IAsyncResult result)

@@ -13,7 +13,7 @@ namespace Microsoft.CognitiveServices.Speech
 
     public class SpeechConfig
     {
-        public string Region { get; private set; }
+        internal string Region { get; private set; }
 
         public int OutputFormat { get; set; }
 

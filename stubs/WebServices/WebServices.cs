@@ -22,13 +22,13 @@ namespace WebServices
 {
     public class Server
     {
-        // adcode, parent adcode, level, name
+        // adcode, name
         private static readonly string[][] districts = new[]
         {
-            "110000,100000,province,北京市", "110100,110000,city,北京城区", "110101,110100,district,东城区", "110105,110100,district,朝阳区",
-            "310000,100000,province,上海市", "310100,310000,city,上海城区", "310101,310100,district,黄浦区",
-            "330000,100000,province,浙江省", "330100,330000,city,杭州市", "330102,330100,district,上城区", "330106,330100,district,西湖区",
-            "440000,100000,province,广东省", "440100,440000,city,广州市", "440106,440100,district,天河区", "440300,440000,city,深圳市", "440305,440300,district,南山区",
+            "110000,北京市", "110100,北京城区", "110101,东城区", "110105,朝阳区",
+            "310000,上海市", "310100,上海城区", "310101,黄浦区",
+            "330000,浙江省", "330100,杭州市", "330102,上城区", "330106,西湖区",
+            "440000,广东省", "440100,广州市", "440106,天河区", "440300,深圳市", "440305,南山区",
         }.Select(line => line.Split(',')).ToArray();
 
         // "-1b" marks a commercial font whose terms are on the vendor's info page.
@@ -57,17 +57,12 @@ namespace WebServices
 
         private readonly HttpListener listener = new HttpListener();
 
-        /// <summary>Listens on http://127.0.0.1:port/ until Stop.</summary>
+        /// <summary>Listens on http://127.0.0.1:port/ while the process runs.</summary>
         public Server(int port)
         {
             listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
             listener.Start();
             listener.BeginGetContext(Answer, null);
-        }
-
-        public void Stop()
-        {
-            listener.Close();
         }
 
         private void Answer(IAsyncResult result)
@@ -87,9 +82,7 @@ namespace WebServices
             switch (context.Request.Url.AbsolutePath)
             {
                 case "/v3/config/district":
-                    int depth;
-                    int.TryParse(query["subdistrict"], out depth);
-                    body = District(query["keywords"] ?? string.Empty, depth).ToString();
+                    body = District(query["keywords"] ?? string.Empty).ToString();
                     break;
                 case "/api/WebApiFontListMgr.ashx":
                     body = fontNotes.TryGetValue((query["Word"] ?? string.Empty).Trim(), out body) ? body : "nofont";
@@ -120,7 +113,7 @@ namespace WebServices
             context.Response.Close();
         }
 
-        /// <summary>Stores the parts of a multipart form; answers code 1 and a message, or code 0 when the title is missing.</summary>
+        /// <summary>Stores the parts of a multipart form; answers code 1 and a message naming its title.</summary>
         private static JObject Upload(HttpListenerRequest request)
         {
             byte[] data;
@@ -155,10 +148,7 @@ namespace WebServices
                 start = next;
             }
             File.WriteAllText(Path.Combine(folder, "fields.json"), fields.ToString(), Encoding.UTF8);
-            var title = (string)fields["Title"];
-            return string.IsNullOrEmpty(title)
-                ? new JObject(new JProperty("code", 0), new JProperty("msg", "缺少标题"))
-                : new JObject(new JProperty("code", 1), new JProperty("msg", "《" + title + "》已上传"));
+            return new JObject(new JProperty("code", 1), new JProperty("msg", "《" + (string)fields["Title"] + "》已上传"));
         }
 
         /// <summary>text in language to, each word of the table in language from replaced; an error for a language the table lacks.</summary>
@@ -184,8 +174,7 @@ namespace WebServices
                 result.Append(word[target]);
                 i += word[source].Length;
             }
-            return new JObject(new JProperty("from", from), new JProperty("to", to),
-                new JProperty("trans_result", new JArray(new JObject(new JProperty("src", text), new JProperty("dst", result.ToString())))));
+            return new JObject(new JProperty("trans_result", new JArray(new JObject(new JProperty("dst", result.ToString())))));
         }
 
         private static int IndexOf(byte[] data, byte[] part, int from)
@@ -201,21 +190,14 @@ namespace WebServices
             return -1;
         }
 
-        /// <summary>Districts whose name begins with keywords (or whose adcode is it), each with its sub districts to depth levels.</summary>
-        private static JObject District(string keywords, int depth)
+        /// <summary>The adcodes of the districts whose name begins with keywords; status 0 when there is none.</summary>
+        private static JObject District(string keywords)
         {
-            var found = districts.Where(d => keywords.Length > 0 && (d[3].StartsWith(keywords) || d[0] == keywords)).ToList();
+            var found = districts.Where(d => keywords.Length > 0 && d[1].StartsWith(keywords)).ToList();
             if (found.Count == 0)
-                return new JObject(new JProperty("status", "0"), new JProperty("info", "NO_DISTRICT"), new JProperty("districts", new JArray()));
-            return new JObject(new JProperty("status", "1"), new JProperty("info", "OK"), new JProperty("count", found.Count.ToString()),
-                new JProperty("districts", new JArray(found.Select(d => Node(d, depth)))));
-        }
-
-        private static JObject Node(string[] d, int depth)
-        {
-            var children = depth > 0 ? districts.Where(c => c[1] == d[0]).Select(c => Node(c, depth - 1)) : Enumerable.Empty<JObject>();
-            return new JObject(new JProperty("adcode", d[0]), new JProperty("name", d[3]), new JProperty("level", d[2]),
-                new JProperty("districts", new JArray(children)));
+                return new JObject(new JProperty("status", "0"));
+            return new JObject(new JProperty("status", "1"),
+                new JProperty("districts", new JArray(found.Select(d => new JObject(new JProperty("adcode", d[0]))))));
         }
 
         public static void Main(string[] args)

@@ -1,7 +1,6 @@
 // Part of a stand-in for the Office interop assemblies, written from this project's callers.
 
 using System;
-using System.Collections.Generic;
 using Microsoft.Office.Core;
 using Microsoft.Vbe.Interop;
 
@@ -69,11 +68,10 @@ namespace Microsoft.Office.Interop.PowerPoint
         internal object Clipboard { get; set; }
     }
 
-    /// <summary>The open presentations.</summary>
+    /// <summary>Makes and opens presentations.</summary>
     public sealed class Presentations
     {
         private readonly Application application;
-        private readonly List<Presentation> open = new List<Presentation>();
         private int lastNumber;
 
         internal Presentations(Application application)
@@ -81,42 +79,29 @@ namespace Microsoft.Office.Interop.PowerPoint
             this.application = application;
         }
 
-        /// <summary>Makes an empty presentation named "Presentation" and a number, shown in the window unless told otherwise.</summary>
-        public Presentation Add(MsoTriState WithWindow = MsoTriState.msoTrue)
+        /// <summary>Makes an empty presentation named "Presentation" and a number, shown in the window.</summary>
+        public Presentation Add()
         {
             lastNumber++;
-            return Opened(new Presentation(application, "Presentation" + lastNumber), WithWindow);
+            return Opened(new Presentation(application, "Presentation" + lastNumber), MsoTriState.msoTrue);
         }
 
         /// <summary>Opens a presentation that <see cref="Presentation.SaveAs"/> wrote.</summary>
         /// <param name="ReadOnly">Accepted and ignored: the stand-in writes only on SaveAs.</param>
         /// <param name="Untitled">Accepted and ignored.</param>
         /// <param name="WithWindow">msoFalse opens it without showing it in the window.</param>
-        public Presentation Open(string FileName, MsoTriState ReadOnly = MsoTriState.msoFalse,
-            MsoTriState Untitled = MsoTriState.msoFalse, MsoTriState WithWindow = MsoTriState.msoTrue)
+        public Presentation Open(string FileName, MsoTriState ReadOnly, MsoTriState Untitled, MsoTriState WithWindow)
         {
             return Opened(Presentation.Read(application, FileName), WithWindow);
         }
 
         private Presentation Opened(Presentation presentation, MsoTriState withWindow)
         {
-            lock (open)
-            {
-                open.Add(presentation);
-            }
             if (withWindow != MsoTriState.msoFalse)
             {
                 application.ActiveWindow.Show(presentation);
             }
             return presentation;
-        }
-
-        internal void Remove(Presentation presentation)
-        {
-            lock (open)
-            {
-                open.Remove(presentation);
-            }
         }
     }
 

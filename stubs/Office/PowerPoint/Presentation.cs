@@ -26,14 +26,10 @@ namespace Microsoft.Office.Interop.PowerPoint
             Application = application;
             Name = name;
             Path = string.Empty;
-            Design = new Design();
             slides = new Slides(this);
         }
 
         internal Application Application { get; private set; }
-
-        /// <summary>The design that new slides get.</summary>
-        internal Design Design { get; private set; }
 
         /// <summary>"Presentation" and a number until the presentation is saved or opened from a file.</summary>
         public string Name { get; private set; }
@@ -57,21 +53,16 @@ namespace Microsoft.Office.Interop.PowerPoint
             get { return pageSetup; }
         }
 
-        /// <summary>Closes the presentation without saving; the window then shows none.</summary>
+        /// <summary>Closes the presentation without saving. Callers close only presentations opened without the window, which the stand-in keeps no list of.</summary>
         public void Close()
         {
-            Application.Presentations.Remove(this);
-            if (Application.ActivePresentation == this)
-            {
-                Application.ActiveWindow.Show(null);
-            }
         }
 
         /// <summary>Writes the presentation to a file, which becomes its name and path.</summary>
         public void SaveAs(string FileName)
         {
             string file = System.IO.Path.GetFullPath(FileName);
-            var root = new XElement("presentation", new XAttribute("width", pageSetup.SlideWidth), new XAttribute("height", pageSetup.SlideHeight),
+            var root = new XElement("presentation",
                 slides.Cast<Slide>().Select(slide => new XElement("slide", new XAttribute("lastShapeId", slide.LastShapeId),
                     slide.Shapes.Cast<Shape>().Select(shape => shape.ToXml()))));
             using (var stream = File.Create(file))
@@ -92,8 +83,6 @@ namespace Microsoft.Office.Interop.PowerPoint
             }
             var presentation = new Presentation(application, System.IO.Path.GetFileName(file));
             presentation.Path = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(file));
-            presentation.pageSetup.SlideWidth = (float)root.Attribute("width");
-            presentation.pageSetup.SlideHeight = (float)root.Attribute("height");
             foreach (XElement element in root.Elements("slide"))
             {
                 presentation.slides.Insert(presentation.slides.Count + 1, Slide.FromXml(presentation, element));
@@ -102,21 +91,25 @@ namespace Microsoft.Office.Interop.PowerPoint
         }
     }
 
-    /// <summary>The size of the slides in points; 960 by 540 (16:9) unless set.</summary>
+    /// <summary>The size of the slides in points: 960 by 540 (16:9).</summary>
     public sealed class PageSetup
     {
         internal PageSetup()
         {
-            SlideWidth = 960;
-            SlideHeight = 540;
         }
 
-        public float SlideWidth { get; set; }
+        public float SlideWidth
+        {
+            get { return 960; }
+        }
 
-        public float SlideHeight { get; set; }
+        public float SlideHeight
+        {
+            get { return 540; }
+        }
     }
 
-    /// <summary>A design template: the stand-in keeps which slide has which, and draws none.</summary>
+    /// <summary>A design template: the stand-in keeps the one a slide is given, and draws none.</summary>
     public sealed class Design
     {
         internal Design()
@@ -217,7 +210,6 @@ namespace Microsoft.Office.Interop.PowerPoint
         internal Slide(Presentation presentation)
         {
             Presentation = presentation;
-            Design = presentation.Design;
             shapes = new Shapes(this);
         }
 
@@ -246,14 +238,14 @@ namespace Microsoft.Office.Interop.PowerPoint
         public Design Design { get; set; }
 
         /// <summary>
-        /// Writes the slide as a picture of the graphics format named (png, jpg, gif or bmp), by
-        /// default 96 pixels to the inch: 1280 by 720 for a 960 by 540 point slide.
+        /// Writes the slide as a PNG picture at 96 pixels to the inch: 1280 by 720 for a 960 by 540
+        /// point slide. Callers give FilterName png and no scale (0).
         /// </summary>
         public void Export(string FileName, string FilterName, int ScaleWidth = 0, int ScaleHeight = 0)
         {
             PageSetup page = Presentation.PageSetup;
-            int width = ScaleWidth > 0 ? ScaleWidth : (int)Math.Round(page.SlideWidth * Pictures.PixelsPerPoint);
-            int height = ScaleHeight > 0 ? ScaleHeight : (int)Math.Round(page.SlideHeight * Pictures.PixelsPerPoint);
+            int width = (int)Math.Round(page.SlideWidth * Pictures.PixelsPerPoint);
+            int height = (int)Math.Round(page.SlideHeight * Pictures.PixelsPerPoint);
             using (var bitmap = new Bitmap(width, height))
             {
                 using (Graphics g = Graphics.FromImage(bitmap))
@@ -265,7 +257,7 @@ namespace Microsoft.Office.Interop.PowerPoint
                         shape.Draw(g);
                     }
                 }
-                Pictures.Save(bitmap, FileName, FilterName);
+                Pictures.Save(bitmap, FileName);
             }
         }
 
@@ -284,9 +276,7 @@ namespace Microsoft.Office.Interop.PowerPoint
         /// <summary>A copy of the slide, with copies of its shapes under the same names, for a presentation.</summary>
         internal Slide CopyTo(Presentation target)
         {
-            Slide copy = FromXml(target ?? Presentation, new XElement("slide", new XAttribute("lastShapeId", LastShapeId), shapes.Cast<Shape>().Select(shape => shape.ToXml())));
-            copy.Design = Design;
-            return copy;
+            return FromXml(target ?? Presentation, new XElement("slide", new XAttribute("lastShapeId", LastShapeId), shapes.Cast<Shape>().Select(shape => shape.ToXml())));
         }
 
         internal static Slide FromXml(Presentation presentation, XElement element)

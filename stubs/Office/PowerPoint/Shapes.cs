@@ -14,7 +14,7 @@ using Microsoft.Office.Core;
 namespace Microsoft.Office.Interop.PowerPoint
 {
     /// <summary>
-    /// The shapes on a slide, counted from 1 in drawing order. A new shape is named after its kind
+    /// The shapes on a slide in drawing order. A new shape is named after its kind
     /// and a number counted on the slide ("Picture 3"); copies keep their names.
     /// </summary>
     public sealed class Shapes : IEnumerable
@@ -37,22 +37,13 @@ namespace Microsoft.Office.Interop.PowerPoint
             get { return shapes.Count; }
         }
 
-        /// <summary>The shape at a position, or the shape with a name, the shapes inside groups included.</summary>
+        /// <summary>The shape with a name, the shapes inside groups included: callers name the shape.</summary>
         public Shape this[object Index]
         {
             get
             {
-                var name = Index as string;
-                if (name == null)
-                {
-                    return shapes[Slides.Position(Index, shapes.Count, "shape") - 1];
-                }
-                Shape found = shapes.SelectMany(shape => shape.Type == MsoShapeType.msoGroup ? shape.Items.Prepend(shape) : new[] { shape }).FirstOrDefault(shape => shape.Name == name);
-                if (found == null)
-                {
-                    throw new ArgumentException("There is no shape named '" + name + "'.", "Index");
-                }
-                return found;
+                var name = (string)Index;
+                return shapes.SelectMany(shape => shape.Type == MsoShapeType.msoGroup ? shape.Items.Prepend(shape) : new[] { shape }).First(shape => shape.Name == name);
             }
         }
 
@@ -73,7 +64,7 @@ namespace Microsoft.Office.Interop.PowerPoint
 
         /// <summary>Adds a video or sound: the stand-in plays no media, so this always throws.</summary>
         public Shape AddMediaObject2(string FileName, MsoTriState LinkToFile, MsoTriState SaveWithDocument, float Left, float Top,
-            float Width = -1, float Height = -1)
+            float Width, float Height)
         {
             throw new NotSupportedException("The stand-in holds no media: " + FileName);
         }
@@ -212,28 +203,16 @@ namespace Microsoft.Office.Interop.PowerPoint
             get { return textFrame != null; }
         }
 
+        /// <summary>The text of a text box or rectangle; callers ask it of those only.</summary>
         public TextFrame TextFrame
         {
-            get
-            {
-                if (textFrame == null)
-                {
-                    throw new InvalidOperationException(Name + " has no text frame.");
-                }
-                return textFrame;
-            }
+            get { return textFrame; }
         }
 
+        /// <summary>The shapes of a group; callers ask it of groups only.</summary>
         public GroupShapes GroupItems
         {
-            get
-            {
-                if (items == null)
-                {
-                    throw new InvalidOperationException(Name + " is not a group.");
-                }
-                return new GroupShapes(items);
-            }
+            get { return new GroupShapes(items); }
         }
 
         public FillFormat Fill
@@ -246,32 +225,14 @@ namespace Microsoft.Office.Interop.PowerPoint
             get { return line; }
         }
 
-        /// <summary>
-        /// Writes the shape as a PNG file: a picture's own bitmap, any other shape drawn at its size
-        /// at 96 pixels to the inch.
-        /// </summary>
+        /// <summary>Writes a picture's own bitmap as a PNG file; callers export pictures only.</summary>
         /// <param name="ScaleWidth">Accepted and ignored.</param>
         /// <param name="ScaleHeight">Accepted and ignored.</param>
-        public void Export(string PathName, PpShapeFormat Filter, int ScaleWidth = 0, int ScaleHeight = 0,
-            PpExportMode ExportMode = PpExportMode.ppRelativeToSlide)
+        public void Export(string PathName, PpShapeFormat Filter, int ScaleWidth, int ScaleHeight, PpExportMode ExportMode)
         {
-            if (picture != null)
+            using (Image image = Pictures.Load(picture))
             {
-                using (Image image = Pictures.Load(picture))
-                {
-                    Pictures.Save(image, PathName, "png");
-                }
-                return;
-            }
-            using (var bitmap = new Bitmap((int)Math.Ceiling(width * Pictures.PixelsPerPoint), (int)Math.Ceiling(height * Pictures.PixelsPerPoint)))
-            {
-                using (Graphics g = Graphics.FromImage(bitmap))
-                {
-                    g.ScaleTransform(Pictures.PixelsPerPoint, Pictures.PixelsPerPoint);
-                    g.TranslateTransform(-Left, -Top);
-                    Draw(g);
-                }
-                Pictures.Save(bitmap, PathName, "png");
+                Pictures.Save(image, PathName);
             }
         }
 
@@ -447,11 +408,7 @@ namespace Microsoft.Office.Interop.PowerPoint
         /// <summary>Fills the shape with a picture from a file.</summary>
         public void UserPicture(string PictureFile)
         {
-            byte[] bytes = File.ReadAllBytes(PictureFile);
-            using (Pictures.Load(bytes))
-            {
-                picture = bytes;
-            }
+            picture = File.ReadAllBytes(PictureFile);
         }
 
         internal void Draw(Graphics g, RectangleF bounds)
@@ -533,21 +490,12 @@ namespace Microsoft.Office.Interop.PowerPoint
             return Image.FromStream(new MemoryStream(bytes));
         }
 
-        /// <summary>Writes a picture to a file in the graphics format named: png, jpg, gif or bmp.</summary>
-        public static void Save(Image image, string file, string filter)
+        /// <summary>Writes a picture to a file as PNG.</summary>
+        public static void Save(Image image, string file)
         {
-            ImageFormat format;
-            switch ((filter ?? string.Empty).ToLowerInvariant())
-            {
-                case "png": format = ImageFormat.Png; break;
-                case "jpg": format = ImageFormat.Jpeg; break;
-                case "gif": format = ImageFormat.Gif; break;
-                case "bmp": format = ImageFormat.Bmp; break;
-                default: throw new ArgumentException("'" + filter + "' is not a graphics format.", "FilterName");
-            }
             using (var stream = File.Create(file))
             {
-                image.Save(stream, format);
+                image.Save(stream, ImageFormat.Png);
             }
         }
     }

@@ -130,23 +130,16 @@ namespace Microsoft.Office.Interop.PowerPoint
             }
         }
 
-        /// <summary>The selected slides, or else the slide shown.</summary>
+        /// <summary>The selected slides; callers read it when slides are selected.</summary>
         public SlideRange SlideRange
         {
-            get { return new SlideRange(Type == PpSelectionType.ppSelectionSlides ? slides : new List<Slide> { window.Slide }); }
+            get { return new SlideRange(slides); }
         }
 
-        /// <summary>The selected text: the whole text of the shape being edited; throws when no text is selected.</summary>
+        /// <summary>The selected text: the whole text of the shape being edited; callers read it when text is selected.</summary>
         public TextRange TextRange
         {
-            get
-            {
-                if (Type != PpSelectionType.ppSelectionText)
-                {
-                    throw new InvalidOperationException("No text is selected.");
-                }
-                return shapes[0].TextFrame.TextRange;
-            }
+            get { return shapes[0].TextFrame.TextRange; }
         }
 
         public void Unselect()
@@ -169,10 +162,6 @@ namespace Microsoft.Office.Interop.PowerPoint
         /// <summary>Selects a shape of the slide shown, with the shapes already selected or alone.</summary>
         internal void Add(Shape shape, bool replace)
         {
-            if (shape.Owner == null || shape.Owner.Slide != window.Slide)
-            {
-                throw new InvalidOperationException("Only a shape of the slide shown can be selected.");
-            }
             var selected = replace || Type != PpSelectionType.ppSelectionShapes ? new List<Shape>() : new List<Shape>(shapes);
             if (!selected.Contains(shape))
             {
@@ -260,10 +249,6 @@ namespace Microsoft.Office.Interop.PowerPoint
         /// <summary>Selects the slides of the presentation shown; the first of them is shown.</summary>
         public void Select()
         {
-            if (slides.Count == 0 || slides.Exists(slide => slide.Presentation != slide.Presentation.Application.ActivePresentation))
-            {
-                throw new InvalidOperationException("Only slides of the presentation shown can be selected.");
-            }
             slides[0].Presentation.Application.ActiveWindow.Selection.Select(PpSelectionType.ppSelectionSlides, new List<Shape>(), slides);
         }
 

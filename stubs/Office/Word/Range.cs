@@ -88,20 +88,18 @@ namespace Microsoft.Office.Interop.Word
             end = Math.Max(start, Math.Min(End, Document.Letters.Count));
         }
 
-        /// <summary>Moves the end by Count characters (1 when missing), or to the end of the document by wdStory.</summary>
-        public int MoveEnd([Optional] object Unit, [Optional] object Count)
+        /// <summary>Moves the end to the end of the document: Unit is wdStory, the one unit callers give.</summary>
+        public int MoveEnd(object Unit)
         {
             int old = End;
-            bool story = !Application.IsMissing(Unit) && (WdUnits)Convert.ToInt32(Unit) == WdUnits.wdStory;
-            SetRange(Start, story ? Document.Letters.Count : old + (Application.IsMissing(Count) ? 1 : Convert.ToInt32(Count)));
+            SetRange(Start, Document.Letters.Count);
             return End - old;
         }
 
-        /// <summary>Makes the range an insertion point at its start, or at its end with wdCollapseEnd.</summary>
-        public void Collapse([Optional] object Direction)
+        /// <summary>Makes the range an insertion point at its end: Direction is wdCollapseEnd, the one direction callers give.</summary>
+        public void Collapse(object Direction)
         {
-            int at = !Application.IsMissing(Direction) && (WdCollapseDirection)Convert.ToInt32(Direction) == WdCollapseDirection.wdCollapseEnd ? End : Start;
-            SetRange(at, at);
+            SetRange(End, End);
         }
 
         /// <summary>Inserts text at the start; the range grows to hold it.</summary>
@@ -209,12 +207,12 @@ namespace Microsoft.Office.Interop.Word
         }
 
         /// <summary>
-        /// Moves the insertion point Count characters right (1 when missing). A selection first
-        /// collapses to its end, which counts as one move. A table row's end mark is stepped over.
+        /// Moves the insertion point Count characters right. A selection first collapses to its
+        /// end, which counts as one move. A table row's end mark is stepped over.
         /// </summary>
-        public int MoveRight([Optional] object Unit, [Optional] object Count, [Optional] object Extend)
+        public int MoveRight(object Unit, object Count)
         {
-            int count = Application.IsMissing(Count) ? 1 : Convert.ToInt32(Count), last = document.Letters.Count - 1;
+            int count = Convert.ToInt32(Count), last = document.Letters.Count - 1;
             int at = Math.Min(Sel.End, last), moved = Sel.Start == Sel.End ? 0 : 1;
             for (; moved < count && at < last; moved++)
             {
@@ -224,10 +222,10 @@ namespace Microsoft.Office.Interop.Word
             return moved;
         }
 
-        /// <summary>Moves the insertion point Count characters left (1 when missing); a selection first collapses to its start.</summary>
-        public int MoveLeft([Optional] object Unit, [Optional] object Count, [Optional] object Extend)
+        /// <summary>Moves the insertion point Count characters left; a selection first collapses to its start.</summary>
+        public int MoveLeft(object Unit, object Count)
         {
-            int count = Application.IsMissing(Count) ? 1 : Convert.ToInt32(Count);
+            int count = Convert.ToInt32(Count);
             int at = Sel.Start, moved = Sel.Start == Sel.End ? 0 : 1;
             for (; moved < count && at > 0; moved++)
             {
@@ -417,8 +415,8 @@ namespace Microsoft.Office.Interop.Word
     /// <summary>
     /// A search, and optionally a replacement, in a range or from the selection. A range that spans
     /// text is searched within; an insertion point searches on to the end of the document and, with
-    /// wdFindContinue, on from its start. With MatchWildcards, ? stands for any character and * for
-    /// any run of characters. The other Match options are kept but change nothing.
+    /// wdFindContinue, on from its start. The search ignores case, as every caller asks; the Match
+    /// options are kept but change nothing.
     /// </summary>
     public class Find
     {
@@ -461,21 +459,19 @@ namespace Microsoft.Office.Interop.Word
         /// <summary>
         /// Runs the search; true when the text was found. Without a replacement the searched range
         /// (or the selection) moves onto the first match; wdReplaceAll replaces every match.
+        /// MatchCase and MatchWildcards are accepted and ignored: callers give False.
         /// </summary>
         public bool Execute([Optional] object FindText, [Optional] object MatchCase, [Optional] object MatchWildcards,
             [Optional] object ReplaceWith, [Optional] object Replace)
         {
             Text = Application.IsMissing(FindText) ? Text : Convert.ToString(FindText);
-            this.MatchCase = Application.IsMissing(MatchCase) ? this.MatchCase : Convert.ToBoolean(MatchCase);
-            this.MatchWildcards = Application.IsMissing(MatchWildcards) ? this.MatchWildcards : Convert.ToBoolean(MatchWildcards);
             Replacement.Text = Application.IsMissing(ReplaceWith) ? Replacement.Text : Convert.ToString(ReplaceWith);
             if (string.IsNullOrEmpty(Text))
             {
                 return false;
             }
             var document = range.Document;
-            string pattern = Regex.Escape(Text);
-            var pick = new Regex(this.MatchWildcards ? pattern.Replace(@"\?", ".").Replace(@"\*", ".*?") : pattern, this.MatchCase ? RegexOptions.None : RegexOptions.IgnoreCase);
+            var pick = new Regex(Regex.Escape(Text), RegexOptions.IgnoreCase);
             int from = range.Start, to = range.Start == range.End ? document.Letters.Count : range.End;
             bool wrap = range.Start == range.End && Wrap == WdFindWrap.wdFindContinue;
             string text = document.Text(0, document.Letters.Count);

@@ -170,7 +170,7 @@ namespace Microsoft.Office.Interop.Word
     /// </summary>
     public class UndoRecord
     {
-        public void StartCustomRecord([System.Runtime.InteropServices.Optional] object Name)
+        public void StartCustomRecord(object Name)
         {
         }
 
