@@ -143,13 +143,7 @@ Public Class ExcelJobsTests
         Using run = Fill(New HostRun(), {"设计", #1/1/2026#, #1/11/2026#})
             run.Click("gantetu", "A1:C1")
             Assert.Equal(1, run.Run(Function() CInt(run.Host.App.ActiveWorkbook.Sheets.Count)))
-            Dim told = False
-            For i = 1 To 30
-                told = Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Controls.Count > 0 AndAlso f.Controls(0).Text = "没有使用此功能的授权。")
-                If told Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            Assert.True(told)
+            Assert.True(HostRun.Told("没有使用此功能的授权。"))
         End Using
     End Sub
 

@@ -123,6 +123,24 @@ Public NotInheritable Class HostRun
             End Function)
     End Sub
 
+    ''' <summary>Waits up to 10 s for condition, asked on the window's thread.</summary>
+    Public Function Until(condition As Func(Of Boolean)) As Boolean
+        For i = 1 To 100
+            If Run(condition) Then Return True
+            Threading.Thread.Sleep(100)
+        Next
+        Return False
+    End Function
+
+    ''' <summary>Whether a notice saying text is shown (or shows within 3 s).</summary>
+    Public Shared Function Told(text As String) As Boolean
+        For i = 1 To 30
+            If Application.OpenForms.Cast(Of Form)().ToList().Any(Function(f) f.Name = "CToast" AndAlso f.Controls(0).Text.Contains(text)) Then Return True
+            Threading.Thread.Sleep(100)
+        Next
+        Return False
+    End Function
+
     ''' <summary>The control that form's designer holds as name.</summary>
     Public Shared Function Find(Of T As Control)(form As Control, name As String) As T
         Return CType(form.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(form), T)

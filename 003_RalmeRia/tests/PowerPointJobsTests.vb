@@ -12,15 +12,6 @@ Public Class PowerPointJobsTests
         Return CType(run.Host.App, PowerPoint.Application).ActivePresentation
     End Function
 
-    ''' <summary>Waits until condition, asked on the window's thread, holds.</summary>
-    Private Shared Function Until(run As HostRun, condition As Func(Of Boolean)) As Boolean
-        For i = 1 To 100
-            If run.Run(condition) Then Return True
-            Threading.Thread.Sleep(100)
-        Next
-        Return False
-    End Function
-
     ''' <summary>The colour at x, y (fractions of its width and height) of a slide or shape exported as a picture.</summary>
     Private Shared Function ColourAt(export As Action(Of String), x As Double, y As Double) As Integer
         Dim file = Path.GetTempFileName()
@@ -44,7 +35,7 @@ Public Class PowerPointJobsTests
                                      Return HostRun.Find(Of AntdUI.Button)(form, "Button1")
                                  End Function)
             run.Answering(Sub() button.PerformClick())
-            Assert.True(Until(run, Function() slide.Shapes.Count = 5 AndAlso button.Enabled))
+            Assert.True(run.Until(Function() slide.Shapes.Count = 5 AndAlso button.Enabled))
             Dim tiles = run.Run(Function() slide.Shapes.Cast(Of PowerPoint.Shape)().Where(Function(s) s.Type = MsoShapeType.msoPicture).ToList())
             Assert.Equal({60.0F, 300.0F, 60.0F, 300.0F}, tiles.Select(Function(t) t.Left))
             Assert.Equal({60.0F, 60.0F, 240.0F, 240.0F}, tiles.Select(Function(t) t.Top))
@@ -61,7 +52,7 @@ Public Class PowerPointJobsTests
             run.Press("PPTImageClip")
             Dim button = run.Run(Function() HostRun.Find(Of AntdUI.Button)(Application.OpenForms.OfType(Of PPTImageClip)().Single(), "Button1"))
             run.Answering(Sub() button.PerformClick())
-            Assert.True(Until(run, Function() Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Controls.Count > 0 AndAlso f.Controls(0).Text.Contains("点选要等分拆分的图片"))))
+            Assert.True(HostRun.Told("点选要等分拆分的图片"))
             Assert.True(run.Run(Function() button.Enabled))
             Assert.Equal(2, run.Run(Function() Deck(run).Slides(1).Shapes.Count))
         End Using
@@ -86,10 +77,10 @@ Public Class PowerPointJobsTests
             Ini.Sets("PowerPoint", "PPTPath", template, "", True)
             run.Press("Prototype")
             Dim form = run.Run(Function() Application.OpenForms.OfType(Of Prototype)().Single())
-            Assert.True(Until(run, Function() HostRun.Find(Of ListView)(form, "ListView1").Items.Count = 1))
+            Assert.True(run.Until(Function() HostRun.Find(Of ListView)(form, "ListView1").Items.Count = 1))
             Assert.Equal("1,2", run.Run(Function() HostRun.Find(Of AntdUI.Input)(form, "Input1").Text))
             run.Answering(Sub() HostRun.Find(Of AntdUI.Button)(form, "Button2").PerformClick())
-            Assert.True(Until(run, Function() HostRun.Find(Of AntdUI.Progress)(form, "Progress1").Value = 1))
+            Assert.True(run.Until(Function() HostRun.Find(Of AntdUI.Progress)(form, "Progress1").Value = 1))
             Dim slide = run.Run(Function() Deck(run).Slides(3))
             Assert.Equal({"Picture 3", "Picture 1"}, run.Run(Function() slide.Shapes.Cast(Of PowerPoint.Shape)().Select(Function(s) s.Name).ToArray()))
             ' The same place in each shape: 30% across and down.
@@ -132,7 +123,7 @@ Public Class PowerPointJobsTests
                               HostRun.Find(Of AntdUI.Button)(form, "SubmitButton").PerformClick()
                           End Sub, "2")
             Dim stored As String = Nothing
-            Assert.True(Until(run, Function()
+            Assert.True(run.Until(Function()
                                        stored = If(Directory.Exists(uploads), Directory.GetDirectories(uploads).OrderBy(Function(d) d).Skip(before).FirstOrDefault(Function(d) File.Exists(Path.Combine(d, "fields.json"))), Nothing)
                                        Return stored IsNot Nothing
                                    End Function))

@@ -11,14 +11,6 @@ Public Class ScreensTests
         GetType(Control).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
     End Sub
 
-    Private Shared Function Told(text As String) As Boolean
-        For i = 1 To 30
-            If Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Controls.Count > 0 AndAlso f.Controls(0).Text.Contains(text)) Then Return True
-            Threading.Thread.Sleep(100)
-        Next
-        Return False
-    End Function
-
     <Fact>
     Public Sub SettingsSaveTheColoursAndRecolourTheRibbon()
         Using run As New HostRun()
@@ -79,7 +71,7 @@ Public Class ScreensTests
             Assert.Equal("notes", File.ReadAllText(Path.Combine(stored, "notes.wps")))
             Dim fields = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(Path.Combine(stored, "fields.json")))
             Assert.Equal({"report", "example", "notes.wps", "False"}, {CStr(fields("Title")), CStr(fields("Source")), CStr(fields("AttachmentName")), CStr(fields("Ism"))})
-            Assert.True(Told("《report》已上传"))
+            Assert.True(HostRun.Told("《report》已上传"))
         End Using
     End Sub
 
@@ -90,14 +82,14 @@ Public Class ScreensTests
         Using run As New HostRun()
             Dim form = OpenUpload(run)
             run.Answering(Sub() Press(HostRun.Find(Of AntdUI.Button)(form, "SubmitButton")))
-            Assert.True(Told("请先输入标题"))
+            Assert.True(HostRun.Told("请先输入标题"))
             run.Answering(Sub()
                               HostRun.Find(Of AntdUI.Input)(form, "TitleInput").Text = "big"
                               HostRun.Find(Of AntdUI.Input)(form, "PathInput").Text = "example"
                               Press(HostRun.Find(Of AntdUI.Input)(form, "FilePathInput"), "OnDoubleClick")
                               Press(HostRun.Find(Of AntdUI.Button)(form, "SubmitButton"))
                           End Sub, big)
-            Assert.True(Told("您选择的文件过大"))
+            Assert.True(HostRun.Told("您选择的文件过大"))
         End Using
     End Sub
 

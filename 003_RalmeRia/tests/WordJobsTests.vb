@@ -58,24 +58,6 @@ Public Class WordJobsTests
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "word-" & Guid.NewGuid().ToString("N"))).FullName
     End Function
 
-    ''' <summary>Waits up to 10 s for condition, asked on the window's thread.</summary>
-    Private Shared Function Until(run As HostRun, condition As Func(Of Boolean)) As Boolean
-        For i = 1 To 100
-            If run.Run(condition) Then Return True
-            Threading.Thread.Sleep(100)
-        Next
-        Return False
-    End Function
-
-    ''' <summary>Whether a notice saying text is shown (or shows within 3 s).</summary>
-    Private Shared Function Told(text As String) As Boolean
-        For i = 1 To 30
-            If Application.OpenForms.Cast(Of Form)().ToList().Any(Function(f) f.Name = "CToast" AndAlso f.Controls(0).Text.Contains(text)) Then Return True
-            Threading.Thread.Sleep(100)
-        Next
-        Return False
-    End Function
-
     <Fact>
     Public Sub Word2ImagePdfDrawsEachPageOnAPdfPageOfItsOwnSize()
         Dim folder = NewFolder()
@@ -110,7 +92,7 @@ Public Class WordJobsTests
             Auth.Auths("翻译") = 1
             run.Press("Translation")
             Click(run, HostRun.Find(Of AntdUI.Button)(Window(run, "Translation"), "Button1"))
-            Assert.True(Until(run, Function() Document(run).Paragraphs.Count = 5))
+            Assert.True(run.Until(Function() Document(run).Paragraphs.Count = 5))
             Assert.Equal("你好世界" & vbCr & "hello world" & vbCr & vbCr & "今天天气很好" & vbCr & "today weather very good" & vbCr, Text(run))
         End Using
     End Sub
@@ -123,11 +105,11 @@ Public Class WordJobsTests
             Dim speech = Window(run, "Speech")
             Dim speak = HostRun.Find(Of AntdUI.Button)(speech, "SpeakButton")
             Click(run, speak)
-            Assert.True(Until(run, Function() speak.Text = "重置"))
+            Assert.True(run.Until(Function() speak.Text = "重置"))
             ' Each sentence is selected as it is read.
             Assert.Equal("再见！", run.Run(Function() App(run).Selection.Text))
             Click(run, HostRun.Find(Of AntdUI.Button)(speech, "ReadSelectionButton"))
-            Assert.True(Told("401781767"))
+            Assert.True(HostRun.Told("401781767"))
         End Using
     End Sub
 
@@ -161,7 +143,7 @@ Public Class WordJobsTests
             Click(run, HostRun.Find(Of Button)(form, "BrowseButton"), PickFolder(folder))
             Assert.Equal(folder, run.Run(Function() HostRun.Find(Of TextBox)(form, "FolderTextBox").Text))
             Click(run, HostRun.Find(Of Button)(form, "ExportButton"))
-            Assert.True(Told("401744813"))
+            Assert.True(HostRun.Told("401744813"))
         End Using
     End Sub
 
@@ -347,7 +329,7 @@ Public Class WordJobsTests
                     End Function)
             Assert.Equal("字" & vbCr, Text(run))
             Assert.Equal(72.0F, Document(run).PageSetup.TopMargin)
-            Assert.True(Told("没有使用此功能的授权。"))
+            Assert.True(HostRun.Told("没有使用此功能的授权。"))
         End Using
     End Sub
 
@@ -359,13 +341,13 @@ Public Class WordJobsTests
             Auth.Auths("文字生成") = 1
             run.Press("Translation")
             Click(run, HostRun.Find(Of AntdUI.Button)(Window(run, "Translation"), "Button1"))
-            Assert.True(Told("翻译引擎没有配置"))
+            Assert.True(HostRun.Told("翻译引擎没有配置"))
             run.Run(Function()
                         Document(run).Tables.Add(Document(run).Range(0, 0), 1, 1)
                         Call New ScriptObjectWord().Tag(2, 1, 1, "甲", "宋体", True)
                         Return True
                     End Function)
-            Assert.True(Told("光标在表格内"))
+            Assert.True(HostRun.Told("光标在表格内"))
             Assert.Equal(Cell & Cell & "你好" & vbCr, Text(run))
         End Using
     End Sub
@@ -379,7 +361,7 @@ Public Class WordJobsTests
             Auth.Auths("翻译") = 1
             run.Press("Translation")
             Click(run, HostRun.Find(Of AntdUI.Button)(Window(run, "Translation"), "Button1"))
-            Assert.True(Until(run, Function() Document(run).Paragraphs.Count = 4))
+            Assert.True(run.Until(Function() Document(run).Paragraphs.Count = 4))
             Assert.Equal("你好" & vbCr & "世界" & vbCr & "hello" & vbCr & "world" & vbCr, Text(run))
         End Using
     End Sub
