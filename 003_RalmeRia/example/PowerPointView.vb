@@ -25,6 +25,7 @@ Public Class PowerPointView
         AddHandler canvas.Resize, Sub() canvas.Invalidate()
         ' The add-in's windows change the slides while they are open, so the view is drawn again each second.
         AddHandler refresh.Tick, Sub() ShowDocument()
+        AddHandler Disposed, Sub() refresh.Dispose()
         MakeSample()
         Text = deckApp.ActivePresentation.Name
     End Sub

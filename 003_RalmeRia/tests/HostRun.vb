@@ -15,7 +15,7 @@ Public NotInheritable Class HostRun
     Private Shared ReadOnly licence As String = StartServer(Function(port) New LicenceServer.Server(port))
 
     ''' <summary>Starts a stand-in server on a port that nothing listens on now and gives its address.</summary>
-    Private Shared Function StartServer(start As Func(Of Integer, Object)) As String
+    Friend Shared Function StartServer(start As Func(Of Integer, Object)) As String
         Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         probe.Start()
         Dim port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port

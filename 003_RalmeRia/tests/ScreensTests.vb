@@ -111,4 +111,35 @@ Public Class ScreensTests
             Assert.Equal(New Object() {False, "No licence for this user."}, CType(check.Invoke(Nothing, Nothing), Object()))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ALicenceAnswerProvedFromWhatThisSourceHoldsGrantsNothing()
+        Dim listener As Net.HttpListener = Nothing
+        Dim address = HostRun.StartServer(Function(port)
+                                              listener = New Net.HttpListener()
+                                              listener.Prefixes.Add($"http://127.0.0.1:{port}/")
+                                              listener.Start()
+                                              Return listener
+                                          End Function)
+        Threading.ThreadPool.QueueUserWorkItem(
+            Sub(state)
+                Dim context = listener.GetContext()
+                ' The proof that a server could build without the vendor's secret: the looked-up text as the
+                ' stand-in gives it, the day number, the token and the version.
+                Dim d = CStr(DateDiff("d", "2021-8-8", Now))
+                Dim proof = BitConverter.ToString(Security.Cryptography.MD5.Create().ComputeHash(System.Text.Encoding.UTF8.GetBytes("401800575" & d & Ini.Gets("user", "token", "", "", "") & Info.AppV & d))).Replace("-", "")
+                Dim body = System.Text.Encoding.UTF8.GetBytes("{""code"":0,""md5code"":""" & proof & """,""mess"":"""",""fun"":{""isc"":true,""tts"":true}}")
+                context.Response.OutputStream.Write(body, 0, body.Length)
+                context.Response.Close()
+            End Sub)
+        Dim server = Ini.Gets("API_SERVER", "AUTH", "", "", "")
+        Try
+            Ini.Sets("API_SERVER", "AUTH", address, "", True)
+            Dim check = GetType(ScriptObject).Assembly.GetType("RalmeRia.RibbonVisible").GetMethod("CheckForUpdate")
+            Assert.Equal(New Object() {False, ""}, CType(check.Invoke(Nothing, Nothing), Object()))
+        Finally
+            Ini.Sets("API_SERVER", "AUTH", server, "", True)
+            listener.Close()
+        End Try
+    End Sub
 End Class

@@ -31,7 +31,7 @@ Public Class WebPagesTests
             For Each id In {"nav", "user", "Resource"}
                 run.Click(id, "A1", Reply("Cancel", offered))
             Next
-            ' OK starts the runtime's installer, whose name is a hidden text here: it is not found, and that is logged.
+            ' OK starts the program named by looked-up text 401748340: it is not found, and that is logged.
             run.Click("user", "A1", Reply("OK", offered))
             Assert.Equal(Enumerable.Repeat("OK,Cancel", 4), offered)
             For i = 1 To 30

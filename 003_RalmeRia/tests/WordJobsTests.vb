@@ -125,7 +125,7 @@ Public Class WordJobsTests
                         Return True
                     End Function)
             Click(run, HostRun.Find(Of Button)(form, "GenerateButton"))
-            ' Two rows of three cells; the operators and the closing sign are looked-up texts.
+            ' Two rows of three cells, each two numbers around a character of looked-up text 401793589, then looked-up text 401782252.
             Dim cells = Text(run).Split({Cell}, StringSplitOptions.None)
             Assert.Equal(9, cells.Length)
             Assert.All({0, 1, 2, 4, 5}, Sub(i) Assert.Matches("^[1-9][0-9][1-9]401782252$", cells(i)))
