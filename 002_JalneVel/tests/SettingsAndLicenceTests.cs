@@ -70,10 +70,12 @@ namespace JalneVel.Tests
         {
             var file = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "JalneVel", "Log.txt");
             var mark = Guid.NewGuid().ToString();
+            // Read as an editor would, letting the log go on writing: a reader that denies writers loses the line.
+            Func<string> read = () => { using (var reader = new StreamReader(new FileStream(file, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))) return reader.ReadToEnd(); };
             Log.Err(new InvalidOperationException(mark), false);
-            for (var i = 0; i < 50 && !(File.Exists(file) && File.ReadAllText(file).Contains(mark)); i++)
+            for (var i = 0; i < 50 && !(File.Exists(file) && read().Contains(mark)); i++)
                 Thread.Sleep(100);
-            Assert.Contains("InvalidOperationException: " + mark, File.ReadAllText(file));
+            Assert.Contains("InvalidOperationException: " + mark, read());
         }
     }
 }
