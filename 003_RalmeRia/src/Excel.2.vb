@@ -33,7 +33,8 @@ Partial Public Class Excel
         ' Input type 8 makes Excel return the chosen cells as a Range.
         Dim cfgRg As Object = ExcelApp.InputBox("请输入第一行单元格行号：", StringTable.Lookup(401770160), , , , , , 8)
         Dim iRow = 0
-        If cfgRg IsNot Nothing Then
+        ' A cancelled input box gives False instead of a Range.
+        If TypeOf cfgRg Is Microsoft.Office.Interop.Excel.Range Then
             Dim phoneCol = 0
             ' A multi-row target must be at least as tall as the selection so that each source row
             ' has its own output row.
@@ -53,7 +54,9 @@ Partial Public Class Excel
                     Dim age As String = "18"
                     If x.Length > 14 Then
                         ' An 18-character ID carries the birth date as digits 7–14 (year, month,
-                        ' day). Values of 14 characters or fewer are left untouched.
+                        ' day). Values of 14 characters or fewer are left untouched. An old
+                        ' 15-digit ID has a two-digit year of the 1900s, so 19 is put before it.
+                        If x.Length = 15 Then x = x.Substring(0, 6) & "19" & x.Substring(6)
                         Dim year As Integer = x.Substring(6, 4)
                         Dim month As Integer = x.Substring(10, 2)
                         Dim day As Integer = x.Substring(12, 2)
@@ -221,8 +224,9 @@ Partial Public Class Excel
             chukuan = 10
         End If
         ' Columns per day: the chart spans about 20 columns, or 10 when the range is under 20
-        ' days. For example, 40 days gives 0.5, so a 10-day task fills 5 cells.
-        Dim gptbl As Double = chukuan / chai
+        ' days. For example, 40 days gives 0.5, so a 10-day task fills 5 cells. Tasks all on one
+        ' day count as a range of one day.
+        Dim gptbl As Double = chukuan / Math.Max(chai, 1)
         For i = 0 To kaishi.Count - 1
             If kaishi(i).Equals(Date.MinValue) Or jieshu(i).Equals(Date.MinValue) Then
             Else

@@ -63,6 +63,10 @@ Partial Public Class Excel
                             ws.Range(ExcelHelpers.NumberToColumnName(iIndex) & tRow).Value = it.Value
                         End If
                     Next
+                    ' With the amount asked for, one written in the file name as 金额(98765.00) goes
+                    ' to the 金额 column, over a recognised one.
+                    Dim je = System.Text.RegularExpressions.Regex.Match(IO.Path.GetFileName(fn), "金额[(（]([\d,.]+)[)）]")
+                    If tiqu AndAlso je.Success Then ws.Range(ExcelHelpers.NumberToColumnName(Array.IndexOf(tbn, "金额") + 1) & tRow).Value = je.Groups(1).Value.Replace(",", String.Empty)
                     tRow += 1
                     s += 1
                 Next
@@ -81,13 +85,13 @@ Partial Public Class Excel
         Try
             Dim fb = ExcelApp.ActiveSheet
             Dim keyCol As String = BKInput.ShowInput(StringTable.Lookup(401772447), "信息", String.Empty)
-            If TypeName(keyCol) = "Boolean" AndAlso Not CBool(keyCol) Then Exit Sub
+            If keyCol = String.Empty Then Exit Sub
             Dim dialog As String = BKInput.ShowInput("请指定需要顺序推公式的列", "信息", String.Empty)
             If TypeName(dialog) = "Boolean" AndAlso Not CBool(dialog) Then Exit Sub
             ' Split with no delimiter splits on spaces, so columns are entered like "C D F".
             Dim zddk() As String = Split(dialog)
             Dim st As Integer = BKMath.Str2Int(BKInput.ShowInput("请指定起点", "信息", 1))
-            If TypeName(st) = "Boolean" AndAlso st = 0 Then Exit Sub
+            If st = 0 Then Exit Sub
             Dim ss As Microsoft.Office.Interop.Excel.Range = fb.Range("A" & st)
             Dim eo As Integer = BKMath.Str2Int(BKInput.ShowInput("请指定终点默认最后1行", "信息", 0))
             If TypeName(eo) = "Boolean" AndAlso eo = 0 Then Exit Sub
@@ -97,7 +101,7 @@ Partial Public Class Excel
             Loading.Show("正在完善工作表")
             Dim fzf = New Dictionary(Of String, Integer)
             Dim newWs = ExcelApp.ActiveWorkbook.Sheets.Add(After:=ExcelApp.ActiveWorkbook.Sheets(ExcelApp.ActiveWorkbook.Sheets.Count))
-            newWs.Name = ExcelApp.ActiveSheet.Name & StringTable.Lookup(401770676)
+            newWs.Name = fb.Name & StringTable.Lookup(401770676)
             ' Only the start row's column A cell is copied, into A1 of the new sheet.
             ss.Copy()
             newWs.Range("A1").PasteSpecial(Microsoft.Office.Interop.Excel.XlPasteType.xlPasteAll)
@@ -105,6 +109,8 @@ Partial Public Class Excel
             ' 100 and eo=2, rows 2 to 98 are read.
             For i = st + 1 To ltrow - eo Step 1
                 Dim per = fb.Range(keyCol & i).Value
+                ' A row with an empty key cell has no group and is skipped.
+                If per Is Nothing Then Continue For
                 ' The first row for each key value is copied whole below the last filled key cell
                 ' of the new sheet. The dictionary keeps that row so later rows with the same key
                 ' add into it.

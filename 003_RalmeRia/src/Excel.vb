@@ -179,7 +179,7 @@ Partial Public Class Excel
                             CallByName(cell, StringTable.Lookup(401772084), CallType.Let, Val(CallByName(cell, StringTable.Lookup(401772084), CallType.Get)))
                         Case StringTable.Lookup(401769891)
                             CallByName(cell, StringTable.Lookup(401769810), CallType.Let, StringTable.Lookup(401772489))
-                            CallByName(cell, StringTable.Lookup(401772084), CallType.Let, Str(CallByName(cell, StringTable.Lookup(401772084), CallType.Get)))
+                            CallByName(cell, StringTable.Lookup(401772084), CallType.Let, CStr(CallByName(cell, StringTable.Lookup(401772084), CallType.Get)))
                     End Select
                 End If
             Next
@@ -211,9 +211,10 @@ Partial Public Class Excel
         If ShuoMingShu.OpenHelpForTag(Control) = False AndAlso InvokeHostWithFlag(StringTable.Lookup(401769734), False) = True Then
             Dim CurrentSelect As Object = ExcelApp.Selection
             If CurrentSelect Is Nothing = False Then
-                ' Type 8 makes Excel's InputBox return a range the user picks on the sheet.
+                ' Type 8 makes Excel's InputBox return a range the user picks on the sheet, or False
+                ' when the user cancels.
                 Dim SelectResultRange As Object = ExcelApp.InputBox(StringTable.Lookup(401770195), StringTable.Lookup(401770160), , , , , , 8)
-                If SelectResultRange Is Nothing = False Then
+                If TypeOf SelectResultRange Is Microsoft.Office.Interop.Excel.Range Then
                     Dim intAddCol As Integer = 0
                     ' A multi-cell target is filled by position and must be at least as large as
                     ' the source by this count; otherwise nothing is written.
@@ -231,7 +232,9 @@ Partial Public Class Excel
                             Dim strCID As String = tc.Value(Missing.Value).ToString.Trim
                             Dim newa As String
                             ' Takes characters 7 to 14 (index 6, length 8). Values of 14
-                            ' characters or fewer get the looked-up fallback text instead.
+                            ' characters or fewer get the looked-up fallback text instead. An old
+                            ' 15-digit ID has a two-digit year of the 1900s, so 19 is put before it.
+                            If strCID.Length = 15 Then strCID = strCID.Substring(0, 6) & "19" & strCID.Substring(6)
                             If strCID.Length > 14 Then
                                 newa = strCID.Substring(6, 8)
                             Else
@@ -268,7 +271,7 @@ Partial Public Class Excel
             Dim CurrentSelect As Object = ExcelApp.Selection
             If CurrentSelect Is Nothing = False Then
                 Dim SelectResultRange As Object = ExcelApp.InputBox(StringTable.Lookup(401770195), StringTable.Lookup(401770160), , , , , , 8)
-                If SelectResultRange Is Nothing = False Then
+                If TypeOf SelectResultRange Is Microsoft.Office.Interop.Excel.Range Then
                     Dim intAddCol As Integer = 0
                     If CallByName(CallByName(SelectResultRange, StringTable.Lookup(401770151), CallType.Get), StringTable.Lookup(401770155), CallType.Get) > 1 Then
                         If CallByName(CallByName(SelectResultRange, StringTable.Lookup(401770151), CallType.Get), StringTable.Lookup(401770155), CallType.Get) < CallByName(CallByName(CurrentSelect, StringTable.Lookup(401770151), CallType.Get), StringTable.Lookup(401770155), CallType.Get) Then
@@ -284,10 +287,10 @@ Partial Public Class Excel
                             Dim strCID As String = tc.Value(Missing.Value).ToString.Trim
                             Dim newa As String
                             newa = StringTable.Lookup(401782244)
-                            If strCID.Length > 17 Then
+                            If strCID.Length > 17 AndAlso Char.IsDigit(strCID(16)) Then
                                 ' Decided by the parity of the 17th character (index 16): odd
                                 ' picks one looked-up label and even the other. Values of 17
-                                ' characters or fewer get the fallback.
+                                ' characters or fewer, or without a digit there, get the fallback.
                                 If CInt(strCID.Substring(16, 1)) Mod 2 = 1 Then
                                     newa = StringTable.Lookup(401770017)
                                 Else

@@ -127,7 +127,7 @@ Partial Public Class SpotLight
         ' cannot extend past the window.
         po.Width = If(po.Width >= sa.Width, sa.Width, po.Width)
         po.Height = If(po.Height >= sa.Height, sa.Height, po.Height)
-        Return New Rectangle(po.Left + po.Width - sa.Left * 2, po.Top - sa.Top, po.Width, po.Height)
+        Return New Rectangle(po.Left - sa.Left, po.Top - sa.Top, po.Width, po.Height)
 
     End Function
 

@@ -65,7 +65,9 @@ Public Class TypeSet
             End If
             Return Types
         Catch ex As Exception
-            ' A failure returns Nothing, not an empty array.
+            ' A failure returns Nothing, not an empty array, and drops the half-filled cache so
+            ' that the next call reads the settings again.
+            Types = Nothing
             Log.Err(ex, True)
         End Try
         Return Nothing

@@ -52,11 +52,26 @@ Public Class ExcelJobsTests
     <Fact>
     Public Sub CardId4GivesTheAgeBeforeAndAfterTheBirthday()
         Dim id = Function(born As Date) "110101" & born.ToString("yyyyMMdd") & "123X"
-        Using run = Fill(New HostRun(), {id(Today.AddYears(-30).AddDays(1))}, {id(Today.AddYears(-30))})
+        ' An old 15-digit ID gives the year as two digits.
+        Dim old = "110101" & Today.AddYears(-30).ToString("yyMMdd") & "123"
+        Using run = Fill(New HostRun(), {id(Today.AddYears(-30).AddDays(1))}, {id(Today.AddYears(-30))}, {old})
             Auth.Auths("401769734") = 1
-            run.Click("cardid_4", "A1:A2", "C1:C2")
+            run.Click("cardid_4", "A1:A3", "C1:C3")
             Assert.Equal(29, CInt(run.Cell("C1").Value))
             Assert.Equal(30, CInt(run.Cell("C2").Value))
+            Assert.Equal(30, CInt(run.Cell("C3").Value))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IdButtonsStopQuietlyWhenTheTargetIsCancelled()
+        Using run = Fill(New HostRun(), {MyRandom.SJ_ID()})
+            Auth.Auths("401769734") = 1
+            For Each button In {"cardid_2", "cardid_3", "cardid_4"}
+                run.Click(button, "A1", "Cancel")
+                ' The host's status line shows an error of the callback.
+                Assert.Equal("", run.Run(Function() run.Host.Controls.OfType(Of Label)().Single().Text))
+            Next
         End Using
     End Sub
 
@@ -72,6 +87,12 @@ Public Class ExcelJobsTests
             Assert.NotEqual(white, CInt(run.Cell("K2").Interior.Color))
             Assert.Equal(white, CInt(run.Cell("L2").Interior.Color))
             Assert.NotEqual(white, CInt(run.Cell("L3").Interior.Color))
+        End Using
+        ' Tasks that all start and end on one day.
+        Using run = Fill(New HostRun(), {"设计", #1/5/2026#, #1/5/2026#}, {"施工", #1/5/2026#, #1/5/2026#})
+            Auth.Auths("gantetu") = 1
+            run.Click("gantetu", "A1:C2")
+            Assert.Equal(#1/5/2026#, CDate(run.Cell("B1").Value))
         End Using
     End Sub
 
@@ -89,6 +110,19 @@ Public Class ExcelJobsTests
     End Sub
 
     <Fact>
+    Public Sub InvoiceAmountIsTakenFromTheFileNameWhenAskedFor()
+        Dim file = Path.Combine(Path.GetTempPath(), "金额(98765.00).pdf")
+        IO.File.WriteAllText(file, "%PDF-1.4")
+        Using run As New HostRun()
+            ' A recognition that reads no field of the invoice: the licence stand-in's answer has none.
+            Ini.Sets("API_SERVER", "OCR", Ini.Gets("API_SERVER", "AUTH", "", "", ""), "", True)
+            Auth.Auths("HecbYzrkdHd") = 1
+            run.Click("HecbYzrkdHd", "A1", file, "Yes")
+            Assert.Equal(98765.0, CDbl(run.Cell("K2").Value))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SplitByCopyingSheetMakesASheetForEachValue()
         Using run = Fill(New HostRun(), {"城市", "数"}, {"北京", 1}, {"上海", 2}, {"北京", 3})
             Auth.Auths("401770501") = 1
@@ -97,6 +131,15 @@ Public Class ExcelJobsTests
             Assert.Equal({"北京", "北京", Nothing}, {sheet("北京", "A2"), sheet("北京", "A3"), sheet("北京", "A4")})
             Assert.Equal(3.0, sheet("北京", "B3"))
             Assert.Equal({"上海", Nothing}, {sheet("上海", "A2"), sheet("上海", "A3")})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SumByKeySkipsRowsWithAnEmptyKey()
+        Using run = Fill(New HostRun(), {"城市", "数"}, {Nothing, 1})
+            Auth.Auths("401772514") = 1
+            run.Click("HsyqCxzs", "A1", "A", "B", "1", "0")
+            Assert.True(HostRun.Told("指定列顺序推完成"))
         End Using
     End Sub
 
@@ -135,6 +178,27 @@ Public Class ExcelJobsTests
             Dim saved = Ini.Gets("ActivitySet.ini", "规格", "", "", "").Split({vbCrLf}, StringSplitOptions.None)
             Assert.Equal("n0" & vbTab & "r0" & vbTab & "e" & vbTab & "o" & vbTab & "10" & vbTab & "1.5" & vbTab & "True" & vbTab & "False" & vbTab & "填充" & vbTab & "0" & vbTab, saved(0))
             Assert.StartsWith("n3" & vbTab & "r3b" & vbTab, saved(3))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GridFormReadsTheSpecificationsAgainAfterAFailedRead()
+        ' The third record's size is no number, so every read of the list fails.
+        Dim records = Enumerable.Range(0, 6).Select(Function(i) String.Join("401791605", {$"n{i}", $"r{i}", "e", "o", If(i = 2, "x", CStr(10 + i)), "1.5", "True", "False", "401791154", CStr(i)}) & ";")
+        Ini.Sets("401799897", "401792880", String.Join("401791612", records) & ";", "", True)
+        RalmeRia.TypeSet.Types = Nothing
+        Using run As New HostRun()
+            For Each opening In {1, 2}
+                run.Click("GridForm", "A1")
+                Dim form = run.Run(Function() Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "GridForm"))
+                Dim grid = HostRun.Find(Of DataGridView)(form, "DataGrid")
+                ' Not the records read before the failed one, padded with empty ones.
+                Assert.Equal(0, run.Run(Function() grid.Rows.Cast(Of DataGridViewRow)().Count(Function(r) r.Cells(0).Value IsNot Nothing)))
+                run.Run(Function()
+                            form.Close()
+                            Return True
+                        End Function)
+            Next
         End Using
     End Sub
 
