@@ -27,7 +27,9 @@ Partial Public Class Excel
                 ' summary rows give rows 2 to 98.
                 For i = sheetFirstNo + 1 To PagesCount - sheetNum
                     Dim shirtNum = activePage.Range(sheetPreStr & i).Value
-                    ' Each distinct value, in first-seen order, gets one sheet named after it.
+                    ' Each distinct value, in first-seen order, gets one sheet named after it. A row
+                    ' with an empty cell names no sheet and is left off every copy.
+                    If shirtNum Is Nothing Then Continue For
                     If Not target.Contains(shirtNum) Then
                         target.Add(shirtNum)
                         ' The copy is placed last, so the last sheet is always the new copy when
@@ -96,6 +98,8 @@ Partial Public Class Excel
                 Dim target = New List(Of String)()
                 For i = sheetFirstNo + 1 To PagesCount - sheetNum
                     Dim shirtNum = activePage.Range(sheetPreStr & i).Value
+                    ' A row with an empty cell names no sheet and is copied to none.
+                    If shirtNum Is Nothing Then Continue For
                     If Not target.Contains(shirtNum) Then
                         target.Add(shirtNum)
                         Dim newSheet = ExcelApp.Sheets.Add(After:=ExcelApp.ActiveWorkbook.Sheets(ExcelApp.ActiveWorkbook.Sheets.Count))

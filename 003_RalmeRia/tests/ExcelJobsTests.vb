@@ -124,7 +124,8 @@ Public Class ExcelJobsTests
 
     <Fact>
     Public Sub SplitByCopyingSheetMakesASheetForEachValue()
-        Using run = Fill(New HostRun(), {"城市", "数"}, {"北京", 1}, {"上海", 2}, {"北京", 3})
+        ' A row without a city belongs to no sheet.
+        Using run = Fill(New HostRun(), {"城市", "数"}, {"北京", 1}, {Nothing, 4}, {"上海", 2}, {"北京", 3})
             Auth.Auths("401770501") = 1
             run.Click("SplitByCopyingSheet", "A1", "A", "1", "0")
             Dim sheet = Function(name As String, address As String) run.Run(Function() CType(run.Host.App.ActiveWorkbook.Sheets, IEnumerable).Cast(Of Object)().Single(Function(s) s.Name = name).Range(address).Value)
