@@ -114,8 +114,8 @@ Public Class ExcelJobsTests
         Dim file = Path.Combine(Path.GetTempPath(), "金额(98765.00).pdf")
         IO.File.WriteAllText(file, "%PDF-1.4")
         Using run As New HostRun()
-            ' A recognition that reads no field of the invoice: the licence stand-in's answer has none.
-            Ini.Sets("API_SERVER", "OCR", Ini.Gets("API_SERVER", "AUTH", "", "", ""), "", True)
+            ' A recognition that reads no field of the invoice: the stand-in's glyph service answers {} when asked for no word.
+            Ini.Sets("API_SERVER", "OCR", HostRun.Services & "api/WebApiWordSvg.ashx", "", True)
             Auth.Auths("HecbYzrkdHd") = 1
             run.Click("HecbYzrkdHd", "A1", file, "Yes")
             Assert.Equal(98765.0, CDbl(run.Cell("K2").Value))
