@@ -16,8 +16,8 @@ Public Class PPTImageClip
         ' 判断独占锁
         If LockFlag Then Exit Sub
         ' 获取目标行数与列数
-        Dim targetRows As Integer = BKMath.Str2Int(InputNumberW.Value)
-        Dim targetCols As Integer = BKMath.Str2Int(InputNumberH.Value)
+        Dim targetRows As Integer = BKMath.Str2Int(InputNumberH.Value)
+        Dim targetCols As Integer = BKMath.Str2Int(InputNumberW.Value)
         ' 能否转换数字
         If targetCols < 1 Or targetRows < 1 Then
             ShowToast("请输入有效的数字。", "提示")
@@ -59,8 +59,9 @@ Public Class PPTImageClip
                     Dim originalImage As Image
                     ' This also rejects an empty byte array.
                     If imageDlt IsNot Nothing AndAlso imageDlt.Length > 0 Then
-                        Using Ms As New MemoryStream(imageDlt, 0, imageDlt.Length, True, True)
-                            originalImage = Image.FromStream(Ms, True, True)
+                        ' A copy, as an image read from a stream needs the stream open for its whole life.
+                        Using Ms As New MemoryStream(imageDlt, 0, imageDlt.Length, True, True), streamImage As Image = Image.FromStream(Ms, True, True)
+                            originalImage = New Bitmap(streamImage)
                         End Using
                     Else
                         ShowToast("无法成功处理张图片，请检查是否是以下原因之一：图片来源于随机数生成、是被成组的图片。", "提示")
@@ -71,8 +72,6 @@ Public Class PPTImageClip
                     ' Tile size is in slide points. For example, a 300 pt wide picture split into
                     ' 3 columns gives tiles 100 pt wide.
                     Dim singleH As Single = originalHeight / targetRows
-                    ' 删除已有的图片
-                    img.Delete()
                     ' 拆分原图并生成新的图片
                     Dim processIndex As Integer = 1
                     For i As Integer = 0 To targetRows - 1
@@ -86,6 +85,9 @@ Public Class PPTImageClip
                             originalSaveTarget.Save(nameOst, System.Drawing.Imaging.ImageFormat.Png)
                             ' 创建新的 Shape 并插入图片
                             slide.Shapes.AddPicture(nameOst, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoCTrue, OriginalLeft + (j * singleW), OriginalTop + (i * singleH), singleW, singleH)
+                            ' The slide keeps its own copy of the picture, so the tile and its file can go.
+                            originalSaveTarget.Dispose()
+                            File.Delete(nameOst)
                             ' 更新进度条
                             Await Task.Run(Sub()
                                                ' The fraction is tiles done over total tiles. For
@@ -98,6 +100,9 @@ Public Class PPTImageClip
                                            End Sub)
                         Next
                     Next
+                    originalImage.Dispose()
+                    ' 删除已有的图片
+                    img.Delete()
                 Else
                     ShowToast("两个步骤：1.点选要等分拆分的图片。2.让PowerPoint窗口获得焦点。", "提示")
                 End If
@@ -140,9 +145,8 @@ Public Class PPTImageClip
     ''' <param name="rect"></param>
     ''' <returns></returns>
     Private Function ImageClip(originalImage As Image, rect As Rectangle) As Image
-        Dim bp As New Bitmap(originalImage)
         Dim bmpTemp As New Bitmap(rect.Width, rect.Height)
-        Using g As Graphics = Graphics.FromImage(bmpTemp)
+        Using bp As New Bitmap(originalImage), g As Graphics = Graphics.FromImage(bmpTemp)
             ' The source rectangle is in pixels of the exported image, while placement uses slide
             ' points.
             g.DrawImage(bp, New Rectangle(0, 0, bmpTemp.Width, bmpTemp.Height), rect, GraphicsUnit.Pixel)

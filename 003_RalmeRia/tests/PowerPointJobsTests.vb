@@ -46,6 +46,26 @@ Public Class PowerPointJobsTests
     End Sub
 
     <Fact>
+    Public Sub ImageClipCutsAcrossAndDownAsTheCountsSay()
+        Using run As New HostRun("PowerPoint")
+            Dim slide = run.Run(Function() Deck(run).Slides(1))
+            run.Answering(Sub() slide.Shapes("Picture 1").Select())
+            run.Press("PPTImageClip")
+            ' 横向 2 and 纵向 3: two tiles across, three down.
+            Dim button = run.Run(Function()
+                                     Dim form = Application.OpenForms.OfType(Of PPTImageClip)().Single()
+                                     HostRun.Find(Of AntdUI.InputNumber)(form, "InputNumberW").Value = 2
+                                     HostRun.Find(Of AntdUI.InputNumber)(form, "InputNumberH").Value = 3
+                                     Return HostRun.Find(Of AntdUI.Button)(form, "Button1")
+                                 End Function)
+            run.Answering(Sub() button.PerformClick())
+            Assert.True(run.Until(Function() slide.Shapes.Count = 7 AndAlso button.Enabled))
+            Dim tiles = run.Run(Function() slide.Shapes.Cast(Of PowerPoint.Shape)().Where(Function(s) s.Type = MsoShapeType.msoPicture).ToList())
+            Assert.All(tiles, Sub(t) Assert.Equal({240.0F, 120.0F}, {t.Width, t.Height}))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ImageClipWithoutAPictureTellsTheUserAndFreesItsButton()
         Using run As New HostRun("PowerPoint")
             run.Answering(Sub() Deck(run).Slides(1).Shapes("TextBox 2").Select())
