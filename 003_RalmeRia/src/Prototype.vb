@@ -111,6 +111,7 @@ Public Class Prototype
                     Using ImageStream = New FileStream(newFilePath, FileMode.Open, FileAccess.Read)
                         ImageStream.CopyTo(imgstream)
                     End Using
+                    imgstream.Position = 0
                     Invoke(Sub()
                                ' The key "p" plus the slide number ties each picture to its
                                ' ListViewItem.
@@ -130,6 +131,7 @@ Public Class Prototype
         Else
             SelectedIndex = -1
             ShowToast("该文件为空！", "提示")
+            PPTFile.Close()
             Exit Sub
         End If
         PPTFile.Close()
@@ -156,7 +158,7 @@ Public Class Prototype
             End If
             ' Full-width commas count as separators, so "1，3,5" becomes "1,3,5".
             imagepath = imagepath.Replace("，"c, ","c)
-            Parallel.ForEach(imagepath.Split(","c), Async Sub(va)
+            For Each va As String In imagepath.Split(","c)
                                                         Dim num% = BKMath.Str2Int(va)
                                                         ' Numbers outside 1..Slides.Count export nothing but
                                                         ' still advance the progress.
@@ -170,18 +172,18 @@ Public Class Prototype
                                                         ' 4 entries gives 2 / 4 * 0.9 = 0.45. Later steps
                                                         ' set 95%, 98% and 100%.
                                                         Await Task.Run(Sub() NewFormFunctions.SetProgressValue(Progress1, ImageIndex / imagepath.Split(","c).Length * 0.9))
-                                                    End Sub)
+            Next
         Else
             '一份文件填满所有页面
             Dim SlideCount% = BKMath.Str2Int(objPresentation.Slides.Range.Count)
-            ' The upper bound is exclusive, so this covers the 1-based slides 1..SlideCount.
-            Parallel.For(1, SlideCount + 1, Async Sub(v)
+            ' The slides are 1-based, so this covers slides 1..SlideCount.
+            For v As Integer = 1 To SlideCount
                                                 Dim newFilePath As String = TempDir & $"\d{v}.png"
                                                 objPresentation.Slides(v).Export(newFilePath, "png", 0, 0)
                                                 ImageFiles.Add(newFilePath)
                                                 ImageIndex += 1
                                                 Await Task.Run(Sub() NewFormFunctions.SetProgressValue(Progress1, ImageIndex / SlideCount * 0.9))
-                                            End Sub)
+            Next
         End If
         If ImageFiles.Count < 1 Then
             ShowToast("获取图片失败！", "提示")
@@ -213,6 +215,7 @@ Public Class Prototype
         Catch ex As Exception
             Log.Err(ex, False)
             ShowToast("插入页面失败！", "提示")
+            PPTFile.Close()
             Exit Sub
         End Try
         NewPage.Design = op.Design
@@ -246,7 +249,7 @@ Public Class Prototype
         For Each sTemp In ImageFiles
             If File.Exists(sTemp) Then
                 File.Delete(sTemp)
-                Console.WriteLine("Deleted image: {sTemp}")
+                Console.WriteLine($"Deleted image: {sTemp}")
             End If
         Next
         ImageFiles = Nothing

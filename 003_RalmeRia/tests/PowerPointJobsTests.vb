@@ -82,13 +82,15 @@ Public Class PowerPointJobsTests
         Dim template = Path.Combine(Path.GetTempPath(), "template.pptx")
         Using run As New HostRun("PowerPoint")
             Dim app = CType(run.Host.App, PowerPoint.Application)
-            ' Pictures are numbered by their names and wrap around: Picture 3 and Picture 1 of two slides take the same one.
+            ' Pictures are numbered by their names and wrap around: Picture 3 and Picture 1 of two slides take the same one,
+            ' Picture 2 the second.
             run.Answering(Sub()
                               Dim sample = Deck(run).FullName
                               Dim t = app.Presentations.Add()
                               Dim s = t.Slides.Add(1, PowerPoint.PpSlideLayout.ppLayoutBlank)
                               s.Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, 0, 0, 300, 200).Name = "Picture 3"
                               s.Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, 400, 0, 300, 200).Name = "Picture 1"
+                              s.Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, 0, 300, 300, 200).Name = "Picture 2"
                               t.SaveAs(template)
                               t.Close()
                               app.Presentations.Open(sample, MsoTriState.msoFalse, MsoTriState.msoFalse, MsoTriState.msoTrue)
@@ -102,11 +104,19 @@ Public Class PowerPointJobsTests
             run.Answering(Sub() HostRun.Find(Of AntdUI.Button)(form, "Button2").PerformClick())
             Assert.True(run.Until(Function() HostRun.Find(Of AntdUI.Progress)(form, "Progress1").Value = 1))
             Dim slide = run.Run(Function() Deck(run).Slides(3))
-            Assert.Equal({"Picture 3", "Picture 1"}, run.Run(Function() slide.Shapes.Cast(Of PowerPoint.Shape)().Select(Function(s) s.Name).ToArray()))
-            ' The same place in each shape: 30% across and down.
-            Dim colours = {90, 490}.Select(Function(x) ColourAt(Sub(file) slide.Export(file, "png"), x / 960, 60 / 540)).ToList()
-            Assert.NotEqual(Color.White.ToArgb(), colours(0))
-            Assert.Equal(colours(0), colours(1))
+            Assert.Equal({"Picture 3", "Picture 1", "Picture 2"}, run.Run(Function() slide.Shapes.Cast(Of PowerPoint.Shape)().Select(Function(s) s.Name).ToArray()))
+            ' The same place in each shape, 30% across and down, shows slide 1's crimson quarter or slide 2's rectangle.
+            Dim places = {New PointF(90, 60), New PointF(490, 60), New PointF(90, 360)}
+            Dim slides = {Color.Crimson, Color.Crimson, ColorTranslator.FromOle(&HC47244)}.Select(Function(c) c.ToArgb())
+            Assert.Equal(slides, places.Select(Function(p) ColourAt(Sub(file) slide.Export(file, "png"), p.X / 960, p.Y / 540)))
+            ' 单份 takes every slide in order, now three: Picture 1 and Picture 2 show slides 1 and 2 again.
+            run.Answering(Sub()
+                              HostRun.Find(Of AntdUI.Radio)(form, "Radio2").Checked = True
+                              HostRun.Find(Of AntdUI.Button)(form, "Button2").PerformClick()
+                          End Sub)
+            Assert.True(run.Until(Function() Deck(run).Slides.Count = 4 AndAlso HostRun.Find(Of AntdUI.Progress)(form, "Progress1").Value = 1))
+            slide = run.Run(Function() Deck(run).Slides(4))
+            Assert.Equal(slides.Skip(1), places.Skip(1).Select(Function(p) ColourAt(Sub(file) slide.Export(file, "png"), p.X / 960, p.Y / 540)))
         End Using
     End Sub
 
