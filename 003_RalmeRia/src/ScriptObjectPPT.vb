@@ -56,7 +56,8 @@ Public Class ScriptObjectPPT
             If (selection.ShapeRange(1).Type <> MsoShapeType.msoAutoShape) And (selection.ShapeRange(1).Type <> MsoShapeType.msoPlaceholder) And (selection.ShapeRange(1).Type <> MsoShapeType.msoTextBox) Then
                 ShowToast("无效的操作：无法在非文字输入框中添加图片以外的内容", "")
             Else
-                selection.ShapeRange(1).TextFrame.TextRange.Text = text
+                ' Text goes in at the caret, or over the selected text; a selected shape gets it as its whole text.
+                If selection.Type = PpSelectionType.ppSelectionText Then selection.TextRange.Text = text Else selection.ShapeRange(1).TextFrame.TextRange.Text = text
             End If
         End If
     End Sub
