@@ -46,6 +46,26 @@ Public Class PowerPointJobsTests
     End Sub
 
     <Fact>
+    Public Sub ImageClipCutsAcrossAndDownAsTheCountsSay()
+        Using run As New HostRun("PowerPoint")
+            Dim slide = run.Run(Function() Deck(run).Slides(1))
+            run.Answering(Sub() slide.Shapes("Picture 1").Select())
+            run.Press("PPTImageClip")
+            ' 横向 2 and 纵向 3: two tiles across, three down.
+            Dim button = run.Run(Function()
+                                     Dim form = Application.OpenForms.OfType(Of PPTImageClip)().Single()
+                                     HostRun.Find(Of AntdUI.InputNumber)(form, "InputNumberW").Value = 2
+                                     HostRun.Find(Of AntdUI.InputNumber)(form, "InputNumberH").Value = 3
+                                     Return HostRun.Find(Of AntdUI.Button)(form, "Button1")
+                                 End Function)
+            run.Answering(Sub() button.PerformClick())
+            Assert.True(run.Until(Function() slide.Shapes.Count = 7 AndAlso button.Enabled))
+            Dim tiles = run.Run(Function() slide.Shapes.Cast(Of PowerPoint.Shape)().Where(Function(s) s.Type = MsoShapeType.msoPicture).ToList())
+            Assert.All(tiles, Sub(t) Assert.Equal({240.0F, 120.0F}, {t.Width, t.Height}))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ImageClipWithoutAPictureTellsTheUserAndFreesItsButton()
         Using run As New HostRun("PowerPoint")
             run.Answering(Sub() Deck(run).Slides(1).Shapes("TextBox 2").Select())
@@ -62,13 +82,15 @@ Public Class PowerPointJobsTests
         Dim template = Path.Combine(Path.GetTempPath(), "template.pptx")
         Using run As New HostRun("PowerPoint")
             Dim app = CType(run.Host.App, PowerPoint.Application)
-            ' Pictures are numbered by their names and wrap around: Picture 3 and Picture 1 of two slides take the same one.
+            ' Pictures are numbered by their names and wrap around: Picture 3 and Picture 1 of two slides take the same one,
+            ' Picture 2 the second.
             run.Answering(Sub()
                               Dim sample = Deck(run).FullName
                               Dim t = app.Presentations.Add()
                               Dim s = t.Slides.Add(1, PowerPoint.PpSlideLayout.ppLayoutBlank)
                               s.Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, 0, 0, 300, 200).Name = "Picture 3"
                               s.Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, 400, 0, 300, 200).Name = "Picture 1"
+                              s.Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, 0, 300, 300, 200).Name = "Picture 2"
                               t.SaveAs(template)
                               t.Close()
                               app.Presentations.Open(sample, MsoTriState.msoFalse, MsoTriState.msoFalse, MsoTriState.msoTrue)
@@ -82,11 +104,19 @@ Public Class PowerPointJobsTests
             run.Answering(Sub() HostRun.Find(Of AntdUI.Button)(form, "Button2").PerformClick())
             Assert.True(run.Until(Function() HostRun.Find(Of AntdUI.Progress)(form, "Progress1").Value = 1))
             Dim slide = run.Run(Function() Deck(run).Slides(3))
-            Assert.Equal({"Picture 3", "Picture 1"}, run.Run(Function() slide.Shapes.Cast(Of PowerPoint.Shape)().Select(Function(s) s.Name).ToArray()))
-            ' The same place in each shape: 30% across and down.
-            Dim colours = {90, 490}.Select(Function(x) ColourAt(Sub(file) slide.Export(file, "png"), x / 960, 60 / 540)).ToList()
-            Assert.NotEqual(Color.White.ToArgb(), colours(0))
-            Assert.Equal(colours(0), colours(1))
+            Assert.Equal({"Picture 3", "Picture 1", "Picture 2"}, run.Run(Function() slide.Shapes.Cast(Of PowerPoint.Shape)().Select(Function(s) s.Name).ToArray()))
+            ' The same place in each shape, 30% across and down, shows slide 1's crimson quarter or slide 2's rectangle.
+            Dim places = {New PointF(90, 60), New PointF(490, 60), New PointF(90, 360)}
+            Dim slides = {Color.Crimson, Color.Crimson, ColorTranslator.FromOle(&HC47244)}.Select(Function(c) c.ToArgb())
+            Assert.Equal(slides, places.Select(Function(p) ColourAt(Sub(file) slide.Export(file, "png"), p.X / 960, p.Y / 540)))
+            ' 单份 takes every slide in order, now three: Picture 1 and Picture 2 show slides 1 and 2 again.
+            run.Answering(Sub()
+                              HostRun.Find(Of AntdUI.Radio)(form, "Radio2").Checked = True
+                              HostRun.Find(Of AntdUI.Button)(form, "Button2").PerformClick()
+                          End Sub)
+            Assert.True(run.Until(Function() Deck(run).Slides.Count = 4 AndAlso HostRun.Find(Of AntdUI.Progress)(form, "Progress1").Value = 1))
+            slide = run.Run(Function() Deck(run).Slides(4))
+            Assert.Equal(slides.Skip(1), places.Skip(1).Select(Function(p) ColourAt(Sub(file) slide.Export(file, "png"), p.X / 960, p.Y / 540)))
         End Using
     End Sub
 
