@@ -36,7 +36,7 @@ Module Module1
             ' An Ini value of 1 together with mode 1 sends the form into the host through
             ' ShowFormInHost instead of a separate window.
             If Ini.Gets(StringTable.Lookup(401800472), StringTable.Lookup(401800461), 1, String.Empty, String.Empty) = 1 And mode = 1 Then
-                ShowFormInHost(newForm, StringTable.Lookup(401800498), url)
+                ShowFormInHost(newForm, target, url)
             ElseIf TypeOf newForm Is gw Then
                 Dim formsCollection As FormCollection = Application.OpenForms
 

@@ -45,6 +45,15 @@ Public Class WebPagesTests
     End Sub
 
     <Fact>
+    Public Sub APageShownInTheHostGetsATaskPaneTitledWithItsTarget()
+        Using run As New HostRun()
+            Dim show = GetType(ScriptObject).Assembly.GetType("RalmeRia.Module1").GetMethod("ShowOrActivateForm")
+            run.Run(Function() show.Invoke(Nothing, New Object() {New Form(), 1, "target", "http://127.0.0.1/page"}))
+            Assert.Equal({"target"}, run.Run(Function() run.Host.Controls.OfType(Of Panel)().Where(Function(p) p.Visible).SelectMany(Function(p) p.Controls.OfType(Of Label)()).Select(Function(l) l.Text).ToArray()))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub APageGetsTheHostObjectOfTheHostThatIsSet()
         Using run As New HostRun()
             Assert.IsType(Of ScriptObjectExcel)(run.Run(AddressOf HostObject))
