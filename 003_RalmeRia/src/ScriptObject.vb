@@ -140,9 +140,7 @@ Public Class ScriptObject
         wv.Focus()
     End Sub
     Public Sub SendKey(Key As String)
-        Dim WSh As Object
-        WSh = CreateObject("Shell.Application")
-        WSh.SendKeys(Key)
+        SendKeys.Send(Key)
     End Sub
 
     Public Async Sub TTSCheckSpeaker()
@@ -217,6 +215,10 @@ Public Class ScriptObject
             Dim tcs As New TaskCompletionSource(Of DownloadResult)
             AddHandler client.DownloadProgressChanged, AddressOf OnDownloadProgress
             AddHandler client.DownloadFileCompleted, Sub(sender, e)
+                                                         If e.Error IsNot Nothing Then
+                                                             tcs.SetException(e.Error)
+                                                             Return
+                                                         End If
                                                          Dim result As New DownloadResult()
                                                          result.TempFileName = tempPath
                                                          result.TempFileType = contentType
@@ -254,7 +256,7 @@ Public Class ScriptObject
             request.AddRange(0, 5140)
             request.UserAgent = Info.UserAgent
             request.Referer = auth
-            request.Headers.Add("Content-Type", cookies)
+            request.ContentType = cookies
             Dim rr = DirectCast(request.GetResponse(), Net.HttpWebResponse)
             Dim t = rr.ContentType
             rr.Close()
@@ -275,7 +277,7 @@ Public Class ScriptObject
             request.AddRange(0, 5140)
             request.UserAgent = Info.UserAgent
             request.Referer = auth
-            request.Headers.Add("Content-Type", cookies)
+            request.ContentType = cookies
             Dim rr = DirectCast(request.GetResponse(), Net.HttpWebResponse)
             Dim t = rr.Headers("Content-Disposition")
             Dim FileName As String = String.Empty
@@ -292,7 +294,7 @@ Public Class ScriptObject
         Catch ex As Exception
             Log.Err(ex, True)
         End Try
-        Return "image/png"
+        Return String.Empty
     End Function
 
     Private Function GetImageCodecInfo(ByVal mimeType As String) As ImageCodecInfo
@@ -365,6 +367,7 @@ Public Class ScriptObject
             Dim cook = System.Text.Encoding.Default.GetString(Convert.FromBase64String(JalneVel.Ini.Gets("user", "cookie", String.Empty, String.Empty, String.Empty)))
             Loading.Tip("正在下载文件...")
             Dim FileName As String = Me.GetFileNameFromHeader(CStr(url), StringTable.Lookup(401786274) + Info.AppV, StringTable.Lookup(401786358))
+            If FileName = String.Empty Then FileName = New Uri(CStr(url)).LocalPath
             FileName = Path.GetFileName(FileName)
             If FileName = "." OrElse FileName = ".." Then FileName = String.Empty
             filePath = BKFile.CreateTempDir() & FileName
@@ -375,8 +378,13 @@ Public Class ScriptObject
             tcs = New TaskCompletionSource(Of DownloadResult)()
             AddHandler client.DownloadProgressChanged, AddressOf OnDownloadProgress
             AddHandler client.DownloadFileCompleted, Sub(sender, e)
-                                                         Process.Start("", filePath)
-                                                         tcs.SetResult(Nothing)
+                                                         Try
+                                                             If e.Error IsNot Nothing Then Throw e.Error
+                                                             Process.Start(filePath)
+                                                             tcs.SetResult(Nothing)
+                                                         Catch ex As Exception
+                                                             tcs.SetException(ex)
+                                                         End Try
                                                      End Sub
             client.DownloadFileAsync(New Uri(CStr(url)), filePath)
             Return Await tcs.Task
