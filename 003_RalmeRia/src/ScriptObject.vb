@@ -337,6 +337,7 @@ Public Class ScriptObject
             bmp.Dispose()
             If IO.File.Exists(file) Then IO.File.Delete(file)
         Catch ex As Exception
+            bmp.Dispose()
             Log.Err(ex, True)
         End Try
         Return nf

@@ -13,6 +13,11 @@ Public Class WebBrowser
         Instances.Add(Me)
     End Sub
 
+    Private Sub WebBrowser_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        Instances.Remove(Me)
+        If CurrentInstance Is Me Then CurrentInstance = Nothing
+    End Sub
+
     Public Sub SetLocation(width As Double, height As Double, left As Double, top As Double)
         Dim hw As IntPtr = Win32.FindWindow(StringTable.Lookup(401748642), Nothing)
         If hw <> IntPtr.Zero And Handle <> IntPtr.Zero Then
