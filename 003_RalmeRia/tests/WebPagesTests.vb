@@ -78,56 +78,41 @@ Public Class WebPagesTests
         End Using
     End Sub
 
-    ''' <summary>Serves files (path, Content-Disposition or Nothing, body) on this machine until listener is closed.</summary>
-    Private Shared Function Serve(files As String()(), ByRef listener As Net.HttpListener) As String
-        Dim server As Net.HttpListener = Nothing
-        Dim address = HostRun.StartServer(Function(port)
-                                              server = New Net.HttpListener()
-                                              server.Prefixes.Add($"http://127.0.0.1:{port}/")
-                                              server.Start()
-                                              Return server
-                                          End Function)
-        listener = server
-        Threading.ThreadPool.QueueUserWorkItem(
-            Sub(state)
-                While server.IsListening
-                    Dim context As Net.HttpListenerContext
-                    Try
-                        context = server.GetContext()
-                    Catch ex As Exception
-                        Return
-                    End Try
-                    Dim file = files.FirstOrDefault(Function(f) f(0) = context.Request.Url.AbsolutePath)
-                    If file Is Nothing Then
-                        context.Response.StatusCode = 404
-                    Else
-                        If file(1) IsNot Nothing Then context.Response.AddHeader("Content-Disposition", file(1))
-                        Dim body = System.Text.Encoding.UTF8.GetBytes(file(2))
-                        context.Response.OutputStream.Write(body, 0, body.Length)
-                    End If
-                    context.Response.Close()
-                End While
-            End Sub)
-        Return address
-    End Function
-
     <Fact>
     Public Sub ANetFileThatAPageOpensIsSavedUnderItsNameInTheTempFolder()
         Dim listener As Net.HttpListener = Nothing
-        Dim address = Serve({New String() {"/files/1", "attachment; filename=""report.txt""", "report"}, New String() {"/files/notes.txt", Nothing, "notes"}}, listener)
+        Dim address = HostRun.StartServer(Function(port)
+                                              listener = New Net.HttpListener()
+                                              listener.Prefixes.Add($"http://127.0.0.1:{port}/")
+                                              listener.Start()
+                                              Return listener
+                                          End Function)
+        Threading.ThreadPool.QueueUserWorkItem(
+            Sub(state)
+                Try
+                    While True
+                        Dim context = listener.GetContext()
+                        context.Response.AddHeader("Content-Disposition", "attachment; filename=""report.txt""")
+                        Dim body = System.Text.Encoding.UTF8.GetBytes("report")
+                        context.Response.OutputStream.Write(body, 0, body.Length)
+                        context.Response.Close()
+                    End While
+                Catch ex As Exception
+                    ' Closed.
+                End Try
+            End Sub)
         Try
             Using run As New HostRun()
                 Dim host = CType(run.Run(AddressOf HostObject), ScriptObject)
-                For Each file In {"report.txt", "notes.txt"}
+                For Each file In {"report.txt", "WebApiWordSvg.ashx"}
                     IO.File.Delete(BKFile.CreateTempDir() & file)
                 Next
-                ' The name that the server gives, else the address's; opening it ends the call either way.
-                For Each url In {"files/1", "files/notes.txt"}
-                    Dim opened = run.Run(Function() host.OpenNetFile(address & url))
-                    Assert.True(opened.Wait(10000), url)
+                ' The name that the server gives, else the address's; the call ends even where no program opens the file.
+                For Each url In {address & "files/1", HostRun.Services & "api/WebApiWordSvg.ashx?Word=一"}
+                    Assert.True(run.Run(Function() host.OpenNetFile(url)).Wait(10000), url)
                 Next
-                Assert.Equal("report", IO.File.ReadAllText(BKFile.CreateTempDir() & "report.txt"))
-                Assert.Equal("notes", IO.File.ReadAllText(BKFile.CreateTempDir() & "notes.txt"))
+                Assert.Equal("report", File.ReadAllText(BKFile.CreateTempDir() & "report.txt"))
+                Assert.True(File.Exists(BKFile.CreateTempDir() & "WebApiWordSvg.ashx"))
             End Using
         Finally
             listener.Close()
@@ -136,20 +121,14 @@ Public Class WebPagesTests
 
     <Fact>
     Public Sub APictureThatCannotBeDownloadedIsToldAsADownloadFailure()
-        Dim listener As Net.HttpListener = Nothing
-        Dim address = Serve({}, listener)
-        Try
-            Using run As New HostRun("PowerPoint")
-                Dim host = CType(run.Run(AddressOf HostObject), ScriptObjectPPT)
-                run.Run(Function()
-                            host.InsertImage(address & "missing.png", address, String.Empty)
-                            Return True
-                        End Function)
-                Assert.True(HostRun.Told("下载网络图片失败"))
-            End Using
-        Finally
-            listener.Close()
-        End Try
+        Using run As New HostRun("PowerPoint")
+            Dim host = CType(run.Run(AddressOf HostObject), ScriptObjectPPT)
+            run.Run(Function()
+                        host.InsertImage(HostRun.Services & "missing.png", HostRun.Services, String.Empty)
+                        Return True
+                    End Function)
+            Assert.True(HostRun.Told("下载网络图片失败"))
+        End Using
     End Sub
 
     <Fact>
