@@ -45,6 +45,15 @@ Public Class WebPagesTests
     End Sub
 
     <Fact>
+    Public Sub APageShownInTheHostGetsATaskPaneTitledWithItsTarget()
+        Using run As New HostRun()
+            Dim show = GetType(ScriptObject).Assembly.GetType("RalmeRia.Module1").GetMethod("ShowOrActivateForm")
+            run.Run(Function() show.Invoke(Nothing, New Object() {New Form(), 1, "target", "http://127.0.0.1/page"}))
+            Assert.Equal({"target"}, run.Run(Function() run.Host.Controls.OfType(Of Panel)().Where(Function(p) p.Visible).SelectMany(Function(p) p.Controls.OfType(Of Label)()).Select(Function(l) l.Text).ToArray()))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub APageGetsTheHostObjectOfTheHostThatIsSet()
         Using run As New HostRun()
             Assert.IsType(Of ScriptObjectExcel)(run.Run(AddressOf HostObject))
@@ -66,6 +75,71 @@ Public Class WebPagesTests
                 Assert.Equal(Imaging.ImageFormat.Jpeg.Guid, saved.RawFormat.Guid)
                 Assert.Equal(4, saved.Width)
             End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ANetFileThatAPageOpensIsSavedUnderItsNameInTheTempFolder()
+        Dim listener As Net.HttpListener = Nothing
+        Dim address = HostRun.StartServer(Function(port)
+                                              listener = New Net.HttpListener()
+                                              listener.Prefixes.Add($"http://127.0.0.1:{port}/")
+                                              listener.Start()
+                                              Return listener
+                                          End Function)
+        Threading.ThreadPool.QueueUserWorkItem(
+            Sub(state)
+                Try
+                    While True
+                        Dim context = listener.GetContext()
+                        context.Response.AddHeader("Content-Disposition", "attachment; filename=""report.txt""")
+                        Dim body = System.Text.Encoding.UTF8.GetBytes("report")
+                        context.Response.OutputStream.Write(body, 0, body.Length)
+                        context.Response.Close()
+                    End While
+                Catch ex As Exception
+                    ' Closed.
+                End Try
+            End Sub)
+        Try
+            Using run As New HostRun()
+                Dim host = CType(run.Run(AddressOf HostObject), ScriptObject)
+                For Each file In {"report.txt", "WebApiWordSvg.ashx"}
+                    IO.File.Delete(BKFile.CreateTempDir() & file)
+                Next
+                ' The name that the server gives, else the address's; the call ends even where no program opens the file.
+                For Each url In {address & "files/1", HostRun.Services & "api/WebApiWordSvg.ashx?Word=一"}
+                    Assert.True(run.Run(Function() host.OpenNetFile(url)).Wait(10000), url)
+                Next
+                Assert.Equal("report", File.ReadAllText(BKFile.CreateTempDir() & "report.txt"))
+                Assert.True(File.Exists(BKFile.CreateTempDir() & "WebApiWordSvg.ashx"))
+            End Using
+        Finally
+            listener.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub APictureThatCannotBeDownloadedIsToldAsADownloadFailure()
+        Using run As New HostRun("PowerPoint")
+            Dim host = CType(run.Run(AddressOf HostObject), ScriptObjectPPT)
+            run.Run(Function()
+                        host.InsertImage(HostRun.Services & "missing.png", HostRun.Services, String.Empty)
+                        Return True
+                    End Function)
+            Assert.True(HostRun.Told("下载网络图片失败"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub KeysThatAPageSendsAreSent()
+        Using run As New HostRun()
+            Dim host = CType(run.Run(AddressOf HostObject), ScriptObject)
+            ' Without a window manager no window is active here, so the keys reach no control; sending them must not fail.
+            run.Run(Function()
+                        host.SendKey("ab{ENTER}")
+                        Return True
+                    End Function)
         End Using
     End Sub
 End Class
