@@ -5,11 +5,11 @@ Public Class Test
 
     Private Async Sub GetStartButton_Click(sender As Object, e As EventArgs) Handles GetStartButton.Click
         For i = 0 To 10
-            Task.Run(Sub()
+            Await Task.Run(Sub()
                          ' i / 10 is floating division, so the 11 steps run from 0 to 1.0.
                          NewFormFunctions.SetProgressValue(GetProgressBar, i / 10)
                      End Sub)
-            Threading.Thread.Sleep(1000)
+            Await Task.Delay(1000)
         Next
     End Sub
 

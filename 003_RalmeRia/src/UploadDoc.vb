@@ -72,9 +72,14 @@ Public Class UploadDoc
                 ' document.
                 fsiFile = String.Empty
                 If extName <> "wps" Then
-                    Using fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
-                        PreviewBox.Image = New Bitmap(fs)
-                    End Using
+                    Try
+                        Using fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
+                            PreviewBox.Image = New Bitmap(fs)
+                        End Using
+                    Catch ex As Exception
+                        ' A document that is no picture shows no preview, as it has no cover.
+                        PreviewBox.Image = Nothing
+                    End Try
                 End If
             End If
         End If
@@ -283,6 +288,8 @@ Public Class UploadDoc
             g.DrawImage(pageImage, 0, 0, width, height2)
         End Using
         bm.Save(eduPath, System.Drawing.Imaging.ImageFormat.Png)
+        bm.Dispose()
+        pageImage.Dispose()
 
         '更新素材路径
         fsiFile = eduPath
@@ -336,7 +343,7 @@ Public Class UploadDoc
         FilePathInput.Text = copyPath
         If TitleInput.Text = String.Empty Then
             '提取文件名
-            Dim fileNameWithoutExtension = Regex.Replace(fileName, "\..*$", String.Empty)
+            Dim fileNameWithoutExtension = Regex.Replace(fileName, "\.[^.]*$", String.Empty)
             TitleInput.Text = fileNameWithoutExtension
         End If
 
@@ -351,13 +358,18 @@ Public Class UploadDoc
         If page <> String.Empty Then
             ' The host is checked in the same order as in WPSCurrentFile: Word, then Excel, then
             ' PowerPoint.
-            If WordApp IsNot Nothing Then
-                PdfExportCurrentFirst(CInt(page))
-            ElseIf ExcelApp IsNot Nothing Then
-                EtExportCurrentFirst(CInt(page))
-            ElseIf PowerPointApp IsNot Nothing Then
-                PptExportCurrentFirst(CInt(page))
-            End If
+            Try
+                If WordApp IsNot Nothing Then
+                    PdfExportCurrentFirst(CInt(page))
+                ElseIf ExcelApp IsNot Nothing Then
+                    EtExportCurrentFirst(CInt(page))
+                ElseIf PowerPointApp IsNot Nothing Then
+                    PptExportCurrentFirst(CInt(page))
+                End If
+            Catch ex As Exception
+                ' A page number that is no number, or past the last page, has no page to export.
+                ShowToast("导入封面失败：" & ex.Message, "提示")
+            End Try
         End If
     End Sub
 

@@ -35,6 +35,24 @@ Public Class ScreensTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TestFillsItsProgressBarAStepEachSecond()
+        Using run As New HostRun()
+            Dim form = run.Run(Function()
+                                   Dim window As New RalmeRia.Test()
+                                   window.Show()
+                                   Return window
+                               End Function)
+            run.Run(Function()
+                        Press(HostRun.Find(Of AntdUI.Button)(form, "GetStartButton"))
+                        Return True
+                    End Function)
+            ' The click returns at once, and the bar shows each step as it comes: part full after two seconds.
+            Threading.Thread.Sleep(2500)
+            Assert.InRange(run.Run(Function() HostRun.Find(Of AntdUI.Progress)(form, "GetProgressBar").Value), 0.1F, 0.9F)
+        End Using
+    End Sub
+
     Private Shared Function OpenUpload(run As HostRun) As UploadDoc
         Auth.Auths("Resource_Upload") = 1
         run.Click("Resource_Upload", "A1")
@@ -90,6 +108,24 @@ Public Class ScreensTests
                               Press(HostRun.Find(Of AntdUI.Button)(form, "SubmitButton"))
                           End Sub, big)
             Assert.True(HostRun.Told("您选择的文件过大"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UploadTakesAnyListedDocumentAndTellsOfAPageItCannotTake()
+        Dim notes = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "upload-test")).FullName, "notes.docx")
+        File.WriteAllText(notes, "notes")
+        Using run As New HostRun("Word")
+            Auth.Auths("Resource_Upload") = 1
+            run.Press("Resource_Upload")
+            Dim form = run.Run(Function() Application.OpenForms.OfType(Of UploadDoc)().Single())
+            run.Answering(Sub() Press(HostRun.Find(Of AntdUI.Input)(form, "FilePathInput"), "OnDoubleClick"), notes)
+            Assert.Equal(notes, run.Run(Function() HostRun.Find(Of AntdUI.Input)(form, "FilePathInput").Text))
+            ' The document has one page: neither a word nor page 2 can be its cover.
+            For Each page In {"abc", "2"}
+                run.Answering(Sub() Press(HostRun.Find(Of AntdUI.Button)(form, "PageButton")), page)
+                Assert.True(HostRun.Told("导入封面失败"))
+            Next
         End Using
     End Sub
 
