@@ -50,8 +50,8 @@ Friend Class PageExportForm
             saveFullPath = FolderTextBox.Text & StringTable.Lookup(401771364)
 
             ' The full-width comma is turned into an ASCII comma so either one separates page
-            ' numbers; an empty box still splits into one empty entry.
-            Dim tempStr() As String = PagesTextBox.Text.Replace("，"c, ","c).Split(","c)
+            ' numbers; empty entries are dropped, so an empty box gives no page.
+            Dim tempStr() As String = PagesTextBox.Text.Replace("，"c, ","c).Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
 
             saveDpi = ResolutionTextBox.Text
             saveWidth = SizeTextBox.Text
@@ -86,6 +86,8 @@ Friend Class PageExportForm
                     PageExport(strItem)
                 Next
             End If
+            ' The folder is opened once, after the last page.
+            Process.Start(saveFullPath)
         End If
     End Sub
 
@@ -138,7 +140,7 @@ Friend Class PageExportForm
         'Save
         Dim fileName = NewLateBinding.LateGet(Nothing, GetType(String), StringTable.Lookup(401792405), New Object() {saveFullPath & StringTable.Lookup(401744739) & saveImageType, i}, Nothing, Nothing, Nothing)
         bit.Save(fileName, imageType)
-        ' This runs after every page, so the folder is opened once per exported page.
-        Process.Start(saveFullPath)
+        bit.Dispose()
+        page.Dispose()
     End Sub
 End Class
