@@ -92,6 +92,9 @@ Friend NotInheritable Class ToImage2
             Using target = IO.File.Create(String.Format(vPath & "\{0}" & v格式, e))
                 aaa.Save(target, iFormat)
             End Using
+            aaa.Dispose()
+            img.Dispose()
+            str.Dispose()
         Catch ex As Exception
             ' A failing page is logged and skipped while the other pages go on.
             JalneVel.Log.Err(ex, True)

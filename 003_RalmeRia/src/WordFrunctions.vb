@@ -74,6 +74,9 @@ Public Class WordFrunctions
 
                         Dim gfx As PdfSharp.Drawing.XGraphics = PdfSharp.Drawing.XGraphics.FromPdfPage(page)
                         gfx.DrawImage(pdfImage, 0, 0, page.Width, page.Height)
+                        pdfImage.Dispose()
+                        pageBitmap.Dispose()
+                        pageImage.Dispose()
 
                         ' Reached only when the page succeeds; an exception before this leaves
                         ' that page's temporary PNG on disk.
