@@ -86,8 +86,8 @@ Friend Class PageExportForm
                     PageExport(strItem)
                 Next
             End If
-            ' The folder is opened once, after the last page.
-            Process.Start(saveFullPath)
+            ' The folder is opened once, after the last page, when a page was exported.
+            If saveType OrElse tempStr.Length > 0 Then Process.Start(saveFullPath)
         End If
     End Sub
 
