@@ -260,8 +260,8 @@ Public Class ScriptObjectWord
             Dim jd = 1
             For Each Item In sw
                 Trace.WriteLine(String.Format("正在替换 {0} 为 {1} | 正则：{2}", Item.Old, Item.NewText, Item.IsRegex))
-                Item.Old = Item.Old.Replace(vbCrLf, vbLf)
-                Item.NewText = Item.NewText.Replace(vbCrLf, vbLf)
+                Item.Old = Item.Old.Replace(vbCrLf, vbCr)
+                Item.NewText = Item.NewText.Replace(vbCrLf, vbCr)
                 If Item.IsRegex = False Then
                     GetActiveWordTarget().Range.Find.Execute(FindText:=Item.Old,
                         ReplaceWith:=Item.NewText, MatchCase:=False, MatchWildcards:=False, Replace:=WdReplace.wdReplaceAll)
@@ -272,7 +272,7 @@ Public Class ScriptObjectWord
                         If m.Value <> String.Empty Then
                             Trace.WriteLine(m.Value)
                             GetActiveWordTarget().Range.Find.Execute(FindText:=m.Value,
-                                 ReplaceWith:=Item.NewText, MatchCase:=False, MatchWildcards:=False, Replace:=WdReplace.wdReplaceAll)
+                                 ReplaceWith:=Item.NewText, MatchCase:=True, MatchWildcards:=False, Replace:=WdReplace.wdReplaceAll)
 
                         End If
                     Next

@@ -312,6 +312,17 @@ Public Class WordJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SuperReplaceByPatternLeavesTextThatDiffersInCase()
+        Using run = Open("Ab ab" & vbCr)
+            run.Run(Function()
+                        Call New ScriptObjectWord().SuperReplace("[{""Old"":""a[b]"",""_New"":""x"",""Rex"":true}]")
+                        Return True
+                    End Function)
+            Assert.Equal("Ab x" & vbCr, Text(run))
+        End Using
+    End Sub
+
     ' The rules the jobs rest on.
 
     <Fact>

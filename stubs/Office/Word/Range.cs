@@ -415,8 +415,8 @@ namespace Microsoft.Office.Interop.Word
     /// <summary>
     /// A search, and optionally a replacement, in a range or from the selection. A range that spans
     /// text is searched within; an insertion point searches on to the end of the document and, with
-    /// wdFindContinue, on from its start. The search ignores case, as every caller asks; the Match
-    /// options are kept but change nothing.
+    /// wdFindContinue, on from its start. The search ignores case unless MatchCase is set; the other
+    /// Match options are kept but change nothing.
     /// </summary>
     public class Find
     {
@@ -459,19 +459,20 @@ namespace Microsoft.Office.Interop.Word
         /// <summary>
         /// Runs the search; true when the text was found. Without a replacement the searched range
         /// (or the selection) moves onto the first match; wdReplaceAll replaces every match.
-        /// MatchCase and MatchWildcards are accepted and ignored: callers give False.
+        /// MatchCase, when given, is kept as the search's; MatchWildcards is accepted and ignored: callers give False.
         /// </summary>
         public bool Execute([Optional] object FindText, [Optional] object MatchCase, [Optional] object MatchWildcards,
             [Optional] object ReplaceWith, [Optional] object Replace)
         {
             Text = Application.IsMissing(FindText) ? Text : Convert.ToString(FindText);
             Replacement.Text = Application.IsMissing(ReplaceWith) ? Replacement.Text : Convert.ToString(ReplaceWith);
+            this.MatchCase = Application.IsMissing(MatchCase) ? this.MatchCase : Convert.ToBoolean(MatchCase);
             if (string.IsNullOrEmpty(Text))
             {
                 return false;
             }
             var document = range.Document;
-            var pick = new Regex(Regex.Escape(Text), RegexOptions.IgnoreCase);
+            var pick = new Regex(Regex.Escape(Text), this.MatchCase ? RegexOptions.None : RegexOptions.IgnoreCase);
             int from = range.Start, to = range.Start == range.End ? document.Letters.Count : range.End;
             bool wrap = range.Start == range.End && Wrap == WdFindWrap.wdFindContinue;
             string text = document.Text(0, document.Letters.Count);
