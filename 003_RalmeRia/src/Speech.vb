@@ -380,11 +380,11 @@ Public Class Speech
             StyleSelect.Items.Add(item)
         Next
 
-        ' Split always returns at least one element, so Items(0) exists. Empty input yields a
-        ' single empty item, and StyleText becomes empty, which GetssmlString treats as no
-        ' language setting.
+        ' Split always returns at least one element, so Items(0) exists. StyleText takes its code,
+        ' not the name shown. Empty input yields a single empty item, and StyleText becomes empty,
+        ' which GetssmlString treats as no language setting.
         Me.StyleSelect.Text = Me.StyleSelect.Items(0)
-        StyleText = Me.StyleSelect.Items(0)
+        StyleText = stringArray(0)
     End Sub
     Private Sub Select3_(ByVal PrefixStr As String)
         RoleSelect.Items.Clear()   '清空数据
@@ -406,10 +406,11 @@ Public Class Speech
             RoleSelect.Items.Add(item)
         Next
 
-        ' Split always returns at least one element, so Items(0) exists. Empty input leaves
-        ' PrefixString empty, and no voice setting is written.
+        ' Split always returns at least one element, so Items(0) exists. PrefixString takes its
+        ' value, not the name shown. Empty input leaves PrefixString empty, and no voice setting
+        ' is written.
         Me.RoleSelect.Text = Me.RoleSelect.Items(0)
-        PrefixString = Me.RoleSelect.Items(0)
+        PrefixString = stringArray(0)
     End Sub
     Private Sub ShowSynthesisResult(ByVal ssml As SpeechSynthesisResult)
         Select Case ssml.Reason
@@ -532,7 +533,9 @@ Public Class Speech
         End If
         ' 定位文字
         With wrApp.Find
-            .Text = _LanguageText
+            ' Word searches for at most 255 characters, so a longer sentence is found by its start
+            ' and selected whole.
+            .Text = Strings.Left(_LanguageText, 255)
             .Forward = True '向下搜索
             ' Without wrapping the search never jumps back to earlier text. A sentence that is not
             ' found leaves the range where it was for the next search.
@@ -545,7 +548,7 @@ Public Class Speech
             .MatchAllWordForms = False    ' 设为True，则搜索时，会替换同根词，如搜索”sit”，还将搜索到”sits”，”sat” 及”sitting”
             If .Execute() Then
                 Dim startIndex As Integer = wrApp.Start
-                Dim endIndex As Integer = wrApp.End
+                Dim endIndex As Integer = startIndex + _LanguageText.Length
                 ' 更新 wrApp 的范围以包含找到的文本
                 wrApp.SetRange(startIndex, endIndex)
                 wrApp.Select()
@@ -616,11 +619,16 @@ Public Class Speech
         ' A separate synthesizer writes to the file, so the shared one used for playback is not
         ' touched.
         Dim Synthesizer = New SpeechSynthesizer(config, OutputConfig)
-        ShowSynthesisResult(Await Synthesizer.SpeakSsmlAsync(GetssmlString(SelectText)))
+        ' Both are released before the file is opened or inserted, so it is complete and no longer held.
+        Try
+            ShowSynthesisResult(Await Synthesizer.SpeakSsmlAsync(GetssmlString(SelectText)))
+        Finally
+            Synthesizer.Dispose()
+            OutputConfig.Dispose()
+        End Try
         If FilePath Is Nothing Then
             Process.Start(StringTable.Lookup(401771247), StringTable.Lookup(401797956) & OutputPath)
         End If
-        Synthesizer.Dispose()
         Return Nothing
     End Function
     ''' <summary>
@@ -649,6 +657,8 @@ Public Class Speech
         GetWord()
         If SelectText = String.Empty Then
             Module1.ShowToast(StringTable.Lookup(401791905), StringTable.Lookup(401783296))
+            SpeakButton.Text = "重置"
+            IsSpeaking = False
             Exit Sub
         End If
         '遍历每个分句，进行朗读
@@ -727,8 +737,8 @@ Public Class Speech
             ' Awaited so the file exists before it is inserted.
             Await SynthesizeToFile(OSrc)
             ' The file is embedded rather than linked, so the presentation does not depend on the
-            ' temp file.
-            Module1.PowerPointApp.ActiveWindow.View.Slide.Shapes.AddPicture(OSrc, LinkToFile:=Microsoft.Office.Core.MsoTriState.msoFalse, SaveWithDocument:=Microsoft.Office.Core.MsoTriState.msoTrue, Left:=100, Top:=100)
+            ' temp file. Without a key no file was written, and there is nothing to insert.
+            If IO.File.Exists(OSrc) Then Module1.PowerPointApp.ActiveWindow.View.Slide.Shapes.AddMediaObject2(OSrc, LinkToFile:=Microsoft.Office.Core.MsoTriState.msoFalse, SaveWithDocument:=Microsoft.Office.Core.MsoTriState.msoTrue, Left:=100, Top:=100, Width:=-1, Height:=-1)
         Else
             Module1.ShowToast(StringTable.Lookup(401799789), StringTable.Lookup(401783296))
         End If

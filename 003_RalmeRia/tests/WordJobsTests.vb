@@ -114,6 +114,26 @@ Public Class WordJobsTests
     End Sub
 
     <Fact>
+    Public Sub SpeechSelectsALongSentenceWholeAndSpeaksAVoicesLanguageCode()
+        Ini.Sets("401783332", "401781832", "key", "", True)
+        ' A sentence longer than the 255 characters that Word's search takes: periods do not end it.
+        Dim sentence = String.Join(" ", Enumerable.Repeat("Read this.", 30))
+        Using run = Open(sentence & vbCr)
+            run.Press("Speech")
+            Dim speech = Window(run, "Speech")
+            Dim speak = HostRun.Find(Of AntdUI.Button)(speech, "SpeakButton")
+            Click(run, speak)
+            Assert.True(run.Until(Function() speak.Text = "重置"))
+            Assert.Equal(sentence, run.Run(Function() App(run).Selection.Text))
+            ' The fifth voice's style list is looked-up text 401789991, the code that LanguageDictionary names 401790002.
+            Assert.Equal("401789991", run.Run(Function()
+                                                  HostRun.Find(Of AntdUI.Select)(speech, "VoiceSelect").SelectedIndex = 4
+                                                  Return GetType(Speech).GetField("StyleText", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(speech)
+                                              End Function))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TableBuilderFillsATableWithSums()
         Using run = Open(String.Empty)
             run.Press("TableBuilderForm")

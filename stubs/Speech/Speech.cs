@@ -71,11 +71,15 @@ namespace Microsoft.CognitiveServices.Speech
 
 namespace Microsoft.CognitiveServices.Speech.Audio
 {
-    public class AudioConfig
+    public class AudioConfig : IDisposable
     {
         public static AudioConfig FromWavFileOutput(string filename)
         {
             return new AudioConfig();
+        }
+
+        public void Dispose()
+        {
         }
     }
 }

@@ -430,7 +430,14 @@ namespace Microsoft.Office.Interop.Word
             Forward = true;
         }
 
-        public string Text { get; set; }
+        private string findText;
+
+        /// <summary>The text to find: as in Word, one longer than 255 characters is refused.</summary>
+        public string Text
+        {
+            get { return findText; }
+            set { findText = value.Length <= 255 ? value : throw new COMException("The string parameter is too long."); }
+        }
 
         public Replacement Replacement { get; private set; }
 
