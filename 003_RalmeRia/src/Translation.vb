@@ -198,7 +198,7 @@ Public Class Translation
                 '空行
                 If BeginType = 1 Then
                     '如果是逐句插入，就需要保留空行
-                    translatedParts.Add(String.Empty)
+                    translatedParts.Add(vbCr)
                 End If
                 '如果是全文插入就不需要保留空行
                 Continue For

@@ -388,12 +388,13 @@ Public Class WordJobsTests
         Ini.Sets("Ini_Translation", "Ini_App_ID", "app", "", True)
         Ini.Sets("Ini_Translation", "Ini_App_Key", "key", "", True)
         Ini.Sets("Translation", "插入方式", 1, "", True)
-        Using run = Open("你好" & vbCr & "世界" & vbCr)
+        Using run = Open("你好" & vbCr & vbCr & "世界" & vbCr)
             Auth.Auths("翻译") = 1
             run.Press("Translation")
             Click(run, HostRun.Find(Of AntdUI.Button)(Window(run, "Translation"), "Button1"))
-            Assert.True(run.Until(Function() Document(run).Paragraphs.Count = 4))
-            Assert.Equal("你好" & vbCr & "世界" & vbCr & "hello" & vbCr & "world" & vbCr, Text(run))
+            ' The blank line is kept among the translations.
+            Assert.True(run.Until(Function() Document(run).Paragraphs.Count = 6))
+            Assert.Equal("你好" & vbCr & vbCr & "世界" & vbCr & "hello" & vbCr & vbCr & "world" & vbCr, Text(run))
         End Using
     End Sub
 
