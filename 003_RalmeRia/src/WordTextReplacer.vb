@@ -13,7 +13,7 @@ Friend NotInheritable Class WordTextReplacer
                 Dim reg = New Regex(s)
                 If reg.IsMatch(Mytext) Then
                     Dim rp = RegExpValue(c)
-                    If rp.Substring(0, 3) = StringTable.Lookup(401749904) Then
+                    If Left(rp, 3) = StringTable.Lookup(401749904) Then
                         Dim rps As String() = rp.Split(","c)
                         Mytext = reg.Replace(Mytext, Function(mh)
                                                          Dim gr As Integer = BKMath.Str2Int(rps(1).Replace(StringTable.Lookup(401770582), String.Empty))
@@ -21,7 +21,7 @@ Friend NotInheritable Class WordTextReplacer
                                                          Dim newv As String = BKMath.NumberToChinese(BKMath.Str2Int(v))
                                                          Return rps(2).Replace(StringTable.Lookup(401749992), newv)
                                                      End Function)
-                    ElseIf rp.Substring(0, 3) = StringTable.Lookup(401749914) Then
+                    ElseIf Left(rp, 3) = StringTable.Lookup(401749914) Then
                         Dim rps As String() = rp.Split(","c)
                         Mytext = reg.Replace(Mytext, Function(mh)
                                                          Dim gr As Integer = BKMath.Str2Int(rps(1).Replace(StringTable.Lookup(401770582), String.Empty))
