@@ -157,15 +157,15 @@ Friend NotInheritable Class SettingsForm
             Case 0
                 FontDialog.Font = New Font(Ini.Gets(文件名_软件设置, i + 键名_软件设置_自定文字表格内字体, "", "", ""), CInt(Ini.Gets(文件名_软件设置, i + 键名_软件设置_自定文字字号, 22, "", "")), FontStyle.Regular)
             Case Else
-                FontDialog.Font = New Font(Ini.Gets(文件名_软件设置, i + 键名_软件设置_自定文字表格内字体, "", "", ""), CInt(Ini.Gets(文件名_软件设置, i + 键名_软件设置_自定文字字号, 22, "", "")), FontStyle.Bold)
+                FontDialog.Font = New Font(Ini.Gets(文件名_软件设置, i + 键名_软件设置_自定文字表格内字体, "", "", ""), CInt(Ini.Gets(文件名_软件设置, i + 键名_软件设置_自定文字字号, 22, "", "")), CType(CInt(Ini.Gets(文件名_软件设置, i + 键名_软件设置_自定义字体名, CType(0, String), "", "")), FontStyle))
         End Select
         ' The values are saved whether or not the dialog was confirmed. On cancel, the preset font
         ' is written back unchanged.
         FontDialog.ShowDialog()
         Ini.Sets(文件名_软件设置, i + 键名_软件设置_自定文字表格内字体, FontDialog.Font.Name, "", True)
         Ini.Sets(文件名_软件设置, i + 键名_软件设置_自定文字字号, FontDialog.Font.Size, "", True)
-        ' The style is stored as its number, for example Bold is "1" and Italic is "2". On
-        ' reading, 0 gives Regular and any other value gives Bold.
+        ' The style is stored as its number, for example Bold is "1" and Italic is "2", and is
+        ' read back as that style.
         Ini.Sets(文件名_软件设置, i + 键名_软件设置_自定义字体名, CType(FontDialog.Font.Style, String), "", True)
     End Sub
 

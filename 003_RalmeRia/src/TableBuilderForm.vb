@@ -116,11 +116,13 @@ Friend NotInheritable Class TableBuilderForm
         CustomUndoRecord.StartCustomRecord(StringTable.Lookup(401800677))
         If FooLang.Length < 1 Then
             ShowToast(StringTable.Lookup(401800595), StringTable.Lookup(401783296))
+            CustomUndoRecord.EndCustomRecord()
             Exit Sub
         End If
 
         If WordApp.Selection.Information(WdInformation.wdWithInTable) = True Then
             ShowToast(StringTable.Lookup(401800624), StringTable.Lookup(401783296))
+            CustomUndoRecord.EndCustomRecord()
             Exit Sub
         End If
 

@@ -144,6 +144,13 @@ Public Class frmSportSet
         LevelTrackBar.Value = LLL1
     End Sub
 
+    Private Sub frmSportSet_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        ' The keys that the load opened or created are closed with the form.
+        StudentRegistry.Close()
+        StudentSetting.Close()
+        StudentTimer.Close()
+    End Sub
+
     Private Sub LevelTrackBar_Scroll(sender As Object, e As EventArgs) Handles LevelTrackBar.Scroll
         ' SetToolTip takes a string, so the integer value is converted for display.
         ToolTip.SetToolTip(LevelTrackBar, LevelTrackBar.Value)
