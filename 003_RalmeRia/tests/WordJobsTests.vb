@@ -114,6 +114,26 @@ Public Class WordJobsTests
     End Sub
 
     <Fact>
+    Public Sub SpeechSelectsALongSentenceWholeAndSpeaksAVoicesLanguageCode()
+        Ini.Sets("401783332", "401781832", "key", "", True)
+        ' A sentence longer than the 255 characters that Word's search takes: periods do not end it.
+        Dim sentence = String.Join(" ", Enumerable.Repeat("Read this.", 30))
+        Using run = Open(sentence & vbCr)
+            run.Press("Speech")
+            Dim speech = Window(run, "Speech")
+            Dim speak = HostRun.Find(Of AntdUI.Button)(speech, "SpeakButton")
+            Click(run, speak)
+            Assert.True(run.Until(Function() speak.Text = "重置"))
+            Assert.Equal(sentence, run.Run(Function() App(run).Selection.Text))
+            ' The fifth voice's style list is looked-up text 401789991, the code that LanguageDictionary names 401790002.
+            Assert.Equal("401789991", run.Run(Function()
+                                                  HostRun.Find(Of AntdUI.Select)(speech, "VoiceSelect").SelectedIndex = 4
+                                                  Return GetType(Speech).GetField("StyleText", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(speech)
+                                              End Function))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TableBuilderFillsATableWithSums()
         Using run = Open(String.Empty)
             run.Press("TableBuilderForm")
@@ -312,6 +332,17 @@ Public Class WordJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SuperReplaceByPatternLeavesTextThatDiffersInCase()
+        Using run = Open("Ab ab" & vbCr)
+            run.Run(Function()
+                        Call New ScriptObjectWord().SuperReplace("[{""Old"":""a[b]"",""_New"":""x"",""Rex"":true}]")
+                        Return True
+                    End Function)
+            Assert.Equal("Ab x" & vbCr, Text(run))
+        End Using
+    End Sub
+
     ' The rules the jobs rest on.
 
     <Fact>
@@ -357,12 +388,13 @@ Public Class WordJobsTests
         Ini.Sets("Ini_Translation", "Ini_App_ID", "app", "", True)
         Ini.Sets("Ini_Translation", "Ini_App_Key", "key", "", True)
         Ini.Sets("Translation", "插入方式", 1, "", True)
-        Using run = Open("你好" & vbCr & "世界" & vbCr)
+        Using run = Open("你好" & vbCr & vbCr & "世界" & vbCr)
             Auth.Auths("翻译") = 1
             run.Press("Translation")
             Click(run, HostRun.Find(Of AntdUI.Button)(Window(run, "Translation"), "Button1"))
-            Assert.True(run.Until(Function() Document(run).Paragraphs.Count = 4))
-            Assert.Equal("你好" & vbCr & "世界" & vbCr & "hello" & vbCr & "world" & vbCr, Text(run))
+            ' The blank line is kept among the translations.
+            Assert.True(run.Until(Function() Document(run).Paragraphs.Count = 6))
+            Assert.Equal("你好" & vbCr & vbCr & "世界" & vbCr & "hello" & vbCr & vbCr & "world" & vbCr, Text(run))
         End Using
     End Sub
 
