@@ -159,30 +159,30 @@ Public Class Prototype
             ' Full-width commas count as separators, so "1，3,5" becomes "1,3,5".
             imagepath = imagepath.Replace("，"c, ","c)
             For Each va As String In imagepath.Split(","c)
-                                                        Dim num% = BKMath.Str2Int(va)
-                                                        ' Numbers outside 1..Slides.Count export nothing but
-                                                        ' still advance the progress.
-                                                        If num > 0 And num <= objPresentation.Slides.Count Then
-                                                            Dim newFilePath As String = TempDir & $"\d{num}.png"
-                                                            objPresentation.Slides(num).Export(newFilePath, "png", 0, 0)
-                                                            ImageFiles.Add(newFilePath)
-                                                        End If
-                                                        ImageIndex += 1
-                                                        ' Exporting fills 90% of the bar. For example, 2 of
-                                                        ' 4 entries gives 2 / 4 * 0.9 = 0.45. Later steps
-                                                        ' set 95%, 98% and 100%.
-                                                        Await Task.Run(Sub() NewFormFunctions.SetProgressValue(Progress1, ImageIndex / imagepath.Split(","c).Length * 0.9))
+                Dim num% = BKMath.Str2Int(va)
+                ' Numbers outside 1..Slides.Count export nothing but
+                ' still advance the progress.
+                If num > 0 And num <= objPresentation.Slides.Count Then
+                    Dim newFilePath As String = TempDir & $"\d{num}.png"
+                    objPresentation.Slides(num).Export(newFilePath, "png", 0, 0)
+                    ImageFiles.Add(newFilePath)
+                End If
+                ImageIndex += 1
+                ' Exporting fills 90% of the bar. For example, 2 of
+                ' 4 entries gives 2 / 4 * 0.9 = 0.45. Later steps
+                ' set 95%, 98% and 100%.
+                Await Task.Run(Sub() NewFormFunctions.SetProgressValue(Progress1, ImageIndex / imagepath.Split(","c).Length * 0.9))
             Next
         Else
             '一份文件填满所有页面
             Dim SlideCount% = BKMath.Str2Int(objPresentation.Slides.Range.Count)
             ' The slides are 1-based, so this covers slides 1..SlideCount.
             For v As Integer = 1 To SlideCount
-                                                Dim newFilePath As String = TempDir & $"\d{v}.png"
-                                                objPresentation.Slides(v).Export(newFilePath, "png", 0, 0)
-                                                ImageFiles.Add(newFilePath)
-                                                ImageIndex += 1
-                                                Await Task.Run(Sub() NewFormFunctions.SetProgressValue(Progress1, ImageIndex / SlideCount * 0.9))
+                Dim newFilePath As String = TempDir & $"\d{v}.png"
+                objPresentation.Slides(v).Export(newFilePath, "png", 0, 0)
+                ImageFiles.Add(newFilePath)
+                ImageIndex += 1
+                Await Task.Run(Sub() NewFormFunctions.SetProgressValue(Progress1, ImageIndex / SlideCount * 0.9))
             Next
         End If
         If ImageFiles.Count < 1 Then
