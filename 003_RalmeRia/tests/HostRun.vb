@@ -15,13 +15,35 @@ Public NotInheritable Class HostRun
     Private Shared ReadOnly licence As String = StartServer(Function(port) New LicenceServer.Server(port))
 
     ''' <summary>Starts a stand-in server on a port that nothing listens on now and gives its address.</summary>
-    Friend Shared Function StartServer(start As Func(Of Integer, Object)) As String
+    Private Shared Function StartServer(start As Func(Of Integer, Object)) As String
         Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         probe.Start()
         Dim port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
         probe.Stop()
         start(port)
         Return $"http://127.0.0.1:{port}/"
+    End Function
+
+    ''' <summary>Starts a local HTTP server on a free port that hands each request to answer, until it is closed.</summary>
+    Friend Shared Function Listen(answer As Action(Of Net.HttpListenerContext)) As Net.HttpListener
+        Dim listener As Net.HttpListener = Nothing
+        StartServer(Function(port)
+                        listener = New Net.HttpListener()
+                        listener.Prefixes.Add($"http://127.0.0.1:{port}/")
+                        listener.Start()
+                        Return listener
+                    End Function)
+        Threading.ThreadPool.QueueUserWorkItem(
+            Sub(state)
+                Try
+                    While True
+                        answer(listener.GetContext())
+                    End While
+                Catch ex As Exception
+                    ' Closed.
+                End Try
+            End Sub)
+        Return listener
     End Function
 
     Private Shared Function StartUiThread() As Form

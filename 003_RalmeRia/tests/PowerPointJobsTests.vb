@@ -22,21 +22,26 @@ Public Class PowerPointJobsTests
         End Using
     End Function
 
+    ''' <summary>Clips slide 1's picture into across × down tiles with PPTImageClip and gives the tiles.</summary>
+    Private Shared Function Clip(run As HostRun, across As Integer, down As Integer) As List(Of PowerPoint.Shape)
+        Dim slide = run.Run(Function() Deck(run).Slides(1))
+        run.Answering(Sub() slide.Shapes("Picture 1").Select())
+        run.Press("PPTImageClip")
+        Dim button = run.Run(Function()
+                                 Dim form = Application.OpenForms.OfType(Of PPTImageClip)().Single()
+                                 HostRun.Find(Of AntdUI.InputNumber)(form, "InputNumberW").Value = across
+                                 HostRun.Find(Of AntdUI.InputNumber)(form, "InputNumberH").Value = down
+                                 Return HostRun.Find(Of AntdUI.Button)(form, "Button1")
+                             End Function)
+        run.Answering(Sub() button.PerformClick())
+        Assert.True(run.Until(Function() slide.Shapes.Count = 1 + across * down AndAlso button.Enabled))
+        Return run.Run(Function() slide.Shapes.Cast(Of PowerPoint.Shape)().Where(Function(s) s.Type = MsoShapeType.msoPicture).ToList())
+    End Function
+
     <Fact>
     Public Sub ImageClipPutsTilesOfThePictureInItsPlace()
         Using run As New HostRun("PowerPoint")
-            Dim slide = run.Run(Function() Deck(run).Slides(1))
-            run.Answering(Sub() slide.Shapes("Picture 1").Select())
-            run.Press("PPTImageClip")
-            Dim button = run.Run(Function()
-                                     Dim form = Application.OpenForms.OfType(Of PPTImageClip)().Single()
-                                     HostRun.Find(Of AntdUI.InputNumber)(form, "InputNumberW").Value = 2
-                                     HostRun.Find(Of AntdUI.InputNumber)(form, "InputNumberH").Value = 2
-                                     Return HostRun.Find(Of AntdUI.Button)(form, "Button1")
-                                 End Function)
-            run.Answering(Sub() button.PerformClick())
-            Assert.True(run.Until(Function() slide.Shapes.Count = 5 AndAlso button.Enabled))
-            Dim tiles = run.Run(Function() slide.Shapes.Cast(Of PowerPoint.Shape)().Where(Function(s) s.Type = MsoShapeType.msoPicture).ToList())
+            Dim tiles = Clip(run, 2, 2)
             Assert.Equal({60.0F, 300.0F, 60.0F, 300.0F}, tiles.Select(Function(t) t.Left))
             Assert.Equal({60.0F, 60.0F, 240.0F, 240.0F}, tiles.Select(Function(t) t.Top))
             Assert.All(tiles, Sub(t) Assert.Equal({240.0F, 180.0F}, {t.Width, t.Height}))
@@ -48,19 +53,8 @@ Public Class PowerPointJobsTests
     <Fact>
     Public Sub ImageClipCutsAcrossAndDownAsTheCountsSay()
         Using run As New HostRun("PowerPoint")
-            Dim slide = run.Run(Function() Deck(run).Slides(1))
-            run.Answering(Sub() slide.Shapes("Picture 1").Select())
-            run.Press("PPTImageClip")
             ' 横向 2 and 纵向 3: two tiles across, three down.
-            Dim button = run.Run(Function()
-                                     Dim form = Application.OpenForms.OfType(Of PPTImageClip)().Single()
-                                     HostRun.Find(Of AntdUI.InputNumber)(form, "InputNumberW").Value = 2
-                                     HostRun.Find(Of AntdUI.InputNumber)(form, "InputNumberH").Value = 3
-                                     Return HostRun.Find(Of AntdUI.Button)(form, "Button1")
-                                 End Function)
-            run.Answering(Sub() button.PerformClick())
-            Assert.True(run.Until(Function() slide.Shapes.Count = 7 AndAlso button.Enabled))
-            Dim tiles = run.Run(Function() slide.Shapes.Cast(Of PowerPoint.Shape)().Where(Function(s) s.Type = MsoShapeType.msoPicture).ToList())
+            Dim tiles = Clip(run, 2, 3)
             Assert.All(tiles, Sub(t) Assert.Equal({240.0F, 120.0F}, {t.Width, t.Height}))
         End Using
     End Sub

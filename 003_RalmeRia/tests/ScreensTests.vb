@@ -150,16 +150,8 @@ Public Class ScreensTests
 
     <Fact>
     Public Sub ALicenceAnswerProvedFromWhatThisSourceHoldsGrantsNothing()
-        Dim listener As Net.HttpListener = Nothing
-        Dim address = HostRun.StartServer(Function(port)
-                                              listener = New Net.HttpListener()
-                                              listener.Prefixes.Add($"http://127.0.0.1:{port}/")
-                                              listener.Start()
-                                              Return listener
-                                          End Function)
-        Threading.ThreadPool.QueueUserWorkItem(
-            Sub(state)
-                Dim context = listener.GetContext()
+        Dim listener = HostRun.Listen(
+            Sub(context)
                 ' The proof that a server could build without the vendor's secret: the looked-up text as the
                 ' stand-in gives it, the day number, the token and the version.
                 Dim d = CStr(DateDiff("d", "2021-8-8", Now))
@@ -170,7 +162,7 @@ Public Class ScreensTests
             End Sub)
         Dim server = Ini.Gets("API_SERVER", "AUTH", "", "", "")
         Try
-            Ini.Sets("API_SERVER", "AUTH", address, "", True)
+            Ini.Sets("API_SERVER", "AUTH", listener.Prefixes.First(), "", True)
             Dim check = GetType(ScriptObject).Assembly.GetType("RalmeRia.RibbonVisible").GetMethod("CheckForUpdate")
             Assert.Equal(New Object() {False, ""}, CType(check.Invoke(Nothing, Nothing), Object()))
         Finally

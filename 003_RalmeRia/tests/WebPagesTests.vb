@@ -80,27 +80,14 @@ Public Class WebPagesTests
 
     <Fact>
     Public Sub ANetFileThatAPageOpensIsSavedUnderItsNameInTheTempFolder()
-        Dim listener As Net.HttpListener = Nothing
-        Dim address = HostRun.StartServer(Function(port)
-                                              listener = New Net.HttpListener()
-                                              listener.Prefixes.Add($"http://127.0.0.1:{port}/")
-                                              listener.Start()
-                                              Return listener
-                                          End Function)
-        Threading.ThreadPool.QueueUserWorkItem(
-            Sub(state)
-                Try
-                    While True
-                        Dim context = listener.GetContext()
-                        context.Response.AddHeader("Content-Disposition", "attachment; filename=""report.txt""")
-                        Dim body = System.Text.Encoding.UTF8.GetBytes("report")
-                        context.Response.OutputStream.Write(body, 0, body.Length)
-                        context.Response.Close()
-                    End While
-                Catch ex As Exception
-                    ' Closed.
-                End Try
+        Dim listener = HostRun.Listen(
+            Sub(context)
+                context.Response.AddHeader("Content-Disposition", "attachment; filename=""report.txt""")
+                Dim body = System.Text.Encoding.UTF8.GetBytes("report")
+                context.Response.OutputStream.Write(body, 0, body.Length)
+                context.Response.Close()
             End Sub)
+        Dim address = listener.Prefixes.First()
         Try
             Using run As New HostRun()
                 Dim host = CType(run.Run(AddressOf HostObject), ScriptObject)
