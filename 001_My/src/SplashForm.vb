@@ -24,7 +24,7 @@ Public Class SplashForm
             Return cp
         End Get
     End Property
-    Private Sub initialize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SplashForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' A result of 0 counts as no access. Closing the main form here ends the application.
         If JalneVel.Auth.getAccess("", False) = 0 Then
@@ -54,11 +54,6 @@ Public Class SplashForm
         ' SendWait goes to the window that has keyboard focus. This form is not yet shown while
         ' Load runs.
         SendKeys.SendWait("{F2}")
-
-    End Sub
-
-
-    Private Sub ma_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
     End Sub
 End Class
