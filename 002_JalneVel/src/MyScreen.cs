@@ -1,8 +1,5 @@
-using Microsoft.VisualBasic.CompilerServices;
-using Newtonsoft.Json.Linq;
 using System;
 using System.Drawing;
-using System.IO.Compression;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 
@@ -101,20 +98,14 @@ namespace JalneVel
                     }
                     catch (Exception ex)
                     {
-                        ProjectData.SetProjectError(ex);
-                        var ex2 = ex;
-                        Log.Err(ex2, true);
+                        Log.Err(ex, true);
                         result = 1.0;
-                        ProjectData.ClearProjectError();
                     }
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var ex2 = ex;
-                Log.Err(ex2, true);
+                Log.Err(ex, true);
                 result = 1.0;
-                ProjectData.ClearProjectError();
             }
 
             return result;

@@ -1,4 +1,3 @@
-using Microsoft.VisualBasic.CompilerServices;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using System;
@@ -6,7 +5,6 @@ using System.Collections.Generic;
 using System.IO;
 using System.IO.Compression;
 using System.Net;
-using System.Net.Sockets;
 using System.Text;
 
 namespace JalneVel
@@ -28,7 +26,6 @@ namespace JalneVel
         /// </summary>
         public static string GetCity(string Name)
         {
-            WebResponse webResponse;
             // The name is URL-encoded so spaces and Chinese characters survive in the query
             // string.
             var link = Ini.Gets("API_SERVER", "DISTRICT", "https://restapi.amap.com/v3/config/district", string.Empty, string.Empty) + "?keywords=" + WebUtility.UrlEncode(Name) + "&subdistrict=2&showbiz=false&key=YOUR_AMAP_KEY";
@@ -39,32 +36,32 @@ namespace JalneVel
             hwr.Timeout = 30000;
             // A non-success HTTP status or a timeout after 30 seconds throws WebException out of
             // this method, because it has no handler.
-            webResponse = hwr.GetResponse();
-            var text = webResponse.Headers["Content-Encoding"];
-            var text2 = string.Empty;
+            var webResponse = hwr.GetResponse();
+            var contentEncoding = webResponse.Headers["Content-Encoding"];
+            string body;
             // The body is decompressed by hand because this request does not enable automatic
             // decompression.
-            if (string.Equals(text, "gzip", StringComparison.OrdinalIgnoreCase))
+            if (string.Equals(contentEncoding, "gzip", StringComparison.OrdinalIgnoreCase))
             {
                 using (var gzipStream = new GZipStream(webResponse.GetResponseStream(), CompressionMode.Decompress))
                 using (var streamReader = new StreamReader(gzipStream, Encoding.UTF8))
                 {
-                    text2 = streamReader.ReadToEnd();
+                    body = streamReader.ReadToEnd();
                 }
             }
             else
             {
-                using (var streamReader2 = new StreamReader(webResponse.GetResponseStream()))
+                using (var streamReader = new StreamReader(webResponse.GetResponseStream()))
                 {
-                    text2 = streamReader2.ReadToEnd();
+                    body = streamReader.ReadToEnd();
                 }
             }
 
-            var jobject = (JObject)JsonConvert.DeserializeObject(text2);
+            var jobject = (JObject)JsonConvert.DeserializeObject(body);
             string result;
             // A status of "1" means success. Only then is districts read, and the first match's
             // adcode is returned. An empty districts array would throw here.
-            if (Operators.CompareString(jobject["status"].ToString(), "1", false) == 0)
+            if (jobject["status"].ToString() == "1")
             {
                 result = jobject["districts"][0]["adcode"].ToString();
             }
@@ -88,9 +85,8 @@ namespace JalneVel
         public static string GetFontCopyRight(string FontName)
         {
             string result;
-            // An empty name returns empty text without a request. A null name is not equal to
-            // empty under CompareString, so it goes on to the lookup.
-            if (Operators.CompareString(FontName, string.Empty, false) == 0)
+            // An empty or null name returns empty text without a request.
+            if (string.IsNullOrEmpty(FontName))
             {
                 result = string.Empty;
             }
@@ -114,20 +110,19 @@ namespace JalneVel
                 WebResponse webResponse = hwr.GetResponse();
                 try
                 {
-                    string value = string.Empty;
-                    Stream responseStream = webResponse.GetResponseStream();
-                    StreamReader streamReader = new StreamReader(responseStream, Encoding.UTF8);
-                    try
+                    string value;
+                    var responseStream = webResponse.GetResponseStream();
+                    using (var streamReader = new StreamReader(responseStream, Encoding.UTF8))
                     {
                         var text = streamReader.ReadToEnd();
                         // The service returns "-1b" and "nofont" as sentinel bodies. These are
                         // mapped to an info link or a "no information" message, and the mapped
                         // text is cached.
-                        if (Operators.CompareString(text, "-1b", false) == 0)
+                        if (text == "-1b")
                         {
                             value = "https://info.example/e/action/ShowInfo.php?classid=4&id=131";
                         }
-                        else if (Operators.CompareString(text, "nofont", false) == 0)
+                        else if (text == "nofont")
                         {
                             value = "暂无关于此字体的任何信息。请再试换一个字体名称查询。";
                         }
@@ -140,24 +135,15 @@ namespace JalneVel
                         // check.
                         fontCopyRight.Add(FontName, value);
                     }
-                    finally
-                    {
-                        if (streamReader != null)
-                        {
-                            ((IDisposable)streamReader).Dispose();
-                        }
-                    }
 
                     responseStream.Close();
                     result = value;
                 }
-                catch (WebException ex)
+                catch (WebException)
                 {
-                    ProjectData.SetProjectError(ex);
                     // Read errors give a user-facing message, which is not cached, so the next
                     // call tries again.
                     result = "连接字体服务器或读取数据时出现错误，也许是你的网络环境有问题。";
-                    ProjectData.ClearProjectError();
                 }
                 finally
                 {
@@ -176,8 +162,8 @@ namespace JalneVel
         public static JObject GetWordSvg(string Word)
         {
             JObject result;
-            // An empty word returns null without a request; results are cached per exact word.
-            if (Operators.CompareString(Word, string.Empty, false) == 0)
+            // An empty or null word returns null without a request; results are cached per exact word.
+            if (string.IsNullOrEmpty(Word))
             {
                 result = null;
             }
@@ -195,36 +181,22 @@ namespace JalneVel
                 hwr.Headers.Add("API", data);
                 hwr.Timeout = 30000;
                 WebResponse webResponse = hwr.GetResponse();
-                JObject jobject;
                 try
                 {
-                    jobject = null;
-                    Stream responseStream = webResponse.GetResponseStream();
-                    StreamReader streamReader = new StreamReader(responseStream, Encoding.UTF8);
-                    try
+                    using (var streamReader = new StreamReader(webResponse.GetResponseStream(), Encoding.UTF8))
                     {
                         var value = streamReader.ReadToEnd();
                         // Only WebException is caught. Invalid JSON, or a body that is not a JSON
                         // object, throws to the caller and is not cached.
-                        jobject = (JObject)JsonConvert.DeserializeObject(value);
+                        var jobject = (JObject)JsonConvert.DeserializeObject(value);
                         getWordSvgDic.Add(Word, jobject);
                         result = jobject;
-                    }
-                    finally
-                    {
-                        if (streamReader != null)
-                        {
-                            ((IDisposable)streamReader).Dispose();
-                        }
                     }
                 }
                 catch (WebException ex)
                 {
-                    ProjectData.SetProjectError(ex);
-                    var ex2 = ex;
-                    Log.Err(ex2, true);
+                    Log.Err(ex, true);
                     result = null;
-                    ProjectData.ClearProjectError();
                 }
                 finally
                 {
