@@ -5,7 +5,7 @@ Friend Module FormExtensions
     ''' Shows form in a task pane of the host titled target; False when the host gave no task pane.
     ''' </summary>
     <Extension>
-    Public Function cbb(form As Form, target As String, url As String) As Boolean
+    Public Function ShowInTaskPane(form As Form, target As String, url As String) As Boolean
         If TaskPanes Is Nothing Then Return False
         form.TopLevel = False
         form.FormBorderStyle = FormBorderStyle.None

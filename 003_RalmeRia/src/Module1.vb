@@ -37,17 +37,17 @@ Module Module1
             ' ShowFormInHost instead of a separate window.
             If Ini.Gets(StringTable.Lookup(401800472), StringTable.Lookup(401800461), 1, String.Empty, String.Empty) = 1 And mode = 1 Then
                 ShowFormInHost(newForm, target, url)
-            ElseIf TypeOf newForm Is gw Then
+            ElseIf TypeOf newForm Is WebPageForm Then
                 Dim formsCollection As FormCollection = Application.OpenForms
 
-                Dim formType As Type = GetType(gw)
-                ' Only one gw window is kept. A live one is brought forward and moved to url, and
+                Dim formType As Type = GetType(WebPageForm)
+                ' Only one WebPageForm window is kept. A live one is brought forward and moved to url, and
                 ' newForm is left unshown.
                 For Each form As Object In formsCollection
                     If formType.IsInstanceOfType(form) And Not form.IsDisposed Then
                         Trace.WriteLine($"正在复用窗口:{formType.Name} Tag:{form.Tag}")
-                        Dim w = DirectCast(form, gw)
-                        w.bwc()
+                        Dim w = DirectCast(form, WebPageForm)
+                        w.BringBack()
                         w.BringToFront()
                         SourceUrl = url
                         LoadSource()
@@ -62,7 +62,7 @@ Module Module1
         End Try
     End Sub
     Public Function ShowFormInHost(form As Form, target As String, url As String) As Boolean
-        Return form.cbb(target, url)
+        Return form.ShowInTaskPane(target, url)
     End Function
     Public Sub EmbedForm(form As Form, name As String)
         Try
@@ -170,7 +170,7 @@ Module Module1
         End If
         ' Without the browser runtime no page can show: the check asks the user and nothing opens.
         If Not EnsureWebView2Runtime() Then Return
-        Dim t2 As New gw(lang)
+        Dim t2 As New WebPageForm(lang)
         ' webUrl goes to the target parameter, and the page address lang goes to url.
         If webUrl.Length > 0 Then
             ShowOrActivateForm(t2, index, webUrl, lang)

@@ -39,7 +39,7 @@ Public Class WebPagesTests
                 Threading.Thread.Sleep(100)
             Next
             Assert.Equal(before + 1, failedStarts())
-            Assert.Empty(run.Run(Function() Application.OpenForms.OfType(Of gw)().ToList()))
+            Assert.Empty(run.Run(Function() Application.OpenForms.OfType(Of WebPageForm)().ToList()))
             Assert.Empty(run.Run(Function() run.Host.Controls.OfType(Of Panel)().SelectMany(Function(p) p.Controls.OfType(Of BaseControl)()).ToList()))
         End Using
     End Sub

@@ -3,10 +3,10 @@ Imports Microsoft.Web.WebView2.WinForms
 ''' <summary>
 ''' The add-in's web-page window: it shows the add-in's one WebView (WebViewBootstrap) at an address.
 ''' </summary>
-Public Class gw
+Public Class WebPageForm
     Inherits Form
 
-    Friend __n50cf278c456243fb4bc5a13a As WebView2
+    Friend PageView As WebView2
     Private ReadOnly url As String
 
     Public Sub New(url As String)
@@ -18,9 +18,9 @@ Public Class gw
     ''' <summary>Shown, the window takes the WebView, made anew if the last one was disposed, and loads its address into it.</summary>
     Protected Overrides Sub OnLoad(e As EventArgs)
         InitializeWebViewAsync()
-        __n50cf278c456243fb4bc5a13a = WebView
-        __n50cf278c456243fb4bc5a13a.Dock = DockStyle.Fill
-        Controls.Add(__n50cf278c456243fb4bc5a13a)
+        PageView = WebView
+        PageView.Dock = DockStyle.Fill
+        Controls.Add(PageView)
         SourceUrl = url
         ' A new WebView loads the address once it is ready (OnWebViewInitialized); a ready one loads it now.
         If WebView.CoreWebView2 IsNot Nothing Then LoadSource()
@@ -28,7 +28,7 @@ Public Class gw
     End Sub
 
     ''' <summary>Brings the window back: restored, shown and in front.</summary>
-    Public Sub bwc()
+    Public Sub BringBack()
         If WindowState = FormWindowState.Minimized Then WindowState = FormWindowState.Normal
         Show()
         Activate()
