@@ -144,11 +144,11 @@ Public Class ScriptObject
     End Sub
 
     Public Async Sub TTSCheckSpeaker()
-        If QUANEBEX.Speeching Then
-            Await QUANEBEX.SpeechSynthesizer.StopSpeakingAsync()
-            QUANEBEX.Speeching = False
+        If PageSpeech.Speaking Then
+            Await PageSpeech.SpeechSynthesizer.StopSpeakingAsync()
+            PageSpeech.Speaking = False
         End If
-        QUANEBEX.CheckSpeaker()
+        PageSpeech.CheckSpeaker()
     End Sub
 
     ''' <summary>

@@ -3,8 +3,8 @@ Imports Microsoft.CognitiveServices.Speech
 ''' <summary>
 ''' The speech that the web pages' scripts start and stop: one synthesizer shared by them.
 ''' </summary>
-Friend Module QUANEBEX
-    Public Speeching As Boolean = False
+Friend Module PageSpeech
+    Public Speaking As Boolean = False
     Public SpeechSynthesizer As SpeechSynthesizer
 
     ''' <summary>Makes the synthesizer ready with the speech key and region of the settings, as the Speech window does.</summary>
