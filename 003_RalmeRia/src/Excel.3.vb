@@ -21,7 +21,7 @@ Partial Public Class Excel
                     tiqu = False
                 End If
                 Dim tbn() As String = {"科目", "摘要", "凭证号", "日期", "往来单位", "税务编码", "规格", "数量", "单位", "单价", "金额", "税率", "税额", "价税合计", "付款方全称", "付款方账号", "收款方全称", "收款方账号", "原币", "对方往来单位编号", "对方往来单位品名", "对方往来单位数量", "对方往来单位单价"}
-                Loading.Show("准备处理请稍后")
+                Loading.ShowLoading("准备处理请稍后")
                 Dim tRow As Integer = ExcelApp.ActiveSheet.Cells(ExcelApp.ActiveSheet.Rows.Count, "A").End(Microsoft.Office.Interop.Excel.XlDirection.xlUp).Row
                 ' On an empty column, End(xlUp) stops at row 1. Checking A1 tells an empty sheet
                 ' from one with a single filled row, so writing then starts at row 1.
@@ -39,7 +39,7 @@ Partial Public Class Excel
                 tRow += 1
                 Dim s As Integer = 1
                 For Each fn As String In ofd.FileNames
-                    Loading.Show(String.Format("正在处理 {0}/{1}", s, ofd.FileNames.Count()))
+                    Loading.ShowLoading(String.Format("正在处理 {0}/{1}", s, ofd.FileNames.Count()))
                     Dim efty As Boolean = False
                     If UCase(fn.Substring(fn.Length - 3)) = "PDF" Then
                         efty = True
@@ -75,7 +75,7 @@ Partial Public Class Excel
         Catch ex As Exception
             Log.Err(ex, True)
         Finally
-            Loading.Close()
+            Loading.CloseLoading()
         End Try
     End Sub
 
@@ -98,7 +98,7 @@ Partial Public Class Excel
 
             Dim ltrow = fb.Cells.SpecialCells(Microsoft.Office.Interop.Excel.XlCellType.xlCellTypeLastCell).Row
 
-            Loading.Show("正在完善工作表")
+            Loading.ShowLoading("正在完善工作表")
             Dim fzf = New Dictionary(Of String, Integer)
             Dim newWs = ExcelApp.ActiveWorkbook.Sheets.Add(After:=ExcelApp.ActiveWorkbook.Sheets(ExcelApp.ActiveWorkbook.Sheets.Count))
             newWs.Name = fb.Name & StringTable.Lookup(401770676)
@@ -140,14 +140,14 @@ Partial Public Class Excel
                     Next
                 End If
                 ' With st=1, a last row of 101 and eo=0, row 51 shows 50%.
-                Loading.Show(String.Format("正在处理 {0}%", CInt(i / (ltrow - eo - st) * 100)))
+                Loading.ShowLoading(String.Format("正在处理 {0}%", CInt(i / (ltrow - eo - st) * 100)))
             Next
             JalneVel.CToast.Success("指定列顺序推完成")
 
         Catch ex As Exception
             Log.Err(ex, True)
         Finally
-            Loading.Close()
+            Loading.CloseLoading()
         End Try
     End Sub
 End Class

@@ -25,28 +25,4 @@ Friend NotInheritable Class Loading
         If form IsNot Nothing AndAlso Not form.IsDisposed Then form.Close()
         form = Nothing
     End Sub
-
-    Public Shared Sub Show(msg As String)
-        ShowLoading(msg)
-    End Sub
-
-    Public Shared Sub Close()
-        CloseLoading()
-    End Sub
-
-    Public Shared Sub Tip(msg As String)
-        ShowLoading(msg)
-    End Sub
-
-    Public Shared Sub Hide()
-        CloseLoading()
-    End Sub
-
-    Public Shared Sub Text(msg As String)
-        ShowLoading(msg)
-    End Sub
-
-    Public Shared Sub Dispose()
-        CloseLoading()
-    End Sub
 End Class

@@ -203,7 +203,7 @@ Public Class ScriptObject
             If cook = StringTable.Lookup(401786358) Then
                 cook = System.Text.Encoding.Default.GetString(Convert.FromBase64String(JalneVel.Ini.Gets("user", "cookie", String.Empty, String.Empty, String.Empty)))
             End If
-            Loading.Tip("正在下载文件...")
+            Loading.ShowLoading("正在下载文件...")
             contentType = Me.GetContentType(url, referer, cook)
             Dim rad As Integer = New Random().Next(10000, 999999)
             Dim extension As String = contentType.Split({"/"c})(1)
@@ -227,19 +227,19 @@ Public Class ScriptObject
             client.DownloadFileAsync(New Uri(url), tempPath)
             Return Await tcs.Task
         Catch ex As Exception
-            Loading.Hide()
+            Loading.CloseLoading()
             Log.Err(ex, True)
             Dim errorResult As New DownloadResult()
             errorResult.TempFileName = String.Empty
             errorResult.TempFileType = ex.ToString
             Return errorResult
         Finally
-            Loading.Hide()
+            Loading.CloseLoading()
         End Try
     End Function
 
     Friend Sub OnDownloadProgress(sender As Object, e As System.Net.DownloadProgressChangedEventArgs)
-        Loading.Tip(String.Format("{0}%", e.ProgressPercentage))
+        Loading.ShowLoading(String.Format("{0}%", e.ProgressPercentage))
     End Sub
 
     ''' <summary>
@@ -366,7 +366,7 @@ Public Class ScriptObject
         Dim tcs As TaskCompletionSource(Of DownloadResult)
         Try
             Dim cook = System.Text.Encoding.Default.GetString(Convert.FromBase64String(JalneVel.Ini.Gets("user", "cookie", String.Empty, String.Empty, String.Empty)))
-            Loading.Tip("正在下载文件...")
+            Loading.ShowLoading("正在下载文件...")
             Dim FileName As String = Me.GetFileNameFromHeader(CStr(url), StringTable.Lookup(401786274) + Info.AppV, StringTable.Lookup(401786358))
             If FileName = String.Empty Then FileName = New Uri(CStr(url)).LocalPath
             FileName = Path.GetFileName(FileName)
@@ -393,7 +393,7 @@ Public Class ScriptObject
             Log.Err(ex, True)
             Return Nothing
         Finally
-            Loading.Hide()
+            Loading.CloseLoading()
         End Try
     End Function
 

@@ -102,12 +102,12 @@ Public Class ScriptObjectPPT
                 Log.Err(ex, True)
                 ShowToast("插入图片失败：" & imageCacheFile, "")
             Finally
-                Loading.Hide()
+                Loading.CloseLoading()
             End Try
             If File.Exists(imageCacheFile) Then File.Delete(imageCacheFile)
 
         Catch ex As Exception
-            Loading.Hide()
+            Loading.CloseLoading()
             Log.Err(ex, True)
         End Try
 
@@ -145,7 +145,7 @@ Public Class ScriptObjectPPT
             Log.Err(ex, True)
             ShowToast("插入视频失败：" & videoCacheFile, "")
         Finally
-            Loading.Hide()
+            Loading.CloseLoading()
         End Try
 
         If File.Exists(videoCacheFile) Then File.Delete(videoCacheFile)

@@ -254,7 +254,7 @@ Public Class ScriptObjectWord
         Try
 
             Dim sw = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of DataItem))(DataJson)
-            Loading.Text("准备替换数据...")
+            Loading.ShowLoading("准备替换数据...")
 
 
             Dim jd = 1
@@ -277,14 +277,14 @@ Public Class ScriptObjectWord
                         End If
                     Next
                 End If
-                Loading.Text(String.Format("正在进行，进度：{0}%", Math.Round(jd / sw.Count * 100, 0)))
+                Loading.ShowLoading(String.Format("正在进行，进度：{0}%", Math.Round(jd / sw.Count * 100, 0)))
                 jd += 1
             Next
             CToast.Success("替换完毕")
         Catch ex As Exception
             Log.Err(ex, True)
         Finally
-            Loading.Dispose()
+            Loading.CloseLoading()
         End Try
 
     End Sub

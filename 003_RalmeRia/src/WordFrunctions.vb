@@ -24,7 +24,7 @@ Public Class WordFrunctions
         If FBD.ShowDialog = System.Windows.Forms.DialogResult.OK Then
             Path = FBD.SelectedPath & StringTable.Lookup(401771364) & IO.Path.GetFileNameWithoutExtension(WordApp.ActiveDocument.Name) & StringTable.Lookup(401739307)
             Try
-                Loading.Show(StringTable.Lookup(401761498))
+                Loading.ShowLoading(StringTable.Lookup(401761498))
 
                 Dim i As Integer ' 当前页面
 
@@ -33,7 +33,7 @@ Public Class WordFrunctions
                     ' Word page collections are 1-based, so pages 1 through Count are rendered in
                     ' order.
                     For i = 1 To .Count
-                        Loading.Show(String.Format(StringTable.Lookup(401761483), i))
+                        Loading.ShowLoading(String.Format(StringTable.Lookup(401761483), i))
                         ' EnhMetaFileBits comes back late-bound and must be converted to Byte()
                         ' before it can feed a MemoryStream.
                         pageImage = System.Drawing.Image.FromStream(New System.IO.MemoryStream(CType(CTypeDynamic(.Item(i).EnhMetaFileBits, GetType(Byte())), Byte())))
@@ -82,18 +82,18 @@ Public Class WordFrunctions
                         ' that page's temporary PNG on disk.
                         IO.File.Delete(tempFile)
                     Next
-                    Loading.Show(StringTable.Lookup(401761433))
+                    Loading.ShowLoading(StringTable.Lookup(401761433))
                     pdfDoc.Save(Path)
                     pdfDoc.Close()
-                    Loading.Show(StringTable.Lookup(401761456))
+                    Loading.ShowLoading(StringTable.Lookup(401761456))
                     JalneVel.CToast.Success(StringTable.Lookup(401761445))
                     Shell(StringTable.Lookup(401783733) & Path & StringTable.Lookup(401800045), AppWinStyle.NormalFocus)
                 End With
             Catch ex As Exception
                 JalneVel.Log.Err(ex, True)
-                Loading.Hide()
+                Loading.CloseLoading()
             Finally
-                Loading.Hide()
+                Loading.CloseLoading()
             End Try
         End If
     End Sub
