@@ -37,7 +37,7 @@ Public Class BKIconFonts
             Module1.ShowToast("　　已经在保存本图标字体样式设置\t\t\t\t你又点了保存图标字体样式设置\t　\t　你这么喜欢保存本图标字体样式设置吗？", "")
             Return
         End If
-        aSaveMsg = NewFormFunctions.SetButtonState(ButtonOK, NewFormFunctions.ButtonStaute.Working, "请稍候")
+        aSaveMsg = NewFormFunctions.SetButtonState(ButtonOK, NewFormFunctions.ButtonState.Working, "请稍候")
         ' Saved as "R{COLORCSV}G{COLORCSV}B". The load splits on ",", so COLORCSV must stay "," or
         ' reloading breaks.
         JalneVel.Ini.Sets(UserMove.SECTIONICONFONT, UserMove.COLORSKIN, $"{ButtonSkinColor.Value.R}{UserMove.COLORCSV}{ButtonSkinColor.Value.G}{UserMove.COLORCSV}{ButtonSkinColor.Value.B}", , True)
@@ -61,7 +61,7 @@ Public Class BKIconFonts
                            Next
                        End Sub)
 
-        aSaveMsg = NewFormFunctions.SetButtonState(ButtonOK, NewFormFunctions.ButtonStaute.EndWork, "已保存")
+        aSaveMsg = NewFormFunctions.SetButtonState(ButtonOK, NewFormFunctions.ButtonState.EndWork, "已保存")
 
         ' Runs after every category is done, so the ribbon redraws with the new colours.
         Module1.RibbonUi.Invalidate()

@@ -1,6 +1,6 @@
 Imports JalneVel
 Public Class NewFormFunctions
-    Enum ButtonStaute
+    Enum ButtonState
         EndWork
         Working
     End Enum
@@ -24,14 +24,14 @@ Public Class NewFormFunctions
     ''' <summary>
     ''' Returns True only for Working. An empty text keeps the current caption.
     ''' </summary>
-    Friend Shared Function SetButtonState(e As AntdUI.Button, h As ButtonStaute, i As String) As Boolean
+    Friend Shared Function SetButtonState(e As AntdUI.Button, h As ButtonState, i As String) As Boolean
         If i <> String.Empty Then
             e.Text = i
         End If
-        If h = ButtonStaute.Working Then
+        If h = ButtonState.Working Then
             e.Enabled = False
             Return True
-        ElseIf h = ButtonStaute.EndWork Then
+        ElseIf h = ButtonState.EndWork Then
             e.Enabled = True
             Return False
         End If

@@ -30,7 +30,7 @@ Public Class PPTImageClip
             Exit Sub
         End If
         ' 给予独占锁
-        LockFlag = NewFormFunctions.SetButtonState(Button1, NewFormFunctions.ButtonStaute.Working, "图片裁剪中")
+        LockFlag = NewFormFunctions.SetButtonState(Button1, NewFormFunctions.ButtonState.Working, "图片裁剪中")
         Try
             ' 获取当前幻灯片
             Dim slide As Microsoft.Office.Interop.PowerPoint.Slide = PowerPointApp.ActiveWindow.View.Slide
@@ -113,7 +113,7 @@ Public Class PPTImageClip
             Log.Err(ex, True)
         Finally
             ' 收回独占锁
-            LockFlag = NewFormFunctions.SetButtonState(Button1, NewFormFunctions.ButtonStaute.EndWork, "开始执行")
+            LockFlag = NewFormFunctions.SetButtonState(Button1, NewFormFunctions.ButtonState.EndWork, "开始执行")
         End Try
     End Sub
 

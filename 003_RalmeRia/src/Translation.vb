@@ -184,7 +184,7 @@ Public Class Translation
             ShowToast("翻译引擎没有配置", "Q_Ini")
             Return
         End If
-        _button1_is_run = SetButtonState(Button1, ButtonStaute.Working, "业务文字")
+        _button1_is_run = SetButtonState(Button1, ButtonState.Working, "业务文字")
         Dim data As BKTranslate = New BKTranslate(appId, key)
         Dim wd As Object = GetActiveWordTarget()
         Dim translatedParts As List(Of String) = New List(Of String)
@@ -229,7 +229,7 @@ Public Class Translation
             targetEnd.InsertBefore(builder)
         End If
         CurrentUndoRecord.EndCustomRecord()
-        _button1_is_run = SetButtonState(Button1, ButtonStaute.EndWork, "UpDate")
+        _button1_is_run = SetButtonState(Button1, ButtonState.EndWork, "UpDate")
     End Sub
     ''' <summary>
     ''' 设置窗口可拖拽

@@ -48,7 +48,7 @@ Partial Public Class WordAddIn
     End Sub
 
     Sub Button_Word2ImagePdf(Control As IRibbonControl)
-        If ShuoMingShu.OpenHelpForTag(Control) = False Then WordFrunctions.Word2ImagePdf()
+        If ShuoMingShu.OpenHelpForTag(Control) = False Then WordFunctions.Word2ImagePdf()
     End Sub
 
     Sub Button_StartWriting(Control As IRibbonControl)

@@ -1,6 +1,6 @@
 Imports Microsoft.Office.Interop.Word
 
-Public Class WordFrunctions
+Public Class WordFunctions
     ''' <summary>
     ''' Short side of each page bitmap in pixels. The long side is ImageSize × 1754 / 1240, so 3000
     ''' gives 4244 after rounding.
