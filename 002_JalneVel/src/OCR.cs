@@ -10,7 +10,7 @@ namespace JalneVel
     {
         /// <summary>
         /// Sends the invoice image or PDF to the invoice-recognition service (setting API_SERVER/OCR) and gives back
-        /// the fields it read, under the header names of Excel.3.vb (金额, 税额, 日期, …). The service answers a
+        /// the fields it read, under the header names of Excel.InvoicesAndKeySums.vb (金额, 税额, 日期, …). The service answers a
         /// JSON object of those names; a service that fails throws WebException.
         /// </summary>
         public static Dictionary<string, string> VatInvoice(string file, bool isPdf)
