@@ -11,8 +11,6 @@ Imports JalneVel
 Imports Newtonsoft
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
-Imports ScheduleMaker
-Imports ScreenKeyboard.SpeechSynthesizerHelper
 Imports System.Drawing
 
 

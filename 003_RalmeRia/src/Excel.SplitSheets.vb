@@ -3,8 +3,6 @@ Imports Microsoft.Office.Interop.Excel
 Imports JalneVel
 
 Partial Public Class Excel
-    Implements ICustomTaskPaneConsumer, IRibbonExtensibility, Extensibility.IDTExtensibility2
-
     Public Async Sub SplitByCopyingSheet(control As IRibbonControl)
         If ShuoMingShu.OpenHelpForTag(control) Then Return
 

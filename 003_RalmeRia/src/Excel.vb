@@ -1,6 +1,5 @@
 Imports AntdUI
 Imports JalneVel
-Imports BKEYLib
 Imports Extensibility
 Imports Microsoft.Office
 Imports Microsoft.Office.Core

@@ -102,7 +102,7 @@ Friend NotInheritable Class SettingsForm
                             Arr() As String)
         tb.Text = Ini.Gets(文件名_软件设置, head & 键名_软件设置_自定文字, Arr(0), "", "")
         Dim 自定文字表格内字体 = Ini.Gets(文件名_软件设置, head & 键名_软件设置_自定文字表格内字体, Arr(1), "", "")
-        Dim ia%, ab%, ii%
+        Dim ab%, ii%
         ab = 0
         ii = 0
         Dim iFontCollection As System.Drawing.Text.InstalledFontCollection
