@@ -3,9 +3,9 @@
 ''' </summary>
 Friend Module FeatureIds
     ''' <summary>Automatic layout of a document.</summary>
-    Public Const g As String = "Auto2"
+    Public Const AutoLayout As String = "Auto2"
     ''' <summary>Text made into drawn words.</summary>
-    Public Const gv As String = "文字生成"
+    Public Const TextGeneration As String = "文字生成"
     ''' <summary>The layout presets of the user's own unit.</summary>
     Public Const Base_所属单位 As String = "所属单位"
 End Module

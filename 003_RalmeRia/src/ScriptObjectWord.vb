@@ -11,7 +11,7 @@ Public Class ScriptObjectWord
     End Function
 
     Public Sub Auto2(id As Object)
-        If Auth.getAccess(g, True) Then
+        If Auth.getAccess(AutoLayout, True) Then
             Auto2Real.Main(id)
         End If
     End Sub
@@ -45,7 +45,7 @@ Public Class ScriptObjectWord
 
     Public Sub Tag(w As Object, h As Object, n As Object, text As Object, font As Object, border As Object)
         Try
-            If Auth.getAccess(gv, True) = 0 Then
+            If Auth.getAccess(TextGeneration, True) = 0 Then
                 Exit Sub
             End If
             CurrentUndoRecord.StartCustomRecord("文字生成")
@@ -99,7 +99,7 @@ Public Class ScriptObjectWord
     End Sub
     Public Sub Zuo(w As Object, h As Object, text As Object, font As Object, border As Object)
         Try
-            If Auth.getAccess(gv, True) = 0 Then
+            If Auth.getAccess(TextGeneration, True) = 0 Then
                 Exit Sub
             End If
             CurrentUndoRecord.StartCustomRecord("文字生成")
