@@ -18,7 +18,7 @@ Public Class Prototype
     Dim ListType% = 0
     Public Shared PrototypeShow As Boolean = False
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Prototype_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         PrototypeShow = True
         Dim sel As Selection = PowerPointApp.ActiveWindow.Selection
         Try
@@ -191,18 +191,18 @@ Public Class Prototype
         End If
         ' Collects the names of the template slide's shapes, with group members listed one by one
         ' instead of the group.
-        Dim index_t% = 0, empty = New List(Of String)
+        Dim index_t% = 0, shapeNames = New List(Of String)
         PPTFile = PowerPointApp.Presentations.Open(PPTPath, Microsoft.Office.Core.MsoTriState.msoCTrue, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoFalse)
         Dim op As Slide = PPTFile.Slides(SelectedIndex + 1)
         For Each ol As Shape In op.Shapes
             If ol.Type = Microsoft.Office.Core.MsoShapeType.msoGroup Then
                 For Each sl As Shape In ol.GroupItems
                     index_t += 1
-                    empty.Add(sl.Name)
+                    shapeNames.Add(sl.Name)
                 Next
             Else
                 index_t += 1
-                empty.Add(ol.Name)
+                shapeNames.Add(ol.Name)
             End If
         Next
         Await Task.Run(Sub() NewFormFunctions.SetProgressValue(Progress1, 0.95))
@@ -230,7 +230,7 @@ Public Class Prototype
         End Try
         Await Task.Run(Sub() NewFormFunctions.SetProgressValue(Progress1, 0.98))
         Dim index As Integer = 0
-        For Each item As String In empty
+        For Each item As String In shapeNames
             Dim t = index
             If Strings.Left(item, 7) = "Picture" Then
                 t = BKMath.Str2Int(item.Replace("Picture ", String.Empty)) - 1
@@ -253,7 +253,7 @@ Public Class Prototype
             End If
         Next
         ImageFiles = Nothing
-        empty = Nothing
+        shapeNames = Nothing
         objPresentation = Nothing
         PPTFile = Nothing
         NewPage = Nothing
