@@ -49,18 +49,18 @@ Public Class PPTImageClip
                     Dim OriginalTop As Single = img.Top
                     ' Exporting and reading back gives separate bytes. The result is Nothing on
                     ' any failure.
-                    Dim imageDlt As Byte() = Me.GetImageInByteArray(img)
+                    Dim imageBytes As Byte() = Me.GetImageInByteArray(img)
                     ' 判空
-                    If imageDlt Is Nothing Then
+                    If imageBytes Is Nothing Then
                         ShowToast("无法成功处理张图片，请检查是否是以下原因之一：图片来源于随机数生成、是被成组的图片。", "提示")
                         Exit Sub
                     End If
                     ' 读取目标图片
                     Dim originalImage As Image
                     ' This also rejects an empty byte array.
-                    If imageDlt IsNot Nothing AndAlso imageDlt.Length > 0 Then
+                    If imageBytes IsNot Nothing AndAlso imageBytes.Length > 0 Then
                         ' A copy, as an image read from a stream needs the stream open for its whole life.
-                        Using Ms As New MemoryStream(imageDlt, 0, imageDlt.Length, True, True), streamImage As Image = Image.FromStream(Ms, True, True)
+                        Using Ms As New MemoryStream(imageBytes, 0, imageBytes.Length, True, True), streamImage As Image = Image.FromStream(Ms, True, True)
                             originalImage = New Bitmap(streamImage)
                         End Using
                     Else
@@ -77,17 +77,17 @@ Public Class PPTImageClip
                     For i As Integer = 0 To targetRows - 1
                         For j As Integer = 0 To targetCols - 1
                             ' 裁剪图片
-                            Dim originalSaveTarget As Image = Me.ImageClip(originalImage, New Rectangle(j * (originalImage.Width / targetCols), i * (originalImage.Height / targetRows), originalImage.Width / targetCols, originalImage.Height / targetRows))
+                            Dim tile As Image = Me.ImageClip(originalImage, New Rectangle(j * (originalImage.Width / targetCols), i * (originalImage.Height / targetRows), originalImage.Width / targetCols, originalImage.Height / targetRows))
                             ' 保存为临时文件
-                            Dim nameOst As String = Path.GetTempFileName()
+                            Dim tilePath As String = Path.GetTempFileName()
                             ' AddPicture takes a file path, so each tile is written to its own
                             ' temp PNG.
-                            originalSaveTarget.Save(nameOst, System.Drawing.Imaging.ImageFormat.Png)
+                            tile.Save(tilePath, System.Drawing.Imaging.ImageFormat.Png)
                             ' 创建新的 Shape 并插入图片
-                            slide.Shapes.AddPicture(nameOst, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoCTrue, OriginalLeft + (j * singleW), OriginalTop + (i * singleH), singleW, singleH)
+                            slide.Shapes.AddPicture(tilePath, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoCTrue, OriginalLeft + (j * singleW), OriginalTop + (i * singleH), singleW, singleH)
                             ' The slide keeps its own copy of the picture, so the tile and its file can go.
-                            originalSaveTarget.Dispose()
-                            File.Delete(nameOst)
+                            tile.Dispose()
+                            File.Delete(tilePath)
                             ' 更新进度条
                             Await Task.Run(Sub()
                                                ' The fraction is tiles done over total tiles. For
@@ -154,7 +154,7 @@ Public Class PPTImageClip
         Return bmpTemp
     End Function
 
-    Private Sub PPTImageSplitSize(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub PPTImageClip_Load(sender As Object, e As EventArgs) Handles Me.Load
 
     End Sub
 
