@@ -12,11 +12,11 @@ Public Class UploadDoc
     Private fpKeyword As String = String.Empty
     Private fpInfoSource As String = String.Empty
     Private attachment As String = String.Empty
-    Private notNetwork As Boolean = False
+    Private isListedDocument As Boolean = False
     ''' <summary>
     ''' Extensions are compared lower-case and without the dot, as produced in selectFile.
     ''' </summary>
-    Private staticsFilte() As String = {"ppt", "pptx", "pot", "doc", "docx", "dps", "wps"}
+    Private documentExtensions() As String = {"ppt", "pptx", "pot", "doc", "docx", "dps", "wps"}
     Private isSM As Boolean = False
 
     Public Sub New()
@@ -55,7 +55,7 @@ Public Class UploadDoc
             .Title = "请选择附件上传文档(格式支持 ppt,pptx,pot,doc,docx,wps)"
         }
         If openFileDialog1.ShowDialog() = DialogResult.OK Then
-            notNetwork = False
+            isListedDocument = False
             Dim filename = openFileDialog1.FileName
             '获取文件信息
             FilePathInput.Text = filename
@@ -65,9 +65,9 @@ Public Class UploadDoc
             End If
             '文件扩展名
             Dim extName = Path.GetExtension(filename).ToLower().Replace(".", String.Empty)
-            If (Array.IndexOf(staticsFilte, extName) <> -1) Then
+            If (Array.IndexOf(documentExtensions, extName) <> -1) Then
                 '文件类型允许
-                notNetwork = True
+                isListedDocument = True
                 ' Clearing the cover path keeps an earlier cover image from being sent with this
                 ' document.
                 fsiFile = String.Empty
@@ -111,9 +111,9 @@ Public Class UploadDoc
         Else
             fpInfoSource = PathInput.Text
         End If
-        ' notNetwork is set only by selectFile when the attachment's extension is in staticsFilte;
+        ' isListedDocument is set only by selectFile when the attachment's extension is in documentExtensions;
         ' any other attachment needs a cover image.
-        If notNetwork = False And fsiFile = String.Empty Then
+        If isListedDocument = False And fsiFile = String.Empty Then
             ShowToast("请先选择封面图片", "提示")
             Exit Sub
         End If
@@ -160,15 +160,15 @@ Public Class UploadDoc
                 ' CStr of a Boolean gives "True" or "False".
                 content.Add(New StringContent(CStr(isSM)), "Ism")
                 ' With a listed document picked through selectFile, no File part is sent; fsiFile
-                ' was cleared there and notNetwork is True.
-                If Not String.IsNullOrEmpty(fsiFile) And Not notNetwork Then
+                ' was cleared there and isListedDocument is True.
+                If Not String.IsNullOrEmpty(fsiFile) And Not isListedDocument Then
                     ' 创建一个FileStream来读取文件
                     Dim fileStream = New FileStream(fsiFile, FileMode.Open, FileAccess.Read)
                     ' 创建一个StreamContent来包装FileStream
                     Dim fileContent = New StreamContent(fileStream)
                     content.Add(fileContent, "File", Path.GetFileName(fsiFile))
                 Else
-                    If notNetwork = False Then
+                    If isListedDocument = False Then
                         ShowToast("请先选择封面图片", "提示")
                         Exit Sub
                     End If
@@ -380,7 +380,7 @@ Public Class UploadDoc
         OpenWebPage("https://docs.example/upload-help")
     End Sub
 
-    Private Sub chcAddCustom_CheckedChanged(sender As Object, e As AntdUI.BoolEventArgs) Handles OptionCheckbox.CheckedChanged
+    Private Sub OptionCheckbox_CheckedChanged(sender As Object, e As AntdUI.BoolEventArgs) Handles OptionCheckbox.CheckedChanged
         ' This value is sent as the Ism field on upload.
         isSM = e.Value
     End Sub
