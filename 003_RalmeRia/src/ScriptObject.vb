@@ -246,28 +246,28 @@ Public Class ScriptObject
     ''' 获取远程文件类型
     ''' </summary>
     ''' <param name="url">下载地址</param>
-    ''' <param name="auth">请求的 Referer</param>
+    ''' <param name="referer">请求的 Referer</param>
     ''' <param name="cookies">通过js端</param>
     ''' <returns>Content-Type string</returns>
-    Friend Function GetContentType(url As String, auth As String, cookies As String) As String
+    Friend Function GetContentType(url As String, referer As String, cookies As String) As String
         Try
             Dim request = DirectCast(System.Net.HttpWebRequest.Create(url), Net.HttpWebRequest)
             request.Method = "GET"
             request.AddRange(0, 5140)
             request.UserAgent = Info.UserAgent
-            request.Referer = auth
+            request.Referer = referer
             request.ContentType = cookies
-            Dim rr = DirectCast(request.GetResponse(), Net.HttpWebResponse)
-            Dim t = rr.ContentType
-            rr.Close()
-            Return t
+            Dim response = DirectCast(request.GetResponse(), Net.HttpWebResponse)
+            Dim contentType = response.ContentType
+            response.Close()
+            Return contentType
         Catch ex As Exception
             Log.Err(ex, True)
         End Try
         Return "image/png"
     End Function
 
-    Friend Function GetFileNameFromHeader(url As String, auth As String, cookies As String) As String
+    Friend Function GetFileNameFromHeader(url As String, referer As String, cookies As String) As String
         Try
             If cookies = StringTable.Lookup(401786358) Then
                 cookies = System.Text.Encoding.Default.GetString(Convert.FromBase64String(JalneVel.Ini.Gets("user", "cookie", String.Empty, String.Empty, String.Empty)))
@@ -276,20 +276,20 @@ Public Class ScriptObject
             request.Method = "GET"
             request.AddRange(0, 5140)
             request.UserAgent = Info.UserAgent
-            request.Referer = auth
+            request.Referer = referer
             request.ContentType = cookies
-            Dim rr = DirectCast(request.GetResponse(), Net.HttpWebResponse)
-            Dim t = rr.Headers("Content-Disposition")
+            Dim response = DirectCast(request.GetResponse(), Net.HttpWebResponse)
+            Dim disposition = response.Headers("Content-Disposition")
             Dim FileName As String = String.Empty
-            If Not String.IsNullOrEmpty(t) Then
-                Dim i = t.IndexOf("filename=") + 9
+            If Not String.IsNullOrEmpty(disposition) Then
+                Dim i = disposition.IndexOf("filename=") + 9
                 If i > 8 Then
-                    FileName = t.Substring(i)
+                    FileName = disposition.Substring(i)
                     FileName = FileName.Trim({""""c})
                     FileName = HttpUtility.UrlDecode(FileName)
                 End If
             End If
-            rr.Close()
+            response.Close()
             Return FileName
         Catch ex As Exception
             Log.Err(ex, True)
@@ -350,11 +350,11 @@ Public Class ScriptObject
     ''' <returns></returns>
     Public Function SaveBase64Image(base64Image As String) As String
         Dim rad As Integer = New Random().Next(10000, 999999)
-        Dim fileName As Object = BKFile.CreateTempDir() & rad & ".jpg"
+        Dim fileName As String = BKFile.CreateTempDir() & rad & ".jpg"
         Dim bytes As Byte() = Convert.FromBase64String(base64Image)
         Dim img As Image = Image.FromStream(New MemoryStream(bytes))
         img.Save(fileName, ImageFormat.Jpeg)
-        Return CStr(fileName)
+        Return fileName
     End Function
 
     ''' <summary>
