@@ -79,8 +79,8 @@ Public Class ScriptObjectPPT
             imageCacheFile = down.TempFileName
             Dim imageCacheType = down.TempFileType
             Dim Slide As Slide = PowerPointApp.ActiveWindow.View.Slide
-            Dim slidwWidth As Single = PowerPointApp.ActivePresentation.PageSetup.SlideWidth
-            Dim slidwHeight As Single = PowerPointApp.ActivePresentation.PageSetup.SlideHeight
+            Dim slideWidth As Single = PowerPointApp.ActivePresentation.PageSetup.SlideWidth
+            Dim slideHeight As Single = PowerPointApp.ActivePresentation.PageSetup.SlideHeight
             Dim myImage As Microsoft.Office.Interop.PowerPoint.Shape
 
             Try
@@ -92,11 +92,11 @@ Public Class ScriptObjectPPT
                 End If
                 myImage = Slide.Shapes.AddPicture(imageCacheFile, MsoTriState.msoFalse, MsoTriState.msoTrue, 100, 100, -2134, -2134)
                 ' 调整图片大小以适应幻灯片，并保持宽高比
-                If myImage.Width > slidwWidth Then myImage.Width = slidwWidth
-                If myImage.Height > slidwHeight Then myImage.Height = slidwHeight
+                If myImage.Width > slideWidth Then myImage.Width = slideWidth
+                If myImage.Height > slideHeight Then myImage.Height = slideHeight
                 '  设置图片位置在Slide中间
-                myImage.Left = (slidwWidth - myImage.Width) / 2
-                myImage.Top = (slidwHeight - myImage.Height) / 2
+                myImage.Left = (slideWidth - myImage.Width) / 2
+                myImage.Top = (slideHeight - myImage.Height) / 2
                 toast("插入图片成功啦")
             Catch ex As Exception
                 Log.Err(ex, True)
@@ -128,18 +128,18 @@ Public Class ScriptObjectPPT
         End If
         videoCacheFile = down.TempFileName
         Dim Slide As Slide = PowerPointApp.ActiveWindow.View.Slide
-        Dim slidwWidth As Single = PowerPointApp.ActivePresentation.PageSetup.SlideWidth
-        Dim slidwHeight As Single = PowerPointApp.ActivePresentation.PageSetup.SlideHeight
+        Dim slideWidth As Single = PowerPointApp.ActivePresentation.PageSetup.SlideWidth
+        Dim slideHeight As Single = PowerPointApp.ActivePresentation.PageSetup.SlideHeight
         Dim myVideo As Microsoft.Office.Interop.PowerPoint.Shape
 
         Try
             myVideo = Slide.Shapes.AddMediaObject2(videoCacheFile, MsoTriState.msoFalse, MsoTriState.msoTrue, 100, 100, -2134, -2134)
             ' 调整视频窗口大小以适应幻灯片，并保持宽高比
-            If myVideo.Width > slidwWidth Then myVideo.Width = slidwWidth
-            If myVideo.Height > slidwHeight Then myVideo.Height = slidwHeight
+            If myVideo.Width > slideWidth Then myVideo.Width = slideWidth
+            If myVideo.Height > slideHeight Then myVideo.Height = slideHeight
             '  设置视频窗口位置在Slide中间
-            myVideo.Left = (slidwWidth - myVideo.Width) / 2
-            myVideo.Top = (slidwHeight - myVideo.Height) / 2
+            myVideo.Left = (slideWidth - myVideo.Width) / 2
+            myVideo.Top = (slideHeight - myVideo.Height) / 2
             toast("插入视频成功啦")
         Catch ex As Exception
             Log.Err(ex, True)
@@ -182,7 +182,7 @@ Public Class ScriptObjectPPT
             '添加并设置Web控件
             Dim tempPath = JalneVel.BKFile.CreateTempDir() & "webBrowser.png"
             If Not File.Exists(tempPath) Then
-                Using bp = New Bitmap(CType(ImageResources.Automation(), Image))
+                Using bp = New Bitmap(ImageResources.Automation())
                     bp.Save(tempPath)
                 End Using
             End If
