@@ -93,15 +93,15 @@ Module Module1
         End Try
     End Sub
     Public Function GetActiveWordTarget()
-        Dim pythonObj
+        Dim target
         ' An insertion point or no selection targets the whole active document. Anything else
         ' targets the selection. WordApp must already be set.
         If WordApp.Selection.Type = Word.WdSelectionType.wdSelectionIP Or WordApp.Selection.Type = Word.WdSelectionType.wdNoSelection Then
-            pythonObj = WordApp.ActiveDocument
+            target = WordApp.ActiveDocument
         Else
-            pythonObj = WordApp.Selection
+            target = WordApp.Selection
         End If
-        Return pythonObj
+        Return target
     End Function
     Public Function ContainsNonAscii(str As String) As Boolean
         ' Only the first character decides the result.
@@ -144,38 +144,38 @@ Module Module1
         Return False
     End Function
     Public Sub OpenWebPage(address As String)
-        Dim lang = String.Empty
+        Dim pageUrl = String.Empty
         Dim webUrl = String.Empty
         Dim index = 1
         If InStr(1, address, StringTable.Lookup(401799170)) > 0 Then
-            ' Format is lang|url|index. At least two parts are needed, and a third part overrides
+            ' Format is pageUrl|url|index. At least two parts are needed, and a third part overrides
             ' the default mode of 1.
             Dim t = address.Split("|")
-            lang = t(0)
+            pageUrl = t(0)
             webUrl = t(1)
             If t.Length >= 3 Then
                 index = BKMath.Str2Int(t(2))
             End If
         Else
-            lang = address
+            pageUrl = address
         End If
-        If lang = StringTable.Lookup(401799178) Then
-            lang = Auth.LingGanHome
+        If pageUrl = StringTable.Lookup(401799178) Then
+            pageUrl = Auth.LingGanHome
         Else
-            ' lang needs at least four characters. Other values are treated as relative and
+            ' pageUrl needs at least four characters. Other values are treated as relative and
             ' prefixed with the host.
-            If lang.Substring(0, 4) <> StringTable.Lookup(401799204) Then
-                lang = WebView2Helper.host + lang
+            If pageUrl.Substring(0, 4) <> StringTable.Lookup(401799204) Then
+                pageUrl = WebView2Helper.host + pageUrl
             End If
         End If
         ' Without the browser runtime no page can show: the check asks the user and nothing opens.
         If Not EnsureWebView2Runtime() Then Return
-        Dim t2 As New WebPageForm(lang)
-        ' webUrl goes to the target parameter, and the page address lang goes to url.
+        Dim pageForm As New WebPageForm(pageUrl)
+        ' webUrl goes to the target parameter, and the page address pageUrl goes to url.
         If webUrl.Length > 0 Then
-            ShowOrActivateForm(t2, index, webUrl, lang)
+            ShowOrActivateForm(pageForm, index, webUrl, pageUrl)
         Else
-            ShowOrActivateForm(t2, index, StringTable.Lookup(401800498), lang)
+            ShowOrActivateForm(pageForm, index, StringTable.Lookup(401800498), pageUrl)
         End If
     End Sub
 End Module
