@@ -126,9 +126,9 @@ Module WebViewBootstrap
         End If
         Dim response As HttpWebResponse = request.GetResponse
         Dim sr As New StreamReader(response.GetResponseStream)
-        Dim ae As String = sr.ReadToEnd
+        Dim responseText As String = sr.ReadToEnd
         sr.Close()
         response.Close()
-        Return ae
+        Return responseText
     End Function
 End Module
