@@ -8,14 +8,14 @@ Public Class NewFormFunctions
     ''' Does nothing once the form is gone. Calls from other threads are marshalled to the UI thread
     ''' and wait there.
     ''' </summary>
-    Friend Shared Sub SetProgressValue(e As AntdUI.Progress, h As Double)
-        Dim parentform = e.FindForm
+    Friend Shared Sub SetProgressValue(progress As AntdUI.Progress, value As Double)
+        Dim parentform = progress.FindForm
         If Not parentform Is Nothing Then
             If Not parentform.IsDisposed Then
-                If e.InvokeRequired Then
-                    e.Invoke(New Action(Of AntdUI.Progress, Double)(AddressOf SetProgressValue), e, h)
+                If progress.InvokeRequired Then
+                    progress.Invoke(New Action(Of AntdUI.Progress, Double)(AddressOf SetProgressValue), progress, value)
                 Else
-                    e.Value = h
+                    progress.Value = value
                 End If
             End If
         End If
@@ -24,15 +24,15 @@ Public Class NewFormFunctions
     ''' <summary>
     ''' Returns True only for Working. An empty text keeps the current caption.
     ''' </summary>
-    Friend Shared Function SetButtonState(e As AntdUI.Button, h As ButtonState, i As String) As Boolean
-        If i <> String.Empty Then
-            e.Text = i
+    Friend Shared Function SetButtonState(button As AntdUI.Button, state As ButtonState, text As String) As Boolean
+        If text <> String.Empty Then
+            button.Text = text
         End If
-        If h = ButtonState.Working Then
-            e.Enabled = False
+        If state = ButtonState.Working Then
+            button.Enabled = False
             Return True
-        ElseIf h = ButtonState.EndWork Then
-            e.Enabled = True
+        ElseIf state = ButtonState.EndWork Then
+            button.Enabled = True
             Return False
         End If
         Return False
