@@ -7,7 +7,7 @@ Friend NotInheritable Class ShuoMingShu
     ''' <summary>
     ''' Returns True only after opening a page, which needs Ctrl held and a non-empty page name.
     ''' </summary>
-    Public Shared Function OpenHelpForTag(ByVal e As IRibbonControl) As Boolean
+    Public Shared Function OpenHelpForTag(ByVal ribbonControl As IRibbonControl) As Boolean
 
         Dim xIsCtrl As Boolean = False
 
@@ -15,20 +15,20 @@ Friend NotInheritable Class ShuoMingShu
             xIsCtrl = True
         End If
 
-        Dim xt As String = String.Empty
+        Dim pageName As String = String.Empty
 
-        If InStr(1, e.Tag, StringTable.Lookup(401799170)) > 0 Then
-            Dim xe() As String = e.Tag.Split("|"c)
+        If InStr(1, ribbonControl.Tag, StringTable.Lookup(401799170)) > 0 Then
+            Dim parts() As String = ribbonControl.Tag.Split("|"c)
             ' Fewer than four bar-separated parts leaves the page name empty, so nothing opens.
-            If xe.Length >= 4 Then
-                xt = xe(3)
+            If parts.Length >= 4 Then
+                pageName = parts(3)
             End If
         Else
-            xt = e.Tag
+            pageName = ribbonControl.Tag
         End If
 
-        If xIsCtrl And xt <> ("") Then
-            Module1.OpenWebPage(url & xt & StringTable.Lookup(401791941))
+        If xIsCtrl And pageName <> ("") Then
+            Module1.OpenWebPage(url & pageName & StringTable.Lookup(401791941))
             Return True
         Else
             Return False
