@@ -54,7 +54,7 @@ Partial Public Class BKCustomTaskPane
 
     Private MControl As Control
     Private ReadOnly CustomTaskPaneImpl As CustomTaskPane
-    Private MControl2 As BaseControl
+    Private MContentControl As BaseControl
 
     ''' <summary>
     ''' Has the host's factory make a pane holding a BaseControl, and puts control into it.
@@ -64,9 +64,9 @@ Partial Public Class BKCustomTaskPane
         MText = title
         Me.Handle2 = handle2
         CustomTaskPaneImpl = factory.CreateCTP(GetType(BaseControl).FullName, title)
-        MControl2 = CType(CustomTaskPaneImpl.ContentControl, BaseControl)
+        MContentControl = CType(CustomTaskPaneImpl.ContentControl, BaseControl)
         control.Dock = DockStyle.Fill
-        MControl2.Controls.Add(control)
+        MContentControl.Controls.Add(control)
         AddHandler CustomTaskPaneImpl.VisibleStateChange, AddressOf OnVisibleStateChange
     End Sub
 
@@ -80,8 +80,8 @@ Partial Public Class BKCustomTaskPane
 
             MControl.Dispose()
             MControl = Nothing
-            MControl2.Dispose()
-            MControl2 = Nothing
+            MContentControl.Dispose()
+            MContentControl = Nothing
         Catch ex As Exception
             Log.Err(ex, True)
         End Try
