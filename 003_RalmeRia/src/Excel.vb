@@ -84,10 +84,10 @@ Partial Public Class Excel
     Private Sub ReloadAutoSaveSettings()
         AutoSave()
     End Sub
-    Sub AutoSave(Optional FooAutoSaveTime As Integer = 0)
+    Sub AutoSave(Optional autoSaveTime As Integer = 0)
         ' A positive argument wins over the ini value, and 0 means read the interval from the ini.
-        If FooAutoSaveTime > 0 Then
-            _autoSaveInterval = FooAutoSaveTime
+        If autoSaveTime > 0 Then
+            _autoSaveInterval = autoSaveTime
         Else
             _autoSaveInterval = BKMath.Str2Int(Ini.Gets(StringTable.Lookup(401783281), StringTable.Lookup(401771350), 0, String.Empty, String.Empty))
         End If
@@ -153,9 +153,9 @@ Partial Public Class Excel
         If ShuoMingShu.OpenHelpForTag(Control) = False Then
             Dim ival As Integer = BKMath.Str2Int(Ini.Gets(StringTable.Lookup(401783281), StringTable.Lookup(401771350), 0, String.Empty, String.Empty))
             ' The prompt defaults to the stored interval, and an empty answer keeps it.
-            Dim strFooAutoSaveTime As String = BKInput.ShowInput(StringTable.Lookup(401771318), StringTable.Lookup(401783296), ival)
+            Dim strAutoSaveTime As String = BKInput.ShowInput(StringTable.Lookup(401771318), StringTable.Lookup(401783296), ival)
             Dim AutoSaveTime As Integer = ival
-            If strFooAutoSaveTime <> String.Empty Then AutoSaveTime = BKMath.Str2Int(strFooAutoSaveTime)
+            If strAutoSaveTime <> String.Empty Then AutoSaveTime = BKMath.Str2Int(strAutoSaveTime)
             ' This is stored before AutoSave runs because AutoSave(0) ignores its argument and
             ' rereads the ini, so the ini must already hold the new value.
             Ini.Sets(StringTable.Lookup(401783281), StringTable.Lookup(401771350), AutoSaveTime, String.Empty, True)
