@@ -15,41 +15,41 @@ Partial Public Class Excel
 
                 Dim sheetPreStr = JalneVel.BKInput.ShowInput(StringTable.Lookup(401770894), StringTable.Lookup(401772356), String.Empty)
                 Dim sheetFirstNo = JalneVel.BKMath.Str2Int(JalneVel.BKInput.ShowInput(StringTable.Lookup(401772322), StringTable.Lookup(401772356), 1))
-                Dim sheetNum = JalneVel.BKMath.Str2Int(JalneVel.BKInput.ShowInput(StringTable.Lookup(401770740), StringTable.Lookup(401772356), 0))
+                Dim summaryRows = JalneVel.BKMath.Str2Int(JalneVel.BKInput.ShowInput(StringTable.Lookup(401770740), StringTable.Lookup(401772356), 0))
 
-                Dim PagesCount As Object = activePage.Cells.SpecialCells(XlCellType.xlCellTypeLastCell).Row
+                Dim lastRow As Object = activePage.Cells.SpecialCells(XlCellType.xlCellTypeLastCell).Row
                 Loading.ShowLoading(StringTable.Lookup(401770946))
                 Dim target = New List(Of String)()
                 ' Data rows run from the row after sheetFirstNo to the last used row minus the
-                ' sheetNum summary rows. For example, a header in row 1, a last row of 100 and 2
+                ' summary rows (summaryRows). For example, a header in row 1, a last row of 100 and 2
                 ' summary rows give rows 2 to 98.
-                For i = sheetFirstNo + 1 To PagesCount - sheetNum
-                    Dim shirtNum = activePage.Range(sheetPreStr & i).Value
+                For i = sheetFirstNo + 1 To lastRow - summaryRows
+                    Dim sheetName = activePage.Range(sheetPreStr & i).Value
                     ' Each distinct value, in first-seen order, gets one sheet named after it. A row
                     ' with an empty cell names no sheet and is left off every copy.
-                    If shirtNum Is Nothing Then Continue For
-                    If Not target.Contains(shirtNum) Then
-                        target.Add(shirtNum)
+                    If sheetName Is Nothing Then Continue For
+                    If Not target.Contains(sheetName) Then
+                        target.Add(sheetName)
                         ' The copy is placed last, so the last sheet is always the new copy when
                         ' it is renamed.
                         activePage.Copy(After:=ExcelApp.ActiveWorkbook.Sheets(ExcelApp.ActiveWorkbook.Sheets.Count))
-                        CType(ExcelApp.ActiveWorkbook.Sheets(ExcelApp.ActiveWorkbook.Sheets.Count), Worksheet).Name = shirtNum
+                        CType(ExcelApp.ActiveWorkbook.Sheets(ExcelApp.ActiveWorkbook.Sheets.Count), Worksheet).Name = sheetName
                     End If
 
                     ' The first pass fills 0–10% of the progress and the deletion pass fills the
                     ' remaining 90%.
-                    Loading.ShowLoading(String.Format(StringTable.Lookup(401770982), CInt(i / (PagesCount - sheetNum - sheetFirstNo) * 10)))
+                    Loading.ShowLoading(String.Format(StringTable.Lookup(401770982), CInt(i / (lastRow - summaryRows - sheetFirstNo) * 10)))
                 Next
                 Dim progressCount = 0
 
-                For Each shirtNo In target
-                    Dim currentSheet = ExcelHelpers.FindWorksheetByName(shirtNo)
+                For Each sheetName In target
+                    Dim currentSheet = ExcelHelpers.FindWorksheetByName(sheetName)
                     currentSheet.Activate()
                     ' Walk upward so deleting a row never shifts rows that are still to be
                     ' checked. Only the data rows are checked, so the header rows and the trailing
                     ' summary rows stay on every copy.
-                    For row As Integer = PagesCount - sheetNum To sheetFirstNo + 1 Step -1
-                        If currentSheet.Range(sheetPreStr & row).Value <> shirtNo Then
+                    For row As Integer = lastRow - summaryRows To sheetFirstNo + 1 Step -1
+                        If currentSheet.Range(sheetPreStr & row).Value <> sheetName Then
                             currentSheet.Range(sheetPreStr & row).EntireRow.Delete()
                         End If
                     Next
@@ -84,24 +84,24 @@ Partial Public Class Excel
                 Dim sheetFirstNo = JalneVel.BKMath.Str2Int(JalneVel.BKInput.ShowInput(StringTable.Lookup(401772322), StringTable.Lookup(401772356), 1))
                 Dim nameRange As Range = activePage.Range(StringTable.Lookup(401770701) & CStr(sheetFirstNo))
 
-                Dim sheetNum = JalneVel.BKMath.Str2Int(JalneVel.BKInput.ShowInput(StringTable.Lookup(401770740), StringTable.Lookup(401772356), 0))
+                Dim summaryRows = JalneVel.BKMath.Str2Int(JalneVel.BKInput.ShowInput(StringTable.Lookup(401770740), StringTable.Lookup(401772356), 0))
 
-                Dim PagesCount As Object = activePage.Cells.SpecialCells(XlCellType.xlCellTypeLastCell).Row
+                Dim lastRow As Object = activePage.Cells.SpecialCells(XlCellType.xlCellTypeLastCell).Row
 
                 ' The summary range is fixed before any sheets are added, while the active sheet
                 ' is still the source.
-                Dim dataRange As Range = activePage.Range((PagesCount - sheetNum) + 1 & StringTable.Lookup(401770970) & PagesCount)
+                Dim dataRange As Range = activePage.Range((lastRow - summaryRows) + 1 & StringTable.Lookup(401770970) & lastRow)
 
                 Loading.ShowLoading(StringTable.Lookup(401770946))
                 Dim target = New List(Of String)()
-                For i = sheetFirstNo + 1 To PagesCount - sheetNum
-                    Dim shirtNum = activePage.Range(sheetPreStr & i).Value
+                For i = sheetFirstNo + 1 To lastRow - summaryRows
+                    Dim sheetName = activePage.Range(sheetPreStr & i).Value
                     ' A row with an empty cell names no sheet and is copied to none.
-                    If shirtNum Is Nothing Then Continue For
-                    If Not target.Contains(shirtNum) Then
-                        target.Add(shirtNum)
+                    If sheetName Is Nothing Then Continue For
+                    If Not target.Contains(sheetName) Then
+                        target.Add(sheetName)
                         Dim newSheet = ExcelApp.Sheets.Add(After:=ExcelApp.ActiveWorkbook.Sheets(ExcelApp.ActiveWorkbook.Sheets.Count))
-                        newSheet.Name = shirtNum
+                        newSheet.Name = sheetName
                         ' The header row at sheetFirstNo is pasted once, when the sheet is
                         ' created.
                         nameRange.Copy()
@@ -109,23 +109,23 @@ Partial Public Class Excel
                     End If
 
                     activePage.Range(StringTable.Lookup(401770582) & sheetPreStr & StringTable.Lookup(401770582) & i).EntireRow.Copy()
-                    Dim currentSheet = ExcelHelpers.FindWorksheetByName(shirtNum)
-                    Dim targetLastLow = currentSheet.Range(StringTable.Lookup(401770995)).End(XlDirection.xlUp).Row
-                    currentSheet.Range(StringTable.Lookup(401772049) & targetLastLow + 1).PasteSpecial(XlPasteType.xlPasteAll, )
+                    Dim currentSheet = ExcelHelpers.FindWorksheetByName(sheetName)
+                    Dim targetLastRow = currentSheet.Range(StringTable.Lookup(401770995)).End(XlDirection.xlUp).Row
+                    currentSheet.Range(StringTable.Lookup(401772049) & targetLastRow + 1).PasteSpecial(XlPasteType.xlPasteAll, )
 
                     ' Row copying fills 0–90% of the progress, and appending the summary fills the
                     ' last 10%.
-                    Loading.ShowLoading(String.Format(StringTable.Lookup(401770982), CInt(i / (PagesCount - sheetFirstNo - sheetNum) * 90)))
+                    Loading.ShowLoading(String.Format(StringTable.Lookup(401770982), CInt(i / (lastRow - sheetFirstNo - summaryRows) * 90)))
                 Next
 
-                If (sheetNum > 0) Then
+                If (summaryRows > 0) Then
                     Dim progressCount = 0
                     ' Copy once and paste the same clipboard contents into every split sheet.
                     dataRange.Copy()
-                    For Each shirtNo In target
-                        Dim currentSheet = ExcelHelpers.FindWorksheetByName(shirtNo)
-                        Dim targetLastLow = currentSheet.Range(StringTable.Lookup(401770995)).End(XlDirection.xlUp).Row
-                        currentSheet.Range(StringTable.Lookup(401772049) & targetLastLow + 1).PasteSpecial(XlPasteType.xlPasteAll, )
+                    For Each sheetName In target
+                        Dim currentSheet = ExcelHelpers.FindWorksheetByName(sheetName)
+                        Dim targetLastRow = currentSheet.Range(StringTable.Lookup(401770995)).End(XlDirection.xlUp).Row
+                        currentSheet.Range(StringTable.Lookup(401772049) & targetLastRow + 1).PasteSpecial(XlPasteType.xlPasteAll, )
 
                         progressCount += 1
                         Loading.ShowLoading(String.Format(StringTable.Lookup(401770982), CInt(progressCount / target.Count * 10 + 90)))
