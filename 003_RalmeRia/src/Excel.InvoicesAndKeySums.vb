@@ -28,11 +28,11 @@ Partial Public Class Excel
                 If tRow = 1 AndAlso ExcelApp.ActiveSheet.Range("A1").Value = String.Empty Then tRow = 0
                 '头
                 If tiqu Then
-                    Dim prew As Integer = 1
+                    Dim headerCol As Integer = 1
                     tRow += 1
                     For Each t As String In tbn
-                        ws.Range(ExcelHelpers.NumberToColumnName(prew) & tRow).Value = t
-                        prew += 1
+                        ws.Range(ExcelHelpers.NumberToColumnName(headerCol) & tRow).Value = t
+                        headerCol += 1
                     Next
                 End If
                 'main
@@ -40,11 +40,11 @@ Partial Public Class Excel
                 Dim s As Integer = 1
                 For Each fn As String In ofd.FileNames
                     Loading.ShowLoading(String.Format("正在处理 {0}/{1}", s, ofd.FileNames.Count()))
-                    Dim efty As Boolean = False
+                    Dim isPdf As Boolean = False
                     If UCase(fn.Substring(fn.Length - 3)) = "PDF" Then
-                        efty = True
+                        isPdf = True
                     End If
-                    Dim InvoiceInfo As Dictionary(Of String, String) = JalneVel.OCR.VatInvoice(fn, efty)
+                    Dim InvoiceInfo As Dictionary(Of String, String) = JalneVel.OCR.VatInvoice(fn, isPdf)
                     ' Column A always gets the file name first. A recognised 科目 field, written
                     ' later in the loop, replaces it.
                     ws.Range("A" & tRow).Value = IO.Path.GetFileName(fn)
@@ -89,7 +89,7 @@ Partial Public Class Excel
             Dim dialog As String = BKInput.ShowInput("请指定需要顺序推公式的列", "信息", String.Empty)
             If TypeName(dialog) = "Boolean" AndAlso Not CBool(dialog) Then Exit Sub
             ' Split with no delimiter splits on spaces, so columns are entered like "C D F".
-            Dim zddk() As String = Split(dialog)
+            Dim sumCols() As String = Split(dialog)
             Dim st As Integer = BKMath.Str2Int(BKInput.ShowInput("请指定起点", "信息", 1))
             If st = 0 Then Exit Sub
             Dim ss As Microsoft.Office.Interop.Excel.Range = fb.Range("A" & st)
@@ -99,7 +99,7 @@ Partial Public Class Excel
             Dim ltrow = fb.Cells.SpecialCells(Microsoft.Office.Interop.Excel.XlCellType.xlCellTypeLastCell).Row
 
             Loading.ShowLoading("正在完善工作表")
-            Dim fzf = New Dictionary(Of String, Integer)
+            Dim keyRows = New Dictionary(Of String, Integer)
             Dim newWs = ExcelApp.ActiveWorkbook.Sheets.Add(After:=ExcelApp.ActiveWorkbook.Sheets(ExcelApp.ActiveWorkbook.Sheets.Count))
             newWs.Name = fb.Name & StringTable.Lookup(401770676)
             ' Only the start row's column A cell is copied, into A1 of the new sheet.
@@ -114,29 +114,29 @@ Partial Public Class Excel
                 ' The first row for each key value is copied whole below the last filled key cell
                 ' of the new sheet. The dictionary keeps that row so later rows with the same key
                 ' add into it.
-                If Not fzf.ContainsKey(per) Then
+                If Not keyRows.ContainsKey(per) Then
                     Trace.WriteLine(per)
                     fb.Range(StringTable.Lookup(401770582) & keyCol & StringTable.Lookup(401770582) & i).EntireRow.Copy()
                     Dim lrow = ExcelHelpers.GetLastFilledValue(newWs, keyCol)
                     Trace.WriteLine(lrow)
                     newWs.Range("A" & lrow + 1).PasteSpecial(Microsoft.Office.Interop.Excel.XlPasteType.xlPasteAll)
-                    fzf.Add(per, lrow + 1)
+                    keyRows.Add(per, lrow + 1)
                 Else
                     ' 顺序推
-                    For Each ws As String In zddk
-                        Dim thv As Object = newWs.Range(ws & fzf(per)).Value
-                        Dim cv As Object = fb.Range(ws & i).Value
-                        Dim thvv As Object
+                    For Each col As String In sumCols
+                        Dim keptValue As Object = newWs.Range(col & keyRows(per)).Value
+                        Dim cv As Object = fb.Range(col & i).Value
+                        Dim newValue As Object
                         Dim dpv As Double
                         ' 尝试将值转换为数值类型
                         If Double.TryParse(cv, dpv) Then
                             ' 如果转换成功，则执行加法操作
-                            thvv = Convert.ToDouble(thv) + dpv
+                            newValue = Convert.ToDouble(keptValue) + dpv
                         Else
                             ' Values that are not numbers are appended to the kept cell's text.
-                            thvv = thv & cv
+                            newValue = keptValue & cv
                         End If
-                        newWs.Range(ws & fzf(per)).Value = thvv
+                        newWs.Range(col & keyRows(per)).Value = newValue
                     Next
                 End If
                 ' With st=1, a last row of 101 and eo=0, row 51 shows 50%.
