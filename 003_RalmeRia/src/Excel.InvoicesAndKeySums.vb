@@ -117,7 +117,7 @@ Partial Public Class Excel
                 If Not keyRows.ContainsKey(per) Then
                     Trace.WriteLine(per)
                     fb.Range(StringTable.Lookup(401770582) & keyCol & StringTable.Lookup(401770582) & i).EntireRow.Copy()
-                    Dim lrow = ExcelHelpers.GetLastFilledValue(newWs, keyCol)
+                    Dim lrow = ExcelHelpers.GetLastFilledRow(newWs, keyCol)
                     Trace.WriteLine(lrow)
                     newWs.Range("A" & lrow + 1).PasteSpecial(Microsoft.Office.Interop.Excel.XlPasteType.xlPasteAll)
                     keyRows.Add(per, lrow + 1)

@@ -6,9 +6,9 @@ Friend NotInheritable Class ExcelHelpers
 
 
     '判断是否存在指定名的表单
-    Private Shared Function SheetExists(ByVal e As Object) As Boolean
+    Private Shared Function SheetExists(ByVal sheetName As Object) As Boolean
         Try
-            Dim ws As Object = RalmeRia.Module1.ExcelApp.ActiveWorkbook.Sheets(e)
+            Dim ws As Object = RalmeRia.Module1.ExcelApp.ActiveWorkbook.Sheets(sheetName)
             Return True
         Catch
             Return False
@@ -17,8 +17,7 @@ Friend NotInheritable Class ExcelHelpers
 
     '新建excel实例
     Friend Shared Function CreateExcelApplication() As Microsoft.Office.Interop.Excel.Application
-        Dim xlApp = New Microsoft.Office.Interop.Excel.Application()
-        Return xlApp
+        Return New Microsoft.Office.Interop.Excel.Application()
     End Function
 
     '新建工作簿,返回新book对象
@@ -26,8 +25,7 @@ Friend NotInheritable Class ExcelHelpers
         If xlApp Is Nothing Then
             xlApp = RalmeRia.Module1.ExcelApp
         End If
-        Dim xlBook = xlApp.Workbooks.Add(Reflection.Missing.Value)
-        Return xlBook
+        Return xlApp.Workbooks.Add(Reflection.Missing.Value)
     End Function
 
     Public Shared Function NumberToColumnName(ByVal columnIndex)
@@ -82,8 +80,8 @@ Friend NotInheritable Class ExcelHelpers
     End Function
 
     '获取最后一行的索引
-    Friend Shared Function GetLastFilledValue(ByVal sheet As Object, ByVal name As String) As Object
-        Return sheet.Cells(sheet.Rows.Count, name).End(Microsoft.Office.Interop.Excel.XlDirection.xlUp).Row
+    Friend Shared Function GetLastFilledRow(ByVal sheet As Object, ByVal column As String) As Object
+        Return sheet.Cells(sheet.Rows.Count, column).End(Microsoft.Office.Interop.Excel.XlDirection.xlUp).Row
     End Function
 
 
