@@ -60,25 +60,25 @@ Partial Public Class SpotLight
     ''' 获取工作表窗口的可用区域
     ''' </summary>
     ''' <returns></returns>
-    Private Shared Function SteepArea() As Rectangle
+    Private Shared Function UsableSheetArea() As Rectangle
         Dim res As New CellBounds()
         Dim handle As IntPtr
         handle = GetDC(IntPtr.Zero)
         ' Indexes 88 and 90 are LOGPIXELSX and LOGPIXELSY, the screen DPI on each axis.
-        Dim g2 As Long = GetDeviceCaps(handle, 88)
-        Dim g3 As Long = GetDeviceCaps(handle, 90)
+        Dim dpiX As Long = GetDeviceCaps(handle, 88)
+        Dim dpiY As Long = GetDeviceCaps(handle, 90)
         ReleaseDC(IntPtr.Zero, handle)
         handle = FindWindowEx(CType(ExcelApp.Hwnd, IntPtr), IntPtr.Zero, StringTable.Lookup(401744383), String.Empty)
         GetWindowRect(handle, res)
-        Dim h4 As Double = ExcelApp.InchesToPoints(1)
+        Dim pointsPerInch As Double = ExcelApp.InchesToPoints(1)
         ' Points to pixels is points * DPI / 72; e.g. 600 pt of usable height at 96 DPI gives
         ' 800 px.
-        Dim pxHeight = ExcelApp.ActiveWindow.UsableHeight * g3 / h4
-        Dim pxWidth = ExcelApp.ActiveWindow.UsableWidth * g2 / h4
+        Dim pxHeight = ExcelApp.ActiveWindow.UsableHeight * dpiY / pointsPerInch
+        Dim pxWidth = ExcelApp.ActiveWindow.UsableWidth * dpiX / pointsPerInch
         Return New Rectangle(res.Left, res.Top, CInt(pxWidth), CInt(pxHeight))
     End Function
 
-    Private Sub SetHwndColor(ByVal p0 As IntPtr)
+    Private Sub MakeClickThrough(ByVal p0 As IntPtr)
         ' -20 is GWL_EXSTYLE; adding WS_EX_TRANSPARENT (&H20) lets clicks reach Excel, and
         ' WS_EX_LAYERED (&H80000) is needed for Opacity to take effect.
         Dim r As UInt32 = GetWindowLong(p0, -20)
@@ -89,15 +89,15 @@ Partial Public Class SpotLight
         Dim res As New CellBounds()
         Dim handle As IntPtr
         handle = GetDC(IntPtr.Zero)
-        Dim g2 As Integer = GetDeviceCaps(handle, 88)
-        Dim g3 As Integer = GetDeviceCaps(handle, 90)
+        Dim dpiX As Integer = GetDeviceCaps(handle, 88)
+        Dim dpiY As Integer = GetDeviceCaps(handle, 90)
         ReleaseDC(IntPtr.Zero, handle)
         Dim h4 = ExcelApp.InchesToPoints(1)
         Dim w4 = ExcelApp.InchesToPoints(1)
         ' This gives points per screen pixel at the current zoom; e.g. 96 DPI at 100% is 0.75,
         ' and at 200% it is 0.375.
-        h4 = h4 / g2 * (100 / ExcelApp.ActiveWindow.Zoom)
-        w4 = w4 / g3 * (100 / ExcelApp.ActiveWindow.Zoom)
+        h4 = h4 / dpiX * (100 / ExcelApp.ActiveWindow.Zoom)
+        w4 = w4 / dpiY * (100 / ExcelApp.ActiveWindow.Zoom)
         ' This start point is only an estimate; FindColumnEdge and FindRowEdge move it onto
         ' the real gridline.
         Dim left% = ExcelApp.ActiveWindow.PointsToScreenPixelsX(0) + CInt(CDbl(tar.Left) / h4)
@@ -121,7 +121,7 @@ Partial Public Class SpotLight
     ''' <param name="Target"></param>
     ''' <returns></returns>
     Public Shared Function CellLocation(Target As Microsoft.Office.Interop.Excel.Range) As Rectangle
-        Dim sa = SteepArea()
+        Dim sa = UsableSheetArea()
         Dim po = CellLocationObj(Target)
         ' The size is clamped to the usable sheet area, so an overlay on a large selection
         ' cannot extend past the window.
@@ -194,7 +194,7 @@ Partial Public Class SpotLight
             MaskForm = New frmMask With {
                 .ShowInTaskbar = False
             }
-            SetHwndColor(MaskForm.Handle)
+            MakeClickThrough(MaskForm.Handle)
             ' Opacity is set to 0 before Show so the mask does not flash before its first
             ' tick.
             MaskForm.Opacity = 0
@@ -268,7 +268,7 @@ Partial Public Class SpotLight
                 ' GetColor runs before Opacity is set, so a bad colour setting skips the whole
                 ' update.
                 GetColor()
-                Dim max = SteepArea()
+                Dim max = UsableSheetArea()
                 MaskForm.Opacity = opt
                 Dim area = CellLocationObj(Target)
                 MaskForm.Location = New Point(0, 0)
@@ -290,8 +290,8 @@ Partial Public Class SpotLight
     Private Sub GetColor()
         ' The setting is an "R,G,B" string. A missing key, fewer than three parts, non-numbers
         ' or values outside 0–255 throw, and UpdateRange catches the exception.
-        Dim col As String() = JalneVel.Ini.Gets(StringTable.Lookup(401783281), StringTable.Lookup(401776271), StringTable.Lookup(401744288), String.Empty, String.Empty).Split(New Char() {","c})
-        Me.col = Color.FromArgb(CInt(col(0)), CInt(col(1)), CInt(col(2)))
+        Dim parts As String() = JalneVel.Ini.Gets(StringTable.Lookup(401783281), StringTable.Lookup(401776271), StringTable.Lookup(401744288), String.Empty, String.Empty).Split(New Char() {","c})
+        Me.col = Color.FromArgb(CInt(parts(0)), CInt(parts(1)), CInt(parts(2)))
     End Sub
 
     Private Structure CellBounds

@@ -32,7 +32,7 @@ Public Class frmMask
     End Property
 
 
-    Public Sub UpdateRange(col As Color, spTpy As SpotLight.SpotLightType)
+    Public Sub UpdateRange(col As Color, fillType As SpotLight.SpotLightType)
         ' For a Rectangle, Nothing is the all-zero rectangle, so an unset MaxRec draws nothing.
         If MaxRec = Nothing Then Exit Sub
         Dim grap = Me.CreateGraphics
@@ -40,11 +40,11 @@ Public Class frmMask
         ' Clearing to the back colour erases the bands from the last call.
         grap.Clear(Me.BackColor)
         Me.TransparencyKey = Me.BackColor
-        If spTpy = SpotLight.SpotLightType.FillRow Then
+        If fillType = SpotLight.SpotLightType.FillRow Then
             ' With MaxRec top 50, CalcRec top 200 and height 20, the band sits at y 150 and is 20
             ' high.
             grap.FillRectangle(brush, New Rectangle(0, CalcRec.Top - MaxRec.Top, MaxRec.Width + CalcRec.Right, CalcRec.Height))
-        ElseIf spTpy = SpotLight.SpotLightType.FillColumn Then
+        ElseIf fillType = SpotLight.SpotLightType.FillColumn Then
             grap.FillRectangle(brush, New Rectangle(CalcRec.Left - MaxRec.Left, - MaxRec.Top, CalcRec.Width, MaxRec.Height + CalcRec.Bottom))
         Else
             ' The four arms go above, right of, below and left of the range, and the range itself
