@@ -1,5 +1,5 @@
 Public Class BKIconFonts
-    Private Sub BKKeys_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub BKIconFonts_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Dim losk As String
         Dim losi As String

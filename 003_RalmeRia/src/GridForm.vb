@@ -36,7 +36,7 @@ Friend NotInheritable Class GridForm
 
     End Sub
 
-    Private Sub SkuText_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub GridForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         Dim types As Object = RalmeRia.TypeSet.GetTypes(False)
         If types.Length > 0 Then
             For index As Object = 0 To types.Length - 2

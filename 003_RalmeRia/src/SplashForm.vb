@@ -4,7 +4,7 @@ Imports JalneVel
 
 Friend NotInheritable Class SplashForm
 
-    Private Sub ActivityPanel_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub SplashForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.FormBorderStyle = FormBorderStyle.None
         ' Manual is needed for Location to take effect, which puts the top-left corner at the
         ' pointer.
