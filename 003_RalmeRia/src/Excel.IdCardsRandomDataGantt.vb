@@ -33,7 +33,7 @@ Partial Public Class Excel
         Dim iRow = 0
         ' A cancelled input box gives False instead of a Range.
         If TypeOf cfgRg Is Microsoft.Office.Interop.Excel.Range Then
-            Dim phoneCol = 0
+            Dim multiRowTarget = 0
             ' A multi-row target must be at least as tall as the selection so that each source row
             ' has its own output row.
             If cfgRg.Rows.Count > 1 Then
@@ -41,7 +41,7 @@ Partial Public Class Excel
                     Module1.ShowToast("行号必须大于第一行！", "提示")
                     Exit Sub
                 Else
-                    phoneCol = 1
+                    multiRowTarget = 1
                 End If
 
             End If
@@ -68,7 +68,7 @@ Partial Public Class Excel
                         If month1 < month Or (month1 = month And day1 < day) Then
                             age = age - 1
                         End If
-                        If phoneCol = 1 Then
+                        If multiRowTarget = 1 Then
                             cfgRg.Rows(iRow).Activate()
                         Else
                             ' A single-row target is treated as the first output cell, and later
@@ -179,8 +179,7 @@ Partial Public Class Excel
             sht.Range("A1").ColumnWidth = 20
             sht.Range("A1").HorizontalAlignment = Microsoft.Office.Core.XlConstants.xlCenter
         Else
-            Dim uu As Integer = UBound(hang_ming)
-            For i = 1 To uu
+            For i = 1 To UBound(hang_ming)
                 sht.Range("A" & (i + 1)).Value = hang_ming(i, 1)
                 sht.Range("A" & (i + 1)).ColumnWidth = 20
                 sht.Range("A" & (i + 1)).HorizontalAlignment = Microsoft.Office.Core.XlConstants.xlCenter
@@ -224,12 +223,12 @@ Partial Public Class Excel
         ' Columns per day: the chart spans about 20 columns, or 10 when the range is under 20
         ' days. For example, 40 days gives 0.5, so a 10-day task fills 5 cells. Tasks all on one
         ' day count as a range of one day.
-        Dim gptbl As Double = chukuan / Math.Max(chai, 1)
+        Dim columnsPerDay As Double = chukuan / Math.Max(chai, 1)
         For i = 0 To kaishi.Count - 1
             If kaishi(i).Equals(Date.MinValue) Or jieshu(i).Equals(Date.MinValue) Then
             Else
-                Dim chaiduan As Integer = DateDiff("d", kaishi(i), jieshu(i)) * gptbl
-                Dim huixu As Integer = DateDiff("d", start_date, kaishi(i)) * gptbl
+                Dim chaiduan As Integer = DateDiff("d", kaishi(i), jieshu(i)) * columnsPerDay
+                Dim huixu As Integer = DateDiff("d", start_date, kaishi(i)) * columnsPerDay
                 ' Each channel falls in the range 50–199, which avoids colours that are nearly
                 ' black or nearly white.
                 Dim 颜色 = RGB(Int(Rnd() * 150 + 50), Int(Rnd() * 150 + 50), Int(Rnd() * 150) + 50)
