@@ -229,15 +229,15 @@ Partial Public Class Excel
                     For Each tc As Microsoft.Office.Interop.Excel.Range In CurrentSelect
                         If tc.Value(Missing.Value) IsNot Nothing Then
                             Dim strCID As String = tc.Value(Missing.Value).ToString.Trim
-                            Dim newa As String
+                            Dim newValue As String
                             ' Takes characters 7 to 14 (index 6, length 8). Values of 14
                             ' characters or fewer get the looked-up fallback text instead. An old
                             ' 15-digit ID has a two-digit year of the 1900s, so 19 is put before it.
                             If strCID.Length = 15 Then strCID = strCID.Substring(0, 6) & "19" & strCID.Substring(6)
                             If strCID.Length > 14 Then
-                                newa = strCID.Substring(6, 8)
+                                newValue = strCID.Substring(6, 8)
                             Else
-                                newa = StringTable.Lookup(401782244)
+                                newValue = StringTable.Lookup(401782244)
                             End If
 
                             If intAddCol = 1 Then
@@ -253,7 +253,7 @@ Partial Public Class Excel
                             ' the method call on the target cell just above must run first. The
                             ' loop still walks CurrentSelect, the range captured before any of
                             ' these calls.
-                            CallByName(ExcelApp.Selection, StringTable.Lookup(401778089), CallType.Let, newa)
+                            CallByName(ExcelApp.Selection, StringTable.Lookup(401778089), CallType.Let, newValue)
                         End If
                         ' tr counts every source cell, empty ones included. Each result therefore
                         ' stays at the position matching its source, and an empty source leaves a
@@ -284,19 +284,19 @@ Partial Public Class Excel
                     For Each tc As Microsoft.Office.Interop.Excel.Range In CurrentSelect
                         If tc.Value(Missing.Value) IsNot Nothing Then
                             Dim strCID As String = tc.Value(Missing.Value).ToString.Trim
-                            Dim newa As String
-                            newa = StringTable.Lookup(401782244)
+                            Dim newValue As String
+                            newValue = StringTable.Lookup(401782244)
                             If strCID.Length > 17 AndAlso Char.IsDigit(strCID(16)) Then
                                 ' Decided by the parity of the 17th character (index 16): odd
                                 ' picks one looked-up label and even the other. Values of 17
                                 ' characters or fewer, or without a digit there, get the fallback.
                                 If CInt(strCID.Substring(16, 1)) Mod 2 = 1 Then
-                                    newa = StringTable.Lookup(401770017)
+                                    newValue = StringTable.Lookup(401770017)
                                 Else
-                                    newa = StringTable.Lookup(401770024)
+                                    newValue = StringTable.Lookup(401770024)
                                 End If
                             Else
-                                newa = StringTable.Lookup(401782244)
+                                newValue = StringTable.Lookup(401782244)
                             End If
 
                             If intAddCol = 1 Then
@@ -306,7 +306,7 @@ Partial Public Class Excel
                                 CallByName(CallByName(ExcelApp.ActiveSheet, StringTable.Lookup(401772057), CallType.Get, ExcelHelpers.NumberToColumnName(newRange.Column) & (newRange.Row + tr - 1)), StringTable.Lookup(401769996), CallType.Method)
                             End If
 
-                            CallByName(ExcelApp.Selection, StringTable.Lookup(401778089), CallType.Let, newa)
+                            CallByName(ExcelApp.Selection, StringTable.Lookup(401778089), CallType.Let, newValue)
                         End If
                         tr += 1
                     Next
