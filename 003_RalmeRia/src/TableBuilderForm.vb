@@ -6,71 +6,71 @@ Friend NotInheritable Class TableBuilderForm
     ''' Starts with only the first option's characters, matching FirstOptionCheck being checked in
     ''' the designer.
     ''' </summary>
-    Dim FooLang = StringTable.Lookup(401793589)
+    Dim OperatorPool = StringTable.Lookup(401793589)
 
     '选项刷新
 #Region "选项刷新"
-    Private Sub sul()
+    Private Sub RefreshOperatorPool()
 
         ' The pool is rebuilt from scratch on every checkbox change, so its characters always
         ' follow the first to fourth option order.
-        FooLang = String.Empty
+        OperatorPool = String.Empty
         If FirstOptionCheck.Checked = True Then
-            FooLang = FooLang + StringTable.Lookup(401793589)
+            OperatorPool = OperatorPool + StringTable.Lookup(401793589)
         End If
 
         If SecondOptionCheck.Checked = True Then
-            FooLang = FooLang + StringTable.Lookup(401800227)
+            OperatorPool = OperatorPool + StringTable.Lookup(401800227)
         End If
 
         If ThirdOptionCheck.Checked = True Then
-            FooLang = FooLang + StringTable.Lookup(401800234)
+            OperatorPool = OperatorPool + StringTable.Lookup(401800234)
         End If
 
         If FourthOptionCheck.Checked = True Then
-            FooLang = FooLang + StringTable.Lookup(401800658)
+            OperatorPool = OperatorPool + StringTable.Lookup(401800658)
         End If
 
     End Sub
 
     Private Sub FirstOptionCheck_CheckedChanged(E As Object, R As EventArgs) Handles FirstOptionCheck.CheckedChanged
-        sul()
+        RefreshOperatorPool()
     End Sub
 
     Private Sub SecondOptionCheck_CheckedChanged(E As Object, R As EventArgs) Handles SecondOptionCheck.CheckedChanged
-        sul()
+        RefreshOperatorPool()
     End Sub
 
     Private Sub ThirdOptionCheck_CheckedChanged(E As Object, R As EventArgs) Handles ThirdOptionCheck.CheckedChanged
-        sul()
+        RefreshOperatorPool()
     End Sub
 
     Private Sub FourthOptionCheck_CheckedChanged(E As Object, R As EventArgs) Handles FourthOptionCheck.CheckedChanged
-        sul()
+        RefreshOperatorPool()
     End Sub
 #End Region
 
     '公式生成
 #Region "公式生成"
-    Private Sub gs(E)
+    Private Sub TypeFormula(itemNumber)
 
         ' Picks an index from 0 to Length - 1; the click handler returns before this when the pool
         ' is empty.
-        Dim FooStepLen As Object = Int(Rnd() * FooLang.Length) '根据随机语言长度
-        Dim FooGs = FooLang.Substring(FooStepLen, 1) '取总语言字符串中的一个字符
-        Dim FooS1 = RoundNum(CInt(FirstCountTextBox.Text), CInt(FirstSizeTextBox.Text)) '整数
+        Dim poolIndex As Object = Int(Rnd() * OperatorPool.Length) '根据随机语言长度
+        Dim operatorChar = OperatorPool.Substring(poolIndex, 1) '取总语言字符串中的一个字符
+        Dim firstNumber = RoundNum(CInt(FirstCountTextBox.Text), CInt(FirstSizeTextBox.Text)) '整数
         ' RoundNum takes the upper bound first, so this pair's boxes are read in the opposite
         ' order to the line above.
-        Dim FooS2 = RoundNum(CInt(SecondSizeTextBox.Text), CInt(SecondCountTextBox.Text)) '小数
+        Dim secondNumber = RoundNum(CInt(SecondSizeTextBox.Text), CInt(SecondCountTextBox.Text)) '小数
 
-        If FooGs = StringTable.Lookup(401800658) Then
-            Dim fooI As Object = S5(FooS1, FooS2)
-            FooS1 = fooI(0)
-            FooS2 = fooI(1)
+        If operatorChar = StringTable.Lookup(401800658) Then
+            Dim pair As Object = DivisionOperands(firstNumber, secondNumber)
+            firstNumber = pair(0)
+            secondNumber = pair(1)
         End If
 
-        Dim FooOF As Object = FooS1.ToString() + FooGs + FooS2.ToString() + StringTable.Lookup(401782252)
-        WordApp.Selection.TypeText(FooOF)
+        Dim formula As Object = firstNumber.ToString() + operatorChar + secondNumber.ToString() + StringTable.Lookup(401782252)
+        WordApp.Selection.TypeText(formula)
 
         With WordApp.Selection
             ' Steps past the typed text so the next entry lands in the following cell.
@@ -83,23 +83,23 @@ Friend NotInheritable Class TableBuilderForm
     '算数数字
 #Region "算数数字"
     '求模运算
-    Private Function S5(ByVal fooA, fooB)
-        If fooA Mod fooB = 0 Then
-            Return {fooA, fooB}
-        ElseIf S6(fooA) Then
-            ShowToast(S6(fooA), StringTable.Lookup(401783296))
-            Return {fooA, fooB}
+    Private Function DivisionOperands(ByVal dividend, divisor)
+        If dividend Mod divisor = 0 Then
+            Return {dividend, divisor}
+        ElseIf IsPrime(dividend) Then
+            ShowToast(IsPrime(dividend), StringTable.Lookup(401783296))
+            Return {dividend, divisor}
         Else
             Return {1, 2}
         End If
     End Function
 
     '质数计算
-    Private Function S6(E As Integer)
-        Dim F As Integer
-        ' Trial division; for E of 2 or less the loop never runs and True is returned.
-        For F = 2 To E - 1
-            If E Mod F = 0 Then
+    Private Function IsPrime(number As Integer)
+        Dim factor As Integer
+        ' Trial division; for a number of 2 or less the loop never runs and True is returned.
+        For factor = 2 To number - 1
+            If number Mod factor = 0 Then
                 Return False
             End If
         Next
@@ -110,11 +110,11 @@ Friend NotInheritable Class TableBuilderForm
 
     '编号按钮
 #Region "编号按钮"
-    Private Sub Button3_Click(E As Object, R As EventArgs) Handles GenerateButton.Click
+    Private Sub GenerateButton_Click(E As Object, R As EventArgs) Handles GenerateButton.Click
 
         ' Edits made between this call and EndCustomRecord form a single undo step.
         CustomUndoRecord.StartCustomRecord(StringTable.Lookup(401800677))
-        If FooLang.Length < 1 Then
+        If OperatorPool.Length < 1 Then
             ShowToast(StringTable.Lookup(401800595), StringTable.Lookup(401783296))
             CustomUndoRecord.EndCustomRecord()
             Exit Sub
@@ -126,18 +126,18 @@ Friend NotInheritable Class TableBuilderForm
             Exit Sub
         End If
 
-        Dim FooC As Integer = CInt(ItemCountTextBox.Text)
-        Dim FooC2 As Integer = CInt(ItemsPerTableTextBox.Text)
+        Dim itemCount As Integer = CInt(ItemCountTextBox.Text)
+        Dim perRow As Integer = CInt(ItemsPerTableTextBox.Text)
         ' For example, 10 entries at 4 per row gives Ceiling(2.5) = 3 rows, leaving two empty
         ' cells in the last row.
-        Dim FooC3 As Double = Math.Ceiling(FooC / FooC2)
+        Dim rowCount As Double = Math.Ceiling(itemCount / perRow)
         WordApp.ActiveDocument.Tables.Add(WordApp.Selection.Range,
-                                          FooC3,
-                                          FooC2)
+                                          rowCount,
+                                          perRow)
 
-        Dim FooC4 As Object
-        For FooC4 = 1 To FooC
-            Call gs(FooC4)
+        Dim itemNumber As Object
+        For itemNumber = 1 To itemCount
+            Call TypeFormula(itemNumber)
         Next
 
         With WordApp.Selection

@@ -403,7 +403,7 @@ Public Class WordJobsTests
         Using run = Open(String.Empty)
             run.Press("TableBuilderForm")
             Dim form = Window(run, "TableBuilderForm")
-            Dim s5 = form.GetType().GetMethod("S5", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Dim s5 = form.GetType().GetMethod("DivisionOperands", BindingFlags.NonPublic Or BindingFlags.Instance)
             Dim sums = Function(a As Integer, b As Integer) run.Run(Function() CType(s5.Invoke(form, {a, b}), IEnumerable).Cast(Of Object)().Select(Function(n) CInt(n)).ToArray())
             Assert.Equal({6, 3}, sums(6, 3))
             Assert.Equal({1, 2}, sums(8, 3))
