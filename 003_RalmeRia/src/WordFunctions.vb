@@ -59,7 +59,7 @@ Public Class WordFunctions
                         Finally
                             ' Disposed in Finally so the GDI+ handle is released even if DrawImage
                             ' throws.
-                            If canvas IsNot Nothing Then DirectCast(canvas, IDisposable).Dispose()
+                            If canvas IsNot Nothing Then canvas.Dispose()
                         End Try
                         Dim imFmt As System.Drawing.Imaging.ImageFormat = System.Drawing.Imaging.ImageFormat.Png
                         Dim tempFile As String = JalneVel.BKFile.CreateTempDir & StringTable.Lookup(401761518) & i & StringTable.Lookup(401793624)
