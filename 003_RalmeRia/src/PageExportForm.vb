@@ -11,7 +11,7 @@ Friend Class PageExportForm
     Dim saveWidth = 1280 '宽度
     Dim saveImageType = StringTable.Lookup(401744478)
 
-    Private Sub frmDocToImage_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub PageExportForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' An unsaved document has an empty path, so the folder box stays blank.
         If WordApp.ActiveDocument.Path.Length > 1 Then
             savePath = WordApp.ActiveDocument.Path
@@ -20,7 +20,7 @@ Friend Class PageExportForm
         FormatComboBox.SelectedIndex = 0
     End Sub
 
-    Private Sub btnOfd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
+    Private Sub BrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
         FolderDialog.Description = StringTable.Lookup(401744773)
         If savePath.Length > 1 Then FolderDialog.SelectedPath = WordApp.ActiveDocument.Path
         FolderDialog.RootFolder = Environment.SpecialFolder.Desktop
@@ -29,17 +29,17 @@ Friend Class PageExportForm
         If FolderDialog.ShowDialog() = DialogResult.OK Then FolderTextBox.Text = FolderDialog.SelectedPath
     End Sub
 
-    Private Sub rb_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AllPagesRadio.CheckedChanged
+    Private Sub AllPagesRadio_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AllPagesRadio.CheckedChanged
         saveType = True
     End Sub
-    Private Sub rb_Click2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectedPagesRadio.CheckedChanged
+    Private Sub SelectedPagesRadio_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectedPagesRadio.CheckedChanged
         saveType = False
     End Sub
 
     ''' <summary>
     ''' Clicking the page list switches to exporting only the listed pages.
     ''' </summary>
-    Private Sub TextBox2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PagesTextBox.Click
+    Private Sub PagesTextBox_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PagesTextBox.Click
         SelectedPagesRadio.Checked = True
         AllPagesRadio.Checked = False
         saveType = False
@@ -91,11 +91,11 @@ Friend Class PageExportForm
         End If
     End Sub
 
-    Private Sub PageExport(ByVal i)
-        WordApp.StatusBar = StringTable.Lookup(401744730) & i & StringTable.Lookup(401744761)
+    Private Sub PageExport(ByVal pageNumber)
+        WordApp.StatusBar = StringTable.Lookup(401744730) & pageNumber & StringTable.Lookup(401744761)
         ' The page's metafile bits are read late-bound, then converted to a byte array for
         ' loading.
-        Dim page As Image = Image.FromStream(New MemoryStream(CType(CTypeDynamic(WordApp.ActiveDocument.ActiveWindow.ActivePane.Pages.Item(i).EnhMetaFileBits, GetType(Byte())), Byte())))
+        Dim page As Image = Image.FromStream(New MemoryStream(CType(CTypeDynamic(WordApp.ActiveDocument.ActiveWindow.ActivePane.Pages.Item(pageNumber).EnhMetaFileBits, GetType(Byte())), Byte())))
 
         '根据分辨率计算实际大小
         Dim imgWidth, imgHeight As Integer
@@ -138,7 +138,7 @@ Friend Class PageExportForm
                 imageType = ImageFormat.Bmp
         End Select
         'Save
-        Dim fileName = NewLateBinding.LateGet(Nothing, GetType(String), StringTable.Lookup(401792405), New Object() {saveFullPath & StringTable.Lookup(401744739) & saveImageType, i}, Nothing, Nothing, Nothing)
+        Dim fileName = NewLateBinding.LateGet(Nothing, GetType(String), StringTable.Lookup(401792405), New Object() {saveFullPath & StringTable.Lookup(401744739) & saveImageType, pageNumber}, Nothing, Nothing, Nothing)
         bit.Save(fileName, imageType)
         bit.Dispose()
         page.Dispose()
