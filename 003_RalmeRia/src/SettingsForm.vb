@@ -6,7 +6,7 @@ Friend NotInheritable Class SettingsForm
     ''' and rows 3 to 5 lock only column 0. The grid must hold at least 6 rows, or the lock loop
     ''' goes out of range.
     ''' </summary>
-    Private myrowArr(,) As Integer = {{0, 0}, {0, 1}, {1, 0}, {1, 1}, {2, 0}, {2, 1}, {3, 0}, {4, 0}, {5, 0}}
+    Private LockedCells(,) As Integer = {{0, 0}, {0, 1}, {1, 0}, {1, 1}, {2, 0}, {2, 1}, {3, 0}, {4, 0}, {5, 0}}
 
     Sub New()
 
@@ -18,7 +18,7 @@ Friend NotInheritable Class SettingsForm
     ''' <summary>
     ''' 载入窗体
     ''' </summary>
-    Private Sub Set_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub SettingsForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         '个人信息
         PathBox.Text = Ini.Gets(文件名_软件设置, 键名_个人UCN, "", "", "")
         '字体设置初始化
@@ -28,14 +28,14 @@ Friend NotInheritable Class SettingsForm
         '载入工作内容表格
         _WorkInit()
         '设置正文字体和表格内字体选项
-        _GetFont()
+        FillFontColumns()
         GridView.ColumnHeadersHeight = DpiScaling.ScaleValue(27)
     End Sub
 
     ''' <summary>
     ''' 设置内容增加字体
     ''' </summary>
-    Private Sub _GetFont()
+    Private Sub FillFontColumns()
         Dim f1 As DataGridViewComboBoxColumn = GridView.Columns("TypeColumn")
         Dim f2 As DataGridViewComboBoxColumn = GridView.Columns("GroupColumn")
         Dim iFontCollection As System.Drawing.Text.InstalledFontCollection
@@ -84,10 +84,10 @@ Friend NotInheritable Class SettingsForm
                     .Rows(a).Cells(9).Value = workArr(a).Indent
                 End With
             Next
-            ' The upper bound 8 matches the 9 pairs in myrowArr.
+            ' The upper bound 8 matches the 9 pairs in LockedCells.
             For b = 0 To 8
-                Me.GridView.Rows(myrowArr(b, 0)).Cells(myrowArr(b, 1)).ReadOnly = True
-                Me.GridView.Rows(myrowArr(b, 0)).Cells(myrowArr(b, 1)).Style.BackColor = Color.LightGray
+                Me.GridView.Rows(LockedCells(b, 0)).Cells(LockedCells(b, 1)).ReadOnly = True
+                Me.GridView.Rows(LockedCells(b, 0)).Cells(LockedCells(b, 1)).Style.BackColor = Color.LightGray
             Next
         End If
     End Sub
@@ -172,7 +172,7 @@ Friend NotInheritable Class SettingsForm
 #Region "textchanged"
 
     ''' <summary>
-    ''' This also fires when Set_Load fills the box, so the loaded value is written straight back.
+    ''' This also fires when SettingsForm_Load fills the box, so the loaded value is written straight back.
     ''' Each keystroke is saved at once, and nothing can be undone by cancelling.
     ''' </summary>
     Private Sub PathBox_TextChanged(sender As Object, e As EventArgs) Handles PathBox.TextChanged
@@ -206,26 +206,26 @@ Friend NotInheritable Class SettingsForm
         Ini.Sets(文件名_软件信息, 键名_字体设置, CStr(2), "", True)
     End Sub
 
-    Private Sub _writerbool(i As String, cbx As CheckBox)
+    Private Sub SaveCheckState(key As String, cbx As CheckBox)
         ' CheckState converts to its number, so Unchecked is "0", Checked is "1" and Indeterminate
         ' is "2".
-        Ini.Sets(文件名_软件设置, i, CType(cbx.CheckState, String), "", True)
+        Ini.Sets(文件名_软件设置, key, CType(cbx.CheckState, String), "", True)
     End Sub
 
     Private Sub PrintCheck_CheckedChanged(sender As Object, e As EventArgs) Handles PrintCheck.CheckedChanged
-        _writerbool(键名_对比插入空格, PrintCheck)
+        SaveCheckState(键名_对比插入空格, PrintCheck)
     End Sub
 
     Private Sub ExportCheck_CheckedChanged(sender As Object, e As EventArgs) Handles ExportCheck.CheckedChanged
-        _writerbool(键名_对比删除文字, ExportCheck)
+        SaveCheckState(键名_对比删除文字, ExportCheck)
     End Sub
 
     Private Sub ThirdCheck_CheckedChanged(sender As Object, e As EventArgs) Handles ThirdCheck.CheckedChanged
-        _writerbool(键名_对比插入表格, ThirdCheck)
+        SaveCheckState(键名_对比插入表格, ThirdCheck)
     End Sub
 
     Private Sub FlagCheckOne_CheckedChanged(sender As Object, e As EventArgs) Handles FlagCheckOne.CheckedChanged
-        _writerbool(键名_对比删除表格, FlagCheckOne)
+        SaveCheckState(键名_对比删除表格, FlagCheckOne)
     End Sub
 #End Region
 
