@@ -5,7 +5,7 @@ Imports Microsoft.CognitiveServices.Speech.Audio
 Imports Microsoft.Office.Interop
 Public Class Speech
     <DllImport("kernel32.dll", EntryPoint:="LoadLibrary", SetLastError:=True)>
-    Private Shared Function LoadLibrary(p0 As String) As IntPtr
+    Private Shared Function LoadLibrary(fileName As String) As IntPtr
     End Function
     ''' <summary>
     ''' Loads the native speech libraries from the folder matching the process bitness before any
@@ -95,7 +95,7 @@ Public Class Speech
     }
     Dim srcDictionaryDir As Dictionary(Of String, String) = Nothing
     ''' <summary>
-    ''' Every entry here needs a matching Case in RefreshSelect2, otherwise choosing it disables
+    ''' Every entry here needs a matching Case in ApplyVoice, otherwise choosing it disables
     ''' style and role.
     ''' </summary>
     Dim ListPrefix As New List(Of String) From {
@@ -162,7 +162,7 @@ Public Class Speech
         End Try
     End Function
     ''' <summary>
-    ''' The derived dictionaries must exist before RefreshSelect2 runs, because Select2 and Select3_
+    ''' The derived dictionaries must exist before ApplyVoice runs, because FillStyleSelect and FillRoleSelect
     ''' call ContainsKey on them.
     ''' </summary>
     Private Sub Speech_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -176,10 +176,10 @@ Public Class Speech
         Dim LastSelect As String = JalneVel.Ini.Gets(StringTable.Lookup(401783332), StringTable.Lookup(401783342), String.Empty, String.Empty, String.Empty)
         If LastSelect <> String.Empty Then
             VoiceSelect.Text = JalneVel.Ini.Gets(StringTable.Lookup(401783332), StringTable.Lookup(401783342), "中文 (台灣)", String.Empty, String.Empty)
-            ' RefreshSelect2 refills both lists and resets StyleText and PrefixString to the first
+            ' ApplyVoice refills both lists and resets StyleText and PrefixString to the first
             ' items. The saved style and role below must therefore be applied after it, or they
             ' would be overwritten.
-            RefreshSelect2(VoiceSelect.Text)
+            ApplyVoice(VoiceSelect.Text)
         End If
         Dim LastSelect2 As String = JalneVel.Ini.Gets(StringTable.Lookup(401783332), StringTable.Lookup(401746947), String.Empty, String.Empty, String.Empty)
         If LastSelect2 <> String.Empty Then
@@ -213,18 +213,18 @@ Public Class Speech
     Private Sub TitleBar_Click(sender As Object, e As EventArgs) Handles TitleBar.Click
     End Sub
     Private Sub SelectLanguage(sender As Object, e As Object) Handles VoiceSelect.SelectedValueChanged
-        RefreshSelect2(e.Value)
+        ApplyVoice(e.Value)
     End Sub
     ''' <summary>
     ''' Maps a voice display name to LanguagePrefix, a style list and a role list, saves the choice,
     ''' then rebuilds both lists. A name with no Case keeps the previous LanguagePrefix and leaves
     ''' both lists empty and disabled.
     ''' </summary>
-    Private Sub RefreshSelect2(ByVal _LanguagePrefix As String)
+    Private Sub ApplyVoice(ByVal voiceName As String)
         Dim Language As String = String.Empty
         Dim PrefixList As String = String.Empty
         ' 使用 Select Case 语句根据不同的字符串值赋值
-        Select Case _LanguagePrefix
+        Select Case voiceName
             Case "中文 (台灣)"
                 LanguagePrefix = StringTable.Lookup(401783772)
                 StyleText = String.Empty
@@ -351,15 +351,15 @@ Public Class Speech
                 PrefixList = String.Empty
         End Select
         ' The choice is saved before the lists are rebuilt.
-        JalneVel.Ini.Sets(StringTable.Lookup(401783332), StringTable.Lookup(401783342), _LanguagePrefix, String.Empty, True)
-        Select2(Language)
-        Select3_(PrefixList)
+        JalneVel.Ini.Sets(StringTable.Lookup(401783332), StringTable.Lookup(401783342), voiceName, String.Empty, True)
+        FillStyleSelect(Language)
+        FillRoleSelect(PrefixList)
     End Sub
     ''' <summary>
     ''' The list string may use "、" or "," as separators, so "a、b,c" gives three items. Codes found
     ''' in LanguageDictionaryDir are shown by their mapped name; others are shown as they are.
     ''' </summary>
-    Private Sub Select2(ByVal _Language As String)
+    Private Sub FillStyleSelect(ByVal _Language As String)
         StyleSelect.Items.Clear()   '清空数据
 
         If _Language = String.Empty Then
@@ -386,7 +386,7 @@ Public Class Speech
         Me.StyleSelect.Text = Me.StyleSelect.Items(0)
         StyleText = stringArray(0)
     End Sub
-    Private Sub Select3_(ByVal PrefixStr As String)
+    Private Sub FillRoleSelect(ByVal PrefixStr As String)
         RoleSelect.Items.Clear()   '清空数据
 
         If PrefixStr = String.Empty Then
