@@ -59,12 +59,12 @@ Public Class ScriptObjectWord
             End If
             For Each row In rows
                 For rowNum = 1 To n
-                    Dim sx As Table
-                    sx = WordApp.ActiveDocument.Tables.Add(WordApp.Selection.Range, 1, 1, WdDefaultTableBehavior.wdWord9TableBehavior, WdAutoFitBehavior.wdAutoFitFixed)
+                    Dim newTable As Table
+                    newTable = WordApp.ActiveDocument.Tables.Add(WordApp.Selection.Range, 1, 1, WdDefaultTableBehavior.wdWord9TableBehavior, WdAutoFitBehavior.wdAutoFitFixed)
                     If border Then
-                        sx.Borders.OutsideLineStyle = 1
+                        newTable.Borders.OutsideLineStyle = 1
                     Else
-                        sx.Borders.OutsideLineStyle = 0
+                        newTable.Borders.OutsideLineStyle = 0
                     End If
 
                     WordApp.Selection.TypeText(row)
@@ -114,12 +114,12 @@ Public Class ScriptObjectWord
             End If
             For Each row In rows
                 WordApp.Selection.ParagraphFormat.Alignment = WdParagraphAlignment.wdAlignParagraphCenter
-                Dim sx As Table
-                sx = WordApp.ActiveDocument.Tables.Add(WordApp.Selection.Range, 1, 2, WdDefaultTableBehavior.wdWord9TableBehavior, WdAutoFitBehavior.wdAutoFitFixed)
+                Dim newTable As Table
+                newTable = WordApp.ActiveDocument.Tables.Add(WordApp.Selection.Range, 1, 2, WdDefaultTableBehavior.wdWord9TableBehavior, WdAutoFitBehavior.wdAutoFitFixed)
                 If border Then
-                    sx.Borders.OutsideLineStyle = 1
+                    newTable.Borders.OutsideLineStyle = 1
                 Else
-                    sx.Borders.OutsideLineStyle = 0
+                    newTable.Borders.OutsideLineStyle = 0
                 End If
 
                 WordApp.Selection.TypeText(row)
@@ -133,7 +133,7 @@ Public Class ScriptObjectWord
                 WordApp.Selection.Range.Orientation = WdTextOrientation.wdTextOrientationDownward  '设置文字方向为向下
                 WordApp.Selection.Range.ParagraphFormat.LineSpacingRule = WdLineSpacing.wdLineSpaceSingle
 
-                sx.Rows.Alignment = WdRowAlignment.wdAlignRowCenter
+                newTable.Rows.Alignment = WdRowAlignment.wdAlignRowCenter
                 WordApp.Selection.MoveRight(WdUnits.wdCharacter, 1)   '向右移动一个位置
                 WordApp.Selection.TypeText(row)
                 '设置表格样式
@@ -154,8 +154,8 @@ Public Class ScriptObjectWord
                 If x > h Then
                     x = h
                 End If
-                sx.Range.Font.Size = x      '设置文字大小
-                sx.Range.Font.Name = font    '设置文字样式
+                newTable.Range.Font.Size = x      '设置文字大小
+                newTable.Range.Font.Name = font    '设置文字样式
                 WordApp.Selection.MoveRight(WdUnits.wdCharacter, 2)   '向右移动两个位置
             Next
         Catch ex As Exception
@@ -253,12 +253,12 @@ Public Class ScriptObjectWord
     Public Sub SuperReplace(DataJson As String)
         Try
 
-            Dim sw = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of DataItem))(DataJson)
+            Dim replaceItems = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of DataItem))(DataJson)
             Loading.ShowLoading("准备替换数据...")
 
 
-            Dim jd = 1
-            For Each Item In sw
+            Dim itemNumber = 1
+            For Each Item In replaceItems
                 Trace.WriteLine(String.Format("正在替换 {0} 为 {1} | 正则：{2}", Item.Old, Item.NewText, Item.IsRegex))
                 Item.Old = Item.Old.Replace(vbCrLf, vbCr)
                 Item.NewText = Item.NewText.Replace(vbCrLf, vbCr)
@@ -266,8 +266,8 @@ Public Class ScriptObjectWord
                     GetActiveWordTarget().Range.Find.Execute(FindText:=Item.Old,
                         ReplaceWith:=Item.NewText, MatchCase:=False, MatchWildcards:=False, Replace:=WdReplace.wdReplaceAll)
                 Else
-                    Dim itemMatch = CType(GetActiveWordTarget().Range, Range).Text
-                    Dim mc = Regex.Matches(itemMatch, Item.Old)
+                    Dim targetText = CType(GetActiveWordTarget().Range, Range).Text
+                    Dim mc = Regex.Matches(targetText, Item.Old)
                     For Each m As Match In mc
                         If m.Value <> String.Empty Then
                             Trace.WriteLine(m.Value)
@@ -277,8 +277,8 @@ Public Class ScriptObjectWord
                         End If
                     Next
                 End If
-                Loading.ShowLoading(String.Format("正在进行，进度：{0}%", Math.Round(jd / sw.Count * 100, 0)))
-                jd += 1
+                Loading.ShowLoading(String.Format("正在进行，进度：{0}%", Math.Round(itemNumber / replaceItems.Count * 100, 0)))
+                itemNumber += 1
             Next
             CToast.Success("替换完毕")
         Catch ex As Exception
