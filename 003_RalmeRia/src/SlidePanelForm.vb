@@ -12,13 +12,13 @@ Private Sub SlidePanelForm_Load(sender As Object, e As EventArgs) Handles MyBase
 	' to open again.
 	For Each Button As Control In Me.Controls
 		Dim sf As EventHandler = Sub(s As Object, args As EventArgs)
-				adjust()
+				RequestShow()
 				End Sub
 		AddHandler Button.MouseEnter, sf
 	Next
 	
 End Sub
-Private Sub adjust()
+Private Sub RequestShow()
 	isOpen = true
 	Dire = 1
 End Sub
