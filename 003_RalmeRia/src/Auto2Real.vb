@@ -8,13 +8,13 @@ Friend NotInheritable Class Auto2Real
     ''' Stored values are millimetres: dividing by 10 gives centimetres for CentimetersToPoints, so
     ''' 25 mm becomes 2.5 cm, about 70.9 points.
     ''' </summary>
-    Friend Shared Sub ApplyPageMargins(e As Object)
+    Friend Shared Sub ApplyPageMargins(settings As Object)
         ' A failure is logged, not raised; margins set before it stay applied.
         Try
-            Module1.WordApp.ActiveDocument.PageSetup.TopMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(e(StringTable.Lookup(401782974))(StringTable.Lookup(401782956))) / 10)
-            Module1.WordApp.ActiveDocument.PageSetup.BottomMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(e(StringTable.Lookup(401782974))(StringTable.Lookup(401782870))) / 10)
-            Module1.WordApp.ActiveDocument.PageSetup.LeftMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(e(StringTable.Lookup(401782974))(StringTable.Lookup(401782853))) / 10)
-            Module1.WordApp.ActiveDocument.PageSetup.RightMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(e(StringTable.Lookup(401782974))(StringTable.Lookup(401782862))) / 10)
+            Module1.WordApp.ActiveDocument.PageSetup.TopMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(settings(StringTable.Lookup(401782974))(StringTable.Lookup(401782956))) / 10)
+            Module1.WordApp.ActiveDocument.PageSetup.BottomMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(settings(StringTable.Lookup(401782974))(StringTable.Lookup(401782870))) / 10)
+            Module1.WordApp.ActiveDocument.PageSetup.LeftMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(settings(StringTable.Lookup(401782974))(StringTable.Lookup(401782853))) / 10)
+            Module1.WordApp.ActiveDocument.PageSetup.RightMargin = Module1.WordApp.CentimetersToPoints(BKMath.Str2D(settings(StringTable.Lookup(401782974))(StringTable.Lookup(401782862))) / 10)
         Catch ex As Exception
             Log.Err(ex, True)
         End Try
