@@ -1,6 +1,6 @@
 Public Class SuperReplace
 
-    Private hm As New List(Of ReplaceRow)
+    Private replaceRows As New List(Of ReplaceRow)
 
     Public Sub New()
 
@@ -24,10 +24,10 @@ Public Class SuperReplace
                                           StringTable.Lookup(401744138)) With {.Width = 60, .Align = AntdUI.ColumnAlign.Right})
         GetDataTable.Columns = cols
         ' Seeds the first rule with index 0, so the table opens with one editable row.
-        hm.Add(New ReplaceRow("", "", False, 0, StringTable.Lookup(401744191)))
+        replaceRows.Add(New ReplaceRow("", "", False, 0, StringTable.Lookup(401744191)))
         ' List(Of T) raises no change events, so the table is handed the list again after each
         ' change.
-        Me.GetDataTable.DataSource = hm
+        Me.GetDataTable.DataSource = replaceRows
 
         GetDataTable.EditMode = AntdUI.TEditMode.Click
         GetDataTable.EnterEditMode(1, 1)
@@ -35,13 +35,13 @@ Public Class SuperReplace
     End Sub
 
     Private Sub GetConfirmButton_Click(sender As Object, e As EventArgs) Handles GetConfirmButton.Click
-        ' hm.Count taken before the add keeps the indices at 0, 1, 2 in row order.
-        hm.Add(New ReplaceRow("", "", False, hm.Count, StringTable.Lookup(401744191)))
-        Me.GetDataTable.DataSource = hm
-        ' After the add, hm.Count is the new row's number, for example row 2 for the second rule.
-        GetDataTable.EnterEditMode(hm.Count, 1)
-        GetDataTable.EnterEditMode(hm.Count, 2)
-        GetDataTable.EnterEditMode(hm.Count, 0)
+        ' replaceRows.Count taken before the add keeps the indices at 0, 1, 2 in row order.
+        replaceRows.Add(New ReplaceRow("", "", False, replaceRows.Count, StringTable.Lookup(401744191)))
+        Me.GetDataTable.DataSource = replaceRows
+        ' After the add, replaceRows.Count is the new row's number, for example row 2 for the second rule.
+        GetDataTable.EnterEditMode(replaceRows.Count, 1)
+        GetDataTable.EnterEditMode(replaceRows.Count, 2)
+        GetDataTable.EnterEditMode(replaceRows.Count, 0)
     End Sub
 
     Private Sub SuperReplace_Load(sender As Object, e As EventArgs) Handles MyBase.Load
