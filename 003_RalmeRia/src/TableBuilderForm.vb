@@ -6,47 +6,47 @@ Friend NotInheritable Class TableBuilderForm
     ''' Starts with only the first option's characters, matching FirstOptionCheck being checked in
     ''' the designer.
     ''' </summary>
-    Dim OperatorPool = StringTable.Lookup(401793589)
+    Dim CharacterPool = StringTable.Lookup(401793589)
 
     '选项刷新
 #Region "选项刷新"
-    Private Sub RefreshOperatorPool()
+    Private Sub RefreshCharacterPool()
 
         ' The pool is rebuilt from scratch on every checkbox change, so its characters always
         ' follow the first to fourth option order.
-        OperatorPool = String.Empty
+        CharacterPool = String.Empty
         If FirstOptionCheck.Checked = True Then
-            OperatorPool = OperatorPool + StringTable.Lookup(401793589)
+            CharacterPool = CharacterPool + StringTable.Lookup(401793589)
         End If
 
         If SecondOptionCheck.Checked = True Then
-            OperatorPool = OperatorPool + StringTable.Lookup(401800227)
+            CharacterPool = CharacterPool + StringTable.Lookup(401800227)
         End If
 
         If ThirdOptionCheck.Checked = True Then
-            OperatorPool = OperatorPool + StringTable.Lookup(401800234)
+            CharacterPool = CharacterPool + StringTable.Lookup(401800234)
         End If
 
         If FourthOptionCheck.Checked = True Then
-            OperatorPool = OperatorPool + StringTable.Lookup(401800658)
+            CharacterPool = CharacterPool + StringTable.Lookup(401800658)
         End If
 
     End Sub
 
     Private Sub FirstOptionCheck_CheckedChanged(E As Object, R As EventArgs) Handles FirstOptionCheck.CheckedChanged
-        RefreshOperatorPool()
+        RefreshCharacterPool()
     End Sub
 
     Private Sub SecondOptionCheck_CheckedChanged(E As Object, R As EventArgs) Handles SecondOptionCheck.CheckedChanged
-        RefreshOperatorPool()
+        RefreshCharacterPool()
     End Sub
 
     Private Sub ThirdOptionCheck_CheckedChanged(E As Object, R As EventArgs) Handles ThirdOptionCheck.CheckedChanged
-        RefreshOperatorPool()
+        RefreshCharacterPool()
     End Sub
 
     Private Sub FourthOptionCheck_CheckedChanged(E As Object, R As EventArgs) Handles FourthOptionCheck.CheckedChanged
-        RefreshOperatorPool()
+        RefreshCharacterPool()
     End Sub
 #End Region
 
@@ -56,20 +56,20 @@ Friend NotInheritable Class TableBuilderForm
 
         ' Picks an index from 0 to Length - 1; the click handler returns before this when the pool
         ' is empty.
-        Dim poolIndex As Object = Int(Rnd() * OperatorPool.Length) '根据随机语言长度
-        Dim operatorChar = OperatorPool.Substring(poolIndex, 1) '取总语言字符串中的一个字符
+        Dim poolIndex As Object = Int(Rnd() * CharacterPool.Length) '根据随机语言长度
+        Dim poolChar = CharacterPool.Substring(poolIndex, 1) '取总语言字符串中的一个字符
         Dim firstNumber = RoundNum(CInt(FirstCountTextBox.Text), CInt(FirstSizeTextBox.Text)) '整数
         ' RoundNum takes the upper bound first, so this pair's boxes are read in the opposite
         ' order to the line above.
         Dim secondNumber = RoundNum(CInt(SecondSizeTextBox.Text), CInt(SecondCountTextBox.Text)) '小数
 
-        If operatorChar = StringTable.Lookup(401800658) Then
+        If poolChar = StringTable.Lookup(401800658) Then
             Dim pair As Object = DivisionOperands(firstNumber, secondNumber)
             firstNumber = pair(0)
             secondNumber = pair(1)
         End If
 
-        Dim formula As Object = firstNumber.ToString() + operatorChar + secondNumber.ToString() + StringTable.Lookup(401782252)
+        Dim formula As Object = firstNumber.ToString() + poolChar + secondNumber.ToString() + StringTable.Lookup(401782252)
         WordApp.Selection.TypeText(formula)
 
         With WordApp.Selection
@@ -114,7 +114,7 @@ Friend NotInheritable Class TableBuilderForm
 
         ' Edits made between this call and EndCustomRecord form a single undo step.
         CustomUndoRecord.StartCustomRecord(StringTable.Lookup(401800677))
-        If OperatorPool.Length < 1 Then
+        If CharacterPool.Length < 1 Then
             ShowToast(StringTable.Lookup(401800595), StringTable.Lookup(401783296))
             CustomUndoRecord.EndCustomRecord()
             Exit Sub
